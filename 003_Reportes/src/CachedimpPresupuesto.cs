@@ -1,0 +1,77 @@
+namespace Reportes
+{
+    using System;
+    using System.ComponentModel;
+    using System.Drawing;
+    using System.Drawing.Printing;
+    using CrystalDecisions.CrystalReports.Engine;
+    using CrystalDecisions.Shared;
+    using System.Runtime.CompilerServices;
+    using CrystalDecisions.ReportSource;
+    using System.Drawing.Design;
+
+    /// <summary>
+    /// Cache wrapper for the budget report: each CreateReport call builds a new impPresupuesto, so
+    /// cached copies never share one document instance.
+    /// </summary>
+    [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
+    public class CachedimpPresupuesto : Component, ICachedReport
+    {
+        // Methods
+        public CachedimpPresupuesto()
+        {
+        }
+
+        public virtual ReportDocument CreateReport()
+        {
+            impPresupuesto presupuesto = new impPresupuesto();
+            // Passing the component's Site on lets the new report resolve designer and container
+            // services the same way this wrapper does.
+            presupuesto.Site = this.Site;
+            return presupuesto;
+        }
+
+        public virtual string GetCustomizedCacheKey(RequestContext request)
+        {
+            // Returning null keeps the report cache's default key, so requests are not split into
+            // separate entries.
+            return null;
+        }
+
+        // Properties
+        public virtual TimeSpan CacheTimeOut
+        {
+            get
+            {
+                return CachedReportConstants.DEFAULT_TIMEOUT;
+            }
+            // Setters here are deliberately empty; assigned values are dropped and the getters
+            // always return fixed values.
+            set
+            {
+            }
+        }
+
+        public virtual bool IsCacheable
+        {
+            get
+            {
+                return true;
+            }
+            set
+            {
+            }
+        }
+
+        public virtual bool ShareDBLogonInfo
+        {
+            get
+            {
+                return false;
+            }
+            set
+            {
+            }
+        }
+    }
+}

@@ -1,0 +1,71 @@
+namespace Reportes
+{
+    using CrystalDecisions.CrystalReports.Engine;
+    using CrystalDecisions.ReportSource;
+    using CrystalDecisions.Shared;
+    using System;
+    using System.ComponentModel;
+    using System.Drawing;
+    using System.Runtime.CompilerServices;
+
+    /// <summary>
+    /// Cache wrapper for the city report; it never reuses an infCiudad instance between calls.
+    /// </summary>
+    [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
+    public class CachedinfCiudad : Component, ICachedReport
+    {
+        // Methods
+        public CachedinfCiudad()
+        {
+        }
+
+        public virtual ReportDocument CreateReport()
+        {
+            infCiudad ciudad = new infCiudad();
+            // Copying Site gives the new report the same container services as this wrapper.
+            ciudad.Site = this.Site;
+            return ciudad;
+        }
+
+        public virtual string GetCustomizedCacheKey(RequestContext request)
+        {
+            // No customized key, so the cache uses its default keying for every request.
+            return null;
+        }
+
+        // Properties
+        public virtual TimeSpan CacheTimeOut
+        {
+            get
+            {
+                return CachedReportConstants.DEFAULT_TIMEOUT;
+            }
+            // Empty setter: the timeout cannot be changed from outside.
+            set
+            {
+            }
+        }
+
+        public virtual bool IsCacheable
+        {
+            get
+            {
+                return true;
+            }
+            set
+            {
+            }
+        }
+
+        public virtual bool ShareDBLogonInfo
+        {
+            get
+            {
+                return false;
+            }
+            set
+            {
+            }
+        }
+    }
+}

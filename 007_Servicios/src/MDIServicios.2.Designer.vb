@@ -1,0 +1,4 @@
+Partial Class MDIServicios
+    Inherits System.Windows.Forms.Form
+
+End Class
