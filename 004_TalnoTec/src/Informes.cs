@@ -2,14 +2,35 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using Microsoft.VisualBasic;
+using System.IO;
 using System.Windows.Forms;
-using TicketCS;
 
 namespace TalnoTec
 {
 
+    /// <summary>
+    /// Builds the data of every report: each method fills the Cabecera (header) and Detalle (lines)
+    /// tables of the DataSet whose schema is Informes.xsd beside this library.
+    /// </summary>
     public partial class Informes
 	{
+        DataSet ds = new DataSet();
+        string sql = "";
+        string direccion = Path.Combine(Path.GetDirectoryName(typeof(Informes).Assembly.Location), "Informes.xsd");
+        BD.ABD ser = new BD.ABD();
+        SqlConnection sqlc = new SqlConnection();
+        SqlCommand cmd = new SqlCommand();
+        SqlDataReader dr;
+        DataRow row;
+        long empCodigo;
+        string empDescripcion;
+
+        public Informes(long empCodigo, string empDescripcion)
+        {
+            this.empCodigo = empCodigo;
+            this.empDescripcion = empDescripcion;
+        }
+
         public DataSet infOrdenTrabajoFecha(string desdeSucursal, string hastaSucursal, string desdeComprobante, string hastaComprobante, string desdeNumero, string hastaNumero, string desdeNroRecepcion, string hastaNroRecepcion, string desdeCliente, string hastaCliente, string desdeTecnico, string hastaTecnico, string desdeFecha, string hastaFecha, byte tipo, byte detalle, string condicion, byte titulo)
         { 
             ds.Clear();
@@ -366,6 +387,62 @@ namespace TalnoTec
             {
                 System.Exception ex1 = ex;
                 Interaction.MsgBox(Convert.ToString(ex1), MsgBoxStyle.OkOnly, null);
+            }
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
+            return ds;
+        }
+    
+
+        /// <summary>
+        /// The company's branches with zone and parent branch: tipo 1 orders them by number, any
+        /// other value by description.
+        /// </summary>
+        public DataSet infSucursal(int tipo)
+        {
+            ds.Clear();
+            sql = " SELECT RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUCURSAL) AS DESSUCURSAL, " +
+                  " RTRIM(S.DIRECCION) AS DIRECCION, RTRIM(S.TELEFONO) AS TELEFONO, ISNULL(RTRIM(S.HORARIO), '') AS HORARIO, " +
+                  " ISNULL(RTRIM(Z.DESZONA), '') AS DESZONA, ISNULL(RTRIM(SP.NUMSUCURSAL), '') AS NUMSUCURSALPERTENECE, " +
+                  " ISNULL(RTRIM(SP.DESSUCURSAL), '') AS DESSUCURSALPERTENECE " +
+                  " FROM SUCURSAL S LEFT OUTER JOIN ZONA Z ON S.CODZONA = Z.CODZONA " +
+                  " LEFT OUTER JOIN SUCURSAL SP ON SP.CODSUCURSAL = S.CODSUCURSALPERTENECE " +
+                  " WHERE S.CODEMPRESA = @CODEMPRESA ORDER BY ";
+            if (tipo == 1) sql += "REPLICATE('0',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUCURSAL))"; else sql += "S.DESSUCURSAL";
+            try
+            {
+                ds.ReadXml(direccion);
+                ser.Abrir(ref sqlc);
+                cmd.Connection = sqlc;
+                cmd.CommandText = sql;
+                cmd.Parameters.Clear();
+                cmd.Parameters.AddWithValue("@CODEMPRESA", empCodigo);
+                dr = cmd.ExecuteReader();
+                while (dr.Read())
+                {
+                    row = ds.Tables["Detalle"].NewRow();
+                    row["Campo1"] = dr["NUMSUCURSAL"];
+                    row["Campo2"] = dr["DESSUCURSAL"];
+                    row["Campo3"] = dr["DIRECCION"];
+                    row["Campo4"] = dr["TELEFONO"];
+                    row["Campo5"] = dr["HORARIO"];
+                    row["Campo6"] = dr["DESZONA"];
+                    row["Campo7"] = dr["NUMSUCURSALPERTENECE"];
+                    row["Campo8"] = dr["DESSUCURSALPERTENECE"];
+                    ds.Tables["Detalle"].Rows.Add(row);
+                }
+                dr.Close();
+                cmd.Parameters.Clear();
+                row = ds.Tables["Cabecera"].NewRow();
+                row["Campo1"] = empDescripcion;
+                if (tipo == 1) row["Campo2"] = "Numérico"; else row["Campo2"] = "Alfabético";
+                ds.Tables["Cabecera"].Rows.Add(row);
+            }
+            catch (Exception ex)
+            {
+                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
             }
             finally
             {

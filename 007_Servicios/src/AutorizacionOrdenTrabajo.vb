@@ -2,9 +2,8 @@ Imports System.IO
 Imports System.Xml
 Imports System.Reflection
 
-Imports SentOrdenTrabajo
 Public Class AutorizacionOrdenTrabajo
-    Dim sentOrdenTrabajo As New OrdenTrabajo
+    Dim sentOrdenTrabajo As New SentOrdenTrabajo.OrdenTrabajo
     Dim dtDetalle As DataTable
     Dim i As Integer
     Dim Color1, Color2 As String
@@ -185,7 +184,7 @@ Public Class AutorizacionOrdenTrabajo
     ''' 1 and selection is resynced.
     ''' </summary>
     Private Sub Buscar()
-        Buscar_Tabla("OTCABECERA OT INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO", "CAST(OT.NUMOT AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO +' ESN = ' + ISNULL(OT.ESN, '')", "CODOT", "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103)", "Buscar Orden de Trabajo", "OT.CODCLIENTE = " & Val(TextBox4.Tag) & " AND OT.FECHAAUTORI IS NULL AND OT.FECHACIERRE IS NULL AND OT.CODEMPRESA = ", "", "", "NUMSUCURSAL", "Sucursal", "T.DESTECNICO", "Técnico", "", "", "", "", "")
+        Buscar_Tabla("OTCABECERA OT INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO", "CAST(OT.NUMOT AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO +' ESN = ' + ISNULL(OT.ESN, '')", "CODOT", "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103)", "Buscar Orden de Trabajo", "OT.CODCLIENTE = " & codCliente & " AND OT.FECHAAUTORI IS NULL AND OT.FECHACIERRE IS NULL AND OT.CODEMPRESA = ", "", "", "NUMSUCURSAL", "Sucursal", "T.DESTECNICO", "Técnico", "", "", "", "", "")
 
         If Not Campo_clave_tablas = 0 Then
             For i = 0 To dtDetalle.Rows.Count - 1
@@ -230,7 +229,7 @@ Public Class AutorizacionOrdenTrabajo
         dig.lblMensaje.Text = "Está seguro de realizar este proceso?"
         dig.ShowDialog()
         If dig.DialogResult = DialogResult.Yes Then
-            If sentOrdenTrabajo.Autorizacion(dtDetalle, Val(TextBox4.Tag), UsuCodigo, EmpCodigo) = True Then
+            If sentOrdenTrabajo.Autorizacion(dtDetalle, codCliente, UsuCodigo, EmpCodigo) = True Then
                 Mensaje("Proceso realizado correctamente")
             Else
                 Mensaje("El proceso no se ha realizado")
@@ -268,7 +267,6 @@ Public Class AutorizacionOrdenTrabajo
                     TextBox4.Tag = Campo_clave_tablas
                     TextBox4.Text = funcion.Descripcion_Tabla("NUMOT", "OTCABECERA", "CODOT", Campo_clave_tablas, EmpCodigo)
                     Label18.Text = Campo_descripcion_tablas
-                    ' Stored so TextBox4_Validated scopes the NUMOT lookup to this client.
                     codCliente = funcion.Descripcion_Tabla("CODCLIENTE", "OTCABECERA", "CODOT", Campo_clave_tablas, EmpCodigo)
                 End If
                 KeyAscii = 0
@@ -293,12 +291,13 @@ Public Class AutorizacionOrdenTrabajo
     End Sub
 
     ''' <summary>
-    ''' Resolves the typed NUMOT to a CODOT for codCliente only, and a Tag of 0 means not found.
-    ''' Before any lookup sets codCliente the condition reads CODCLIENTE = 0.
+    ''' Resolves the typed NUMOT to a CODOT, and a Tag of 0 means not found. The order's client
+    ''' goes to codCliente.
     ''' </summary>
     Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
-        TextBox4.Tag = funcion.Validar_Tabla("CODOT", "OTCABECERA", "CODCLIENTE = " & codCliente & " AND NUMOT", TextBox4.Text.Trim, EmpCodigo)
+        TextBox4.Tag = funcion.Validar_Tabla("CODOT", "OTCABECERA", "NUMOT", TextBox4.Text.Trim, EmpCodigo)
         If Not TextBox4.Tag = 0 Then
+            codCliente = funcion.Descripcion_Tabla("CODCLIENTE", "OTCABECERA", "CODOT", TextBox4.Tag, EmpCodigo)
             Dim cantItems As Long
             cantItems = funcion.Validar_Tabla("CODOT", "OTPROBLEMASOLUCION", " CODOT", TextBox4.Tag, EmpCodigo)
             If cantItems <= 0 Then

@@ -170,14 +170,14 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
 
     Private Sub Buscar()
         ' The lookup only lists orders that are not closed (FECHACIERRE IS NULL) for the client
-        ' held in the Tag.
-        Call Buscar_Tabla("OTCABECERA OT INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO", "CAST(OT.NUMOT AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO +' ESN = ' + ISNULL(OT.ESN, '')", "CODOT", "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103)", "Buscar Orden de Trabajo", "OT.CODCLIENTE = " & Val(TextBox4.Tag) & " AND OT.FECHACIERRE IS NULL AND OT.CODEMPRESA = ", "", "", "NUMSUCURSAL", "Sucursal", "T.DESTECNICO", "Técnico", "", "", "", "", "")
+        ' in codCliente.
+        Call Buscar_Tabla("OTCABECERA OT INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO", "CAST(OT.NUMOT AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO +' ESN = ' + ISNULL(OT.ESN, '')", "CODOT", "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103)", "Buscar Orden de Trabajo", "OT.CODCLIENTE = " & codCliente & " AND OT.FECHACIERRE IS NULL AND OT.CODEMPRESA = ", "", "", "NUMSUCURSAL", "Sucursal", "T.DESTECNICO", "Técnico", "", "", "", "", "")
         If Campo_clave_tablas <> 0 Then
             For i = 0 To dtDetalle.Rows.Count - 1
                 If dtDetalle.Rows(i)("CODOT") = Campo_clave_tablas Then
-                    dtDetalle.Rows(i)("CERRADO") = 1
+                    dtDetalle.Rows(i)("FINALIZADO") = True
                 End If
-                If dtDetalle.Rows(i)("CERRADO") = 1 Then
+                If dtDetalle.Rows(i)("FINALIZADO") = True Then
                     dgDetalle.Select(i)
                 Else
                     dgDetalle.UnSelect(i)
@@ -198,7 +198,7 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         frm.lblMensaje.Text = "Está seguro de realizar este proceso?"
         frm.ShowDialog()
         If frm.DialogResult = Windows.Forms.DialogResult.Yes Then
-            If objOrdenTrabajo.Cierre(dtDetalle, CLng(Val(TextBox4.Tag)), UsuCodigo, EmpCodigo) Then
+            If objOrdenTrabajo.Cierre(dtDetalle, codCliente, UsuCodigo, EmpCodigo) Then
                 Call Mensaje("Proceso realizado correctamente")
             Else
                 Call Mensaje("El proceso no se ha realizado")
@@ -251,10 +251,11 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
     End Sub
 
     Private Sub TextBox4_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox4.Validated
-        ' Resolves the typed NUMOT to a CODOT within the current client (codCliente). A result of
-        ' 0 means no match, and the grid is not loaded.
-        TextBox4.Tag = funcion.Validar_Tabla("CODOT", "OTCABECERA", "CODCLIENTE = " & codCliente & " AND NUMOT", TextBox4.Text.Trim, EmpCodigo)
+        ' Resolves the typed NUMOT to a CODOT, and its client to codCliente. A result of 0 means
+        ' no match, and the grid is not loaded.
+        TextBox4.Tag = funcion.Validar_Tabla("CODOT", "OTCABECERA", "NUMOT", TextBox4.Text.Trim, EmpCodigo)
         If Not TextBox4.Tag = 0 Then
+            codCliente = funcion.Descripcion_Tabla("CODCLIENTE", "OTCABECERA", "CODOT", TextBox4.Tag, EmpCodigo)
             Call CargarDetalle()
         Else
             Call Mensaje("Código no existe... Verifique!!")

@@ -91,7 +91,7 @@ Partial Public Class MDIServicios
         Application.Restart()
     End Sub
 
-    Private Sub VentanaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VentanaToolStripMenuItem.Click
+    Private Sub VentanaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CerrarTodasToolStripMenuItem.Click
         Dim x As Integer
         ' The loop bound is fixed when the loop starts. MdiChildren is read again on each pass and
         ' shrinks after every Close, so index 0 is always the next open child.

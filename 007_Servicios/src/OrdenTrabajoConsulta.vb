@@ -779,7 +779,7 @@ Public Class OrdenTrabajoConsulta
     ''' <summary>
     ''' Builds the report from condicion as last built by Mostrar, not from the fields as they are
     ''' now. After Limpiar, condicion is empty until Mostrar is pressed again. The labels and the
-    ''' technician codes are passed only as captions.
+    ''' order numbers are passed only as captions.
     ''' </summary>
     Private Sub infConsultaOrdenTrabajo()
         Dim auxTitulo As Byte
@@ -793,7 +793,7 @@ Public Class OrdenTrabajoConsulta
 
         Ver = New VerInformes
         reporte = New Reportes.infOrdenTrabajoCliente
-        reporte.SetDataSource(informe.infOrdenTrabajoConsulta(Label2.Text, Label4.Text, Label6.Text, Label8.Text, TextBox9.Text, TextBox10.Text, Label12.Text, Label14.Text, Label16.Text, Label18.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, auxtipo, auxTitulo, condicion, auxTotales))
+        reporte.SetDataSource(informe.infOrdenTrabajoConsulta(Label2.Text, Label4.Text, Label6.Text, Label8.Text, TextBox5.Text, TextBox6.Text, Label12.Text, Label14.Text, Label16.Text, Label18.Text, Fecha1.FechaCadena, Fecha2.FechaCadena, auxtipo, auxTitulo, condicion, auxTotales))
         Ver.MyCrystalReportViewer1.DisplayGroupTree = False
         Ver.MyCrystalReportViewer1.ReportSource = reporte
         Ver.WindowState = FormWindowState.Maximized

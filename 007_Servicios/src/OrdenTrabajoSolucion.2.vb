@@ -423,9 +423,8 @@ Partial Public Class OrdenTrabajoSolucion
         ' nothing is loaded.
         If Not producto.Tag = Nothing Then
             Dim tb As New SentOrdenTrabajo.OrdenTrabajo.Tablas()
-            ' The product looked up is the key from the last search in MdBuscador, not
-            ' producto.Tag. The customer comes from TextBox4.Tag.
-            tb = sentOrdenTrabajo.ConsultaProducto(TextBox4.Tag, MdBuscador.Campo_clave_tablas)
+            ' The product is producto.Tag and the customer comes from TextBox4.Tag.
+            tb = sentOrdenTrabajo.ConsultaProducto(TextBox4.Tag, producto.Tag)
 
             '=============
             'cliente

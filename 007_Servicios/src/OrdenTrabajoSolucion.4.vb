@@ -7,8 +7,8 @@ Partial Public Class OrdenTrabajoSolucion
 #Region "DECLARACION DE VARIABLE"
 
 #Region " Código generado por el Diseñador de Windows Forms "
-    Dim sentOrdenTrabajo As Global.SentOrdenTrabajo.OrdenTrabajo
-    Dim sentFuncion As Funcion.Funcion
+    Dim sentOrdenTrabajo As New Global.SentOrdenTrabajo.OrdenTrabajo
+    Dim sentFuncion As New Funcion.Funcion
     Dim dr As SqlClient.SqlDataReader
     Dim dtDetalleProblema As DataTable
     Dim dtDetalleSolucion As DataTable
@@ -29,6 +29,24 @@ Partial Public Class OrdenTrabajoSolucion
     Dim DesIVA As String
     Dim CodMoneda As Long
     Dim DesMoneda As String
+
+    ' An order code set before Show opens the form on that order.
+    Public codOrdenTrabajo As Long
+    Dim CargarDatos As Boolean = True
+    Dim dtCodigo, dtDescripcion As DataTable
+    Dim Color1, Color2 As String
+    Dim actualizaDetalle As Boolean
+    Dim i As Integer
+    Dim newRow1 As DataRow
+    Enum e_Estado
+        sinedicion = 0
+        modificando = 2
+    End Enum
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
 
     Friend WithEvents TxtProducto As System.Windows.Forms.TextBox
     Friend WithEvents dgDetalle As System.Windows.Forms.DataGrid

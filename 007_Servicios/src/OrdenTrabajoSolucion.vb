@@ -10,7 +10,7 @@ Partial Public Class OrdenTrabajoSolucion
         ' Redibuja el fondo del formulario
         Me.Refresh()
         ' Color1 and Color2 only change here, and _Closing writes whatever they hold back to
-        ' OndaNet.xml.
+        ' ElriVo.xml.
         Color1 = TopLeftColor.Color.Name.ToString
         Color2 = BottomRightColor.Color.Name.ToString
     End Sub
@@ -47,7 +47,7 @@ Partial Public Class OrdenTrabajoSolucion
     End Sub
 
     ''' <summary>
-    ''' Reads OndaNet.xml next to the executable. Under configuration/Usuario, "add" entries keyed
+    ''' Reads ElriVo.xml next to the executable. Under configuration/Usuario, "add" entries keyed
     ''' by the form Name hold the window state ("1" maximized, anything else normal). Name &amp;
     ''' "Color1" and Name &amp; "Color2" hold colour names.
     ''' </summary>
@@ -56,7 +56,7 @@ Partial Public Class OrdenTrabajoSolucion
         Dim AssemInfo As String = assem.Location
         Dim AssemInfoDirectory As String = AssemInfo
         AssemInfoDirectory = Path.GetDirectoryName(AssemInfo)
-        Dim MyFile As New FileInfo(AssemInfoDirectory & "\OndaNet.xml")
+        Dim MyFile As New FileInfo(AssemInfoDirectory & "\ElriVo.xml")
         Dim doc As XmlDocument = New XmlDocument()
         doc.Load(MyFile.FullName)
         Dim node As XmlNode
@@ -97,7 +97,7 @@ Partial Public Class OrdenTrabajoSolucion
         Dim AssemInfo As String = assem.Location
         Dim AssemInfoDirectory As String = AssemInfo
         AssemInfoDirectory = Path.GetDirectoryName(AssemInfo)
-        Dim MyFile As New FileInfo(AssemInfoDirectory & "\OndaNet.xml")
+        Dim MyFile As New FileInfo(AssemInfoDirectory & "\ElriVo.xml")
         Dim doc As XmlDocument = New XmlDocument()
         doc.Load(MyFile.FullName)
         Dim node As XmlNode

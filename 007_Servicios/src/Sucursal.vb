@@ -697,7 +697,7 @@ Public Class Sucursal
             verif = 0
         Else
             If verif = Keys.Enter Then
-                txtConta1.Focus()
+                txtConta2.Focus()
             End If
             If verif = 42 Then
                 Buscar_Tabla("PLANCUENTAS", "DESPLANCUENTA", "CODPLANCUENTA", "NUMPLANCUENTA", "Buscar Cuenta", "ASENTABLE = 1 AND CODEMPRESA =", "", "", "", "", "", "", "", "", "", "", "")
