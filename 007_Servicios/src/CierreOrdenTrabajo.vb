@@ -382,8 +382,8 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         ' The grid is read-only, so the check boxes change only through dgDetalle_MouseUp.
         dgDetalle.ReadOnly = True
         dgDetalle.TableStyles.Clear()
-        dgDetalle.TableStyles.Add(TablaEstilo)
         TablaEstilo.AllowSorting = False
+        dgDetalle.TableStyles.Add(TablaEstilo)
     End Sub
 
     ''' <summary>

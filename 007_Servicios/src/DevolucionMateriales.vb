@@ -614,8 +614,9 @@ Public Class DevolucionMateriales
             TextBox3.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMMONEDA"))
             Label7.DataBindings.Add(New Binding("Text", dtDescripcion, "DESMONEDA"))
             DecimalMoneda()
-            TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION1"))
-            TxtMoneda2.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION2"))
+            ' The rates are shown formatted (7.500); the bindings only read, as Mono could not parse them back.
+            TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION1", False, DataSourceUpdateMode.Never))
+            TxtMoneda2.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION2", False, DataSourceUpdateMode.Never))
             TxtMoneda1.TextoSQL(TxtMoneda1.Text)
             TxtMoneda2.TextoSQL(TxtMoneda2.Text)
             If actualizaDetalle Then
@@ -646,8 +647,8 @@ Public Class DevolucionMateriales
             TextBox3.DataBindings.Add(New Binding("Text", dtDescripcion, "NUMMONEDA"))
             Label7.DataBindings.Add(New Binding("Text", dtDescripcion, "DESMONEDA"))
             DecimalMoneda()
-            TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION1"))
-            TxtMoneda2.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION2"))
+            TxtMoneda1.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION1", False, DataSourceUpdateMode.Never))
+            TxtMoneda2.DataBindings.Add(New Binding("Text", dtDescripcion, "COTIZACION2", False, DataSourceUpdateMode.Never))
             TxtMoneda1.TextoSQL(TxtMoneda1.Text)
             TxtMoneda2.TextoSQL(TxtMoneda2.Text)
             CargarDetalle()

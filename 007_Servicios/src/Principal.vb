@@ -19,8 +19,9 @@ Module Principal
     Public UsuDescripcion As String = ""
     Public ModuloCodigo As String = ""
     Public nomImpresora As String = ""
-    ' The keys a code box accepts: digits, Backspace, Enter (next field) and * (lookup).
-    Public StringCadena As String = "0123456789*" & Chr(8) & Chr(13)
+    ' The keys the text boxes accept: the printable characters but the quote that would break the
+    ' SQL, Backspace and Enter (next field); * opens a lookup, + a new client in Recepcion.
+    Public StringCadena As String = Chr(8) & Chr(13) & " !""#$%&()*+,-./0123456789:;<=>?@ABCDEFGHIJKLMNOPQRSTUVWXYZ[\]^_`abcdefghijklmnopqrstuvwxyz{|}~ÁÉÍÓÚÜÑáéíóúüñ°"
     Public funcion As New Funcion.Funcion
     Public informe As TalnoTec.Informes
     Public reporte As CrystalDecisions.CrystalReports.Engine.ReportClass

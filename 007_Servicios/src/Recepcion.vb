@@ -1476,8 +1476,9 @@ Public Class Recepcion
         Clientes.ShowDialog()
 
         If Clientes.DialogResult = Windows.Forms.DialogResult.OK Then
-            ' On OK the client is validated again, as if focus had left the field, which also
-            ' applies the VENTASCONFIG check.
+            ' On OK the new client's number is validated, as if focus had left the field, which
+            ' also applies the VENTASCONFIG check.
+            txtCliente.Text = Campo_numero_tablas
             txtCliente_Validated(Me, Nothing)
         Else
             txtCliente.Focus()

@@ -1060,7 +1060,7 @@ Partial Public Class Testeo
         ElseIf txt_fechaFin.FechaCadena = "" Then
             Mensaje("Ingrese una fecha de Testeo")
             txt_fechaFin.Focus()
-        ElseIf txt_fechaTesteo.FechaCadena > txt_fechaFin.FechaCadena Then
+        ElseIf txt_fechaTesteo.FechaDate > txt_fechaFin.FechaDate Then
             Mensaje("La fecha de testeo supera a la fecha fin, favor hablas con Administracion")
             txt_fechaTesteo.Focus()
         Else
@@ -1588,6 +1588,8 @@ Partial Public Class Testeo
 
     End Sub
     Private Sub txtCantidad_Validated(sender As Object, e As EventArgs) Handles txtCantidad.Validated
+        ' An empty box (as Limpiar leaves it; Mono validates every box when the form closes) has no quantity to check.
+        If txtCantidad.Text = "" Then Exit Sub
         If txtCantidad.Text = 0 Then
             Mensaje("Favor agrege una cantidad válida")
             txtCantidad.Focus()

@@ -65,6 +65,14 @@ namespace ServiciosTestsCS
                 new object[] { "PROVEEDOR", "CODPROVEEDOR", 9702, "NUMPROVEEDOR", "P2", "APELLIDO", "DIAZ", "NOMBRE", "LUIS", "NUMCEDULA", "222", "RUC", "222-2", "DIRECCION", "AV 2",
                     "TELEFONO", "1", "CELULAR", "2", "FAX", "3", "EMAIL", "", "WEB", "", "CODZONA", 9702, "OBSERVACION", "", "FECGRA", "16/01/2024", "CODEMPRESA", 77 },
             };
+            Cargar(filas);
+        }
+
+        /// <summary>
+        /// Writes the rows { table, key column, key value, column, value, ... } afresh: each key's old rows go first.
+        /// </summary>
+        internal static void Cargar(object[][] filas)
+        {
             SqlConnection sqlc = null;
             BD.ABD ser = new BD.ABD();
             ser.Abrir(ref sqlc);
