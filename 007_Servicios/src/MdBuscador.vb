@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 ''' <summary>
 ''' The search list that every lookup field opens ("*" key). Buscar_Tabla leaves the chosen row
 ''' in the Campo_* fields; a list closed without a choice leaves key 0 and empty texts, which is
@@ -38,9 +36,7 @@ Public Module MdBuscador
         Dim titulos() As String = {titulo1, titulo2, titulo3, titulo4}
         Dim encabezados As New List(Of String)
         Dim sql As String
-        Dim dt As New DataTable("BUSCAR")
-        Dim ser As New BD.ABD
-        Dim sqlc As New SqlConnection
+        Dim dt As DataTable
 
         Campo_clave_tablas = 0
         Campo_numero_tablas = ""
@@ -57,14 +53,10 @@ Public Module MdBuscador
         sql = sql & " FROM " & tabla & " WHERE " & condicion & EmpCodigo
 
         Try
-            ser.Abrir(sqlc)
-            Dim da As New SqlDataAdapter(sql, sqlc)
-            da.Fill(dt)
+            dt = LeerTabla(sql)
         Catch ex As Exception
             Mensaje(ex.Message)
             Exit Sub
-        Finally
-            ser.Cerrar(sqlc)
         End Try
 
         Dim frm As New frmBuscador(titulo, dt, encabezados)

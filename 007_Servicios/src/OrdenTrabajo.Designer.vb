@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class OrdenTrabajo
-    Inherits System.Windows.Forms.Form
+    Inherits FormOrden
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso components IsNot Nothing Then components.Dispose()
@@ -8,59 +8,17 @@
 
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents TopLeftColor, BottomRightColor As LaMarvin.Windows.Forms.ColorPicker
-    Friend WithEvents Panel2 As Panel
-    Friend WithEvents cmdNuevo, cmdModificar, cmdGrabar, cmdCancelar, cmdEliminar, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo, cmdBuscar, cmdReporte As Button
+    Friend WithEvents cmdReporte As Button
     Friend WithEvents txtSucursal, txtTipoComprobante, txtTecnico, txtHoraRecepcion, txtCliente, txtContacto2 As TextBox
     Friend WithEvents txtRecepcion, txtProducto, txtMarca, txtModelo, txtESN, txtHoraPrometido, txtTecnicoAsignado, txtObservacion, txtProblema As TextBox
     Friend WithEvents txtFechaMovimiento, txtFechaProceso, txtFechaRecepcion, txtFechaPrometido As Fecha.Fecha
     Friend WithEvents lblSucursal, lblTipoComprobante, lblNumero, lblTecnico, lblCliente, lblTelefono, lblRecepcion, lblProducto, lblTecnicoAsignado, lblComprobantesEnlazados As Label
     Friend WithEvents chkGarantia, chkAvisado As CheckBox
-    Friend WithEvents cmdVolcar, cmdBorrar As Button
-    Friend WithEvents dgDetalle As DataGrid
-
-    Private tabulador As Integer
-
-    ''' <summary>
-    ''' Places a caption at (x, y) and after it the control (and its description, if any); the
-    ''' controls take the tab order in which they are placed.
-    ''' </summary>
-    Private Sub Campo(ByVal x As Integer, ByVal y As Integer, ByVal titulo As String, ByVal control As Control, ByVal ancho As Integer, Optional ByVal descripcion As Label = Nothing)
-        If titulo <> "" Then Controls.Add(New Label With {.Text = titulo, .Location = New Point(x, y + 2), .Size = New Size(128, 20), .BackColor = Color.Transparent, .TextAlign = ContentAlignment.MiddleRight})
-        control.Location = New Point(x + 132, y + 2)
-        control.Width = ancho
-        control.TabIndex = tabulador : tabulador += 1
-        Controls.Add(control)
-        If descripcion IsNot Nothing Then
-            descripcion.Location = New Point(x + 136 + ancho, y + 2)
-            descripcion.Size = New Size(300 - ancho, 20)
-            descripcion.BackColor = Color.Transparent
-            Controls.Add(descripcion)
-        End If
-    End Sub
-
-    Private Function Boton(ByVal nombre As String, ByVal texto As String, ByVal y As Integer) As Button
-        Dim b As New Button With {.Name = nombre, .Text = texto, .Location = New Point(2, y), .Size = New Size(76, 24), .FlatStyle = FlatStyle.Popup, .BackColor = Color.Transparent}
-        Panel2.Controls.Add(b)
-        Return b
-    End Function
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         components = New System.ComponentModel.Container
         SuspendLayout()
-        TopLeftColor = New LaMarvin.Windows.Forms.ColorPicker With {.Name = "TopLeftColor", .Color = Color.Moccasin, .Location = New Point(0, 0), .Size = New Size(12, 12), .TextDisplayed = False}
-        BottomRightColor = New LaMarvin.Windows.Forms.ColorPicker With {.Name = "BottomRightColor", .Color = Color.LightCoral, .Location = New Point(956, 596), .Size = New Size(12, 12), .TextDisplayed = False, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-        Panel2 = New Panel With {.Name = "Panel2", .Location = New Point(884, 8), .Size = New Size(80, 300), .BackColor = Color.Transparent, .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
-        cmdNuevo = Boton("cmdNuevo", "&Nuevo", 0)
-        cmdModificar = Boton("cmdModificar", "&Modificar", 26)
-        cmdGrabar = Boton("cmdGrabar", "&Grabar", 52)
-        cmdCancelar = Boton("cmdCancelar", "&Cancelar", 78)
-        cmdEliminar = Boton("cmdEliminar", "&Eliminar", 104)
-        cmdPrimero = Boton("cmdPrimero", "|<", 136)
-        cmdAnterior = Boton("cmdAnterior", "<", 162)
-        cmdSiguiente = Boton("cmdSiguiente", ">", 188)
-        cmdUltimo = Boton("cmdUltimo", ">|", 214)
-        cmdBuscar = Boton("cmdBuscar", "&Buscar", 246)
+        Armar(600, 300, 352, 400)
         cmdReporte = Boton("cmdReporte", "&Imprimir", 272)
 
         txtSucursal = New TextBox With {.Name = "txtSucursal"} : lblSucursal = New Label With {.Name = "lblSucursal"}
@@ -87,10 +45,6 @@
         txtObservacion = New TextBox With {.Name = "txtObservacion", .Multiline = True, .Height = 46, .MaxLength = 1000}
         lblComprobantesEnlazados = New Label With {.Name = "lblComprobantesEnlazados", .Location = New Point(8, 326), .Size = New Size(860, 20), .BackColor = Color.Transparent}
         txtProblema = New TextBox With {.Name = "txtProblema", .Multiline = True, .Height = 40, .MaxLength = 500}
-        cmdVolcar = New Button With {.Name = "cmdVolcar", .Text = "Agregar", .Location = New Point(680, 352), .Size = New Size(76, 24), .FlatStyle = FlatStyle.Popup}
-        cmdBorrar = New Button With {.Name = "cmdBorrar", .Text = "Quitar", .Location = New Point(760, 352), .Size = New Size(76, 24), .FlatStyle = FlatStyle.Popup}
-        dgDetalle = New DataGrid With {.Name = "dgDetalle", .Location = New Point(8, 400), .Size = New Size(956, 190), .ReadOnly = True, .CaptionVisible = False,
-            .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right}
 
         Campo(8, 8, "Sucursal*", txtSucursal, 60, lblSucursal)
         Campo(8, 34, "Tipo de Comprobante*", txtTipoComprobante, 60, lblTipoComprobante)
@@ -115,13 +69,8 @@
         Campo(448, 216, "Técnico Asignado", txtTecnicoAsignado, 60, lblTecnicoAsignado)
         Campo(448, 242, "Observación", txtObservacion, 290)
         Campo(8, 352, "Problema*", txtProblema, 530)
-        cmdVolcar.TabIndex = tabulador
-        cmdBorrar.TabIndex = tabulador + 1
-        Controls.AddRange(New Control() {TopLeftColor, BottomRightColor, Panel2, lblComprobantesEnlazados, cmdVolcar, cmdBorrar, dgDetalle})
-
-        AutoScaleBaseSize = New Size(5, 13)
-        ClientSize = New Size(972, 600)
-        KeyPreview = True
+        Controls.Add(lblComprobantesEnlazados)
+        Terminar(600)
         Name = "OrdenTrabajo"
         Text = "Orden de Trabajo"
         ResumeLayout(False)

@@ -7,19 +7,6 @@
 Public Class OrdenTrabajo
 
     Public permisoMod As Boolean
-    Dim objOrdenTrabajo As New SentOrdenTrabajo.OrdenTrabajo
-
-    ''' <summary>
-    ''' True when the list of orders must be read again before the next navigation.
-    ''' </summary>
-    Dim CargarDatos As Boolean = True
-    Dim dtCodigo As New DataTable("CODIGO")
-    Dim dtDetalle As New DataTable("dtDetalle")
-
-    ''' <summary>
-    ''' 0-based index of the problem line loaded from the grid for editing; -1 while a new line is typed.
-    ''' </summary>
-    Dim linea As Integer = -1
 
     ''' <summary>
     ''' Per lookup field: key column, table, description and the typed number (with the condition
@@ -35,40 +22,6 @@ Public Class OrdenTrabajo
         {"txtRecepcion", {"CODRECEPCION", "OTRECEPCION", "CONTACTO", "NUMRECEPCION"}}}
 
 #Region "FUNCIONES Y PROCEDIMIENTOS DEL SISTEMA"
-
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        Refresh()
-    End Sub
-
-    ''' <summary>
-    ''' A diagonal gradient between the two color pickers; nothing while the form has no area.
-    ''' </summary>
-    Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
-        If ClientRectangle.Width = 0 Or ClientRectangle.Height = 0 Then Exit Sub
-        Using pincel As New Drawing2D.LinearGradientBrush(ClientRectangle, TopLeftColor.Color, BottomRightColor.Color, Drawing2D.LinearGradientMode.ForwardDiagonal)
-            e.Graphics.FillRectangle(pincel, ClientRectangle)
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' Escape closes the form (KeyPreview is on).
-    ''' </summary>
-    Private Sub Salir(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = Chr(27) Then Close()
-    End Sub
-
-    ''' <summary>
-    ''' Browse mode (True): the record buttons; entry mode (False): Grabar, Cancelar and the line buttons.
-    ''' </summary>
-    Private Sub HabilitarBotones(ByVal navegar As Boolean)
-        For Each boton As Button In {cmdNuevo, cmdModificar, cmdEliminar, cmdBuscar, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo}
-            boton.Enabled = navegar
-        Next
-        cmdGrabar.Enabled = Not navegar
-        cmdCancelar.Enabled = Not navegar
-        cmdVolcar.Visible = Not navegar
-        cmdBorrar.Visible = Not navegar
-    End Sub
 
     ''' <summary>
     ''' A Tag of 0 means no record (Me) or no code chosen (the lookup fields).
@@ -94,25 +47,12 @@ Public Class OrdenTrabajo
         AsignarEventos(Me)
         dtDetalle.Columns.Add("LIN", GetType(Long))
         dtDetalle.Columns.Add("DESCRIPCION", GetType(String))
-        ' The style's MappingName is the name of dtDetalle.
-        Dim estilo As New DataGridTableStyle With {.MappingName = "dtDetalle", .AlternatingBackColor = Color.LightGray, .AllowSorting = False,
-            .ReadOnly = True, .SelectionBackColor = Color.PaleGreen, .PreferredRowHeight = 40}
-        estilo.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "LIN", .HeaderText = "Nº", .Width = 40})
-        estilo.GridColumnStyles.Add(New DataGridTextMultiColumn With {.MappingName = "DESCRIPCION", .HeaderText = "Descripción del Problema", .Width = 860})
-        dgDetalle.TableStyles.Add(estilo)
-        dgDetalle.DataSource = dtDetalle
+        Grilla(New DataGridTextMultiColumn With {.MappingName = "DESCRIPCION", .HeaderText = "Descripción del Problema", .Width = 860})
+        tituloTecnico = "Recepción"
         Limpiar()
         HabilitarBotones(True)
         Nuevo()
     End Sub
-
-    ''' <summary>
-    ''' Shows the message of the first condition that holds and puts the cursor on its field.
-    ''' </summary>
-    Private Function Falta(ByVal condicion As Boolean, ByVal texto As String, ByVal control As Control) As Boolean
-        If condicion Then Mensaje(texto) : control.Focus()
-        Return condicion
-    End Function
 
 #End Region
 
@@ -126,26 +66,8 @@ Public Class OrdenTrabajo
         Modificar()
     End Sub
 
-    Private Sub cmdGrabar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdGrabar.Click
-        Grabar()
-    End Sub
-
     Private Sub cmdCancelar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelar.Click
         Cancelar()
-    End Sub
-
-    Private Sub cmdEliminar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdEliminar.Click
-        Eliminar()
-    End Sub
-
-    Private Sub cmdBuscar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBuscar.Click
-        Buscar_Tabla("OTCABECERA OT INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENTE INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO",
-            "CAST(OT.NUMOT AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO +' ESN = ' + ISNULL(OT.ESN, '')", "CODOT", "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103)", "Buscar Orden de Trabajo",
-            "OT.CODEMPRESA = ", "", "", "NUMSUCURSAL", "Sucursal", "RTRIM(CL.APELLIDO)+' '+RTRIM(CL.NOMBRE)", "Cliente", "T.DESTECNICO", "Recepción", "", "", "")
-        If Campo_clave_tablas <> 0 Then
-            Me.Tag = Campo_clave_tablas
-            Mostrar()
-        End If
     End Sub
 
     ''' <summary>
@@ -161,20 +83,8 @@ Public Class OrdenTrabajo
         Ver.Show()
     End Sub
 
-    Private Sub cmdVolcar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdVolcar.Click
-        AgregarDetalle()
-    End Sub
-
     Private Sub cmdBorrar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBorrar.Click
-        EliminarDetalle()
-    End Sub
-
-    ''' <summary>
-    ''' Navigation goes through the position of dtCodigo, kept within its rows.
-    ''' </summary>
-    Private Sub Navegar(ByVal sender As Object, ByVal e As EventArgs) Handles cmdPrimero.Click, cmdAnterior.Click, cmdSiguiente.Click, cmdUltimo.Click
-        Dim actual As Integer = BindingContext(dtCodigo).Position
-        Ir(If(sender Is cmdPrimero, 0, If(sender Is cmdAnterior, actual - 1, If(sender Is cmdSiguiente, actual + 1, Integer.MaxValue))))
+        EliminarDetalle(txtProblema)
     End Sub
 
 #End Region
@@ -343,19 +253,10 @@ Public Class OrdenTrabajo
     End Sub
 
     ''' <summary>
-    ''' A closed order (with FECHACIERRE) can no longer be modified or deleted.
-    ''' </summary>
-    Private Function Cerrada(ByVal accion As String) As Boolean
-        If funcion.Descripcion_Tabla("ISNULL(CONVERT(VARCHAR(10), FECHACIERRE, 103), '')", "OTCABECERA", "CODOT", Val(Me.Tag), EmpCodigo) = "" Then Return False
-        Mensaje("Este registro no puede ser " & accion & " porque está cerrado")
-        Return True
-    End Function
-
-    ''' <summary>
     ''' The button text is the mode: "&amp;Grabar" inserts, "&amp;Grabar Mod." updates. A new order
     ''' is then shown from the list, where it is the last one, with its number.
     ''' </summary>
-    Private Sub Grabar()
+    Protected Overrides Sub Grabar()
         If Falta(Val(txtSucursal.Tag) = 0, "Ingrese una Sucursal", txtSucursal) OrElse
            Falta(Val(txtTipoComprobante.Tag) = 0, "Ingrese un Tipo de Comprobante", txtTipoComprobante) OrElse
            Falta(lblNumero.Text = "", "Este comprobante no tiene un rango asignado", txtTipoComprobante) OrElse
@@ -407,7 +308,7 @@ Public Class OrdenTrabajo
         cmdNuevo.Focus()
     End Sub
 
-    Private Sub Eliminar()
+    Protected Overrides Sub Eliminar()
         If Val(Me.Tag) = 0 OrElse Cerrada("eliminado") Then Exit Sub
         Dim form As New frmMensaje
         form.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
@@ -429,19 +330,6 @@ Public Class OrdenTrabajo
 
 #Region "NAVEGACION Y DATOS"
 
-    ''' <summary>
-    ''' Reads the list of orders when CargarDatos asks for it and shows the order at posicion.
-    ''' </summary>
-    Private Sub Ir(ByVal posicion As Integer)
-        If CargarDatos Then dtCodigo = objOrdenTrabajo.DsRecorrerCodigo(EmpCodigo) : CargarDatos = False
-        With BindingContext(dtCodigo)
-            If .Count = 0 Then Exit Sub
-            .Position = Math.Max(0, Math.Min(posicion, .Count - 1))
-            Me.Tag = CType(.Current, DataRowView)("CODOT")
-        End With
-        Mostrar()
-    End Sub
-
     Private Shared Sub Poner(ByVal caja As TextBox, ByVal etiqueta As Label, ByVal fila As DataRow, ByVal codigo As String, ByVal numero As String, ByVal descripcion As String)
         caja.Tag = If(IsDBNull(fila(codigo)), 0, fila(codigo))
         caja.Text = "" & fila(numero)
@@ -451,7 +339,7 @@ Public Class OrdenTrabajo
     ''' <summary>
     ''' Shows the stored order whose key is in Me.Tag, with its problem lines.
     ''' </summary>
-    Private Sub Mostrar()
+    Protected Overrides Sub Mostrar()
         Dim tabla As DataTable = objOrdenTrabajo.DsRecorrerDescripcion(CLng(Val(Me.Tag)))
         If tabla.Rows.Count = 0 Then Exit Sub
         Dim fila As DataRow = tabla.Rows(0)
@@ -482,6 +370,10 @@ Public Class OrdenTrabajo
         For Each problema As DataRow In objOrdenTrabajo.DsRecorrerDetalle(CLng(Val(Me.Tag))).Rows
             dtDetalle.Rows.Add(dtDetalle.Rows.Count + 1, problema("DESCRIPCION"))
         Next
+        NuevaLinea()
+    End Sub
+
+    Protected Overrides Sub NuevaLinea()
         linea = -1
         txtProblema.Text = ""
     End Sub
@@ -493,47 +385,19 @@ Public Class OrdenTrabajo
     ''' <summary>
     ''' Adds the typed problem as a new line, or replaces the line loaded from the grid.
     ''' </summary>
-    Private Sub AgregarDetalle()
+    Protected Overrides Sub AgregarDetalle()
         If Falta(txtProblema.Text.Trim = "", "Ingrese la descripción del Problema", txtProblema) Then Exit Sub
         If linea >= 0 Then
             dtDetalle.Rows(linea)("DESCRIPCION") = txtProblema.Text.Trim
         Else
             dtDetalle.Rows.Add(dtDetalle.Rows.Count + 1, txtProblema.Text.Trim)
         End If
-        linea = -1
-        txtProblema.Text = ""
+        NuevaLinea()
         txtProblema.Focus()
     End Sub
 
-    ''' <summary>
-    ''' Removes the line loaded from the grid and numbers the rest again from 1.
-    ''' </summary>
-    Private Sub EliminarDetalle()
-        If linea < 0 Then Exit Sub
-        Dim form As New frmMensaje
-        form.lblMensaje.Text = "Desea eliminar este detalle?"
-        If form.ShowDialog() = DialogResult.Yes Then
-            dtDetalle.Rows.RemoveAt(linea)
-            For i As Integer = 0 To dtDetalle.Rows.Count - 1
-                dtDetalle.Rows(i)("LIN") = i + 1
-            Next
-        End If
-        form.Dispose()
-        linea = -1
-        txtProblema.Text = ""
-        txtProblema.Focus()
-    End Sub
-
-    ''' <summary>
-    ''' In entry mode a click on a line loads it for editing or removal.
-    ''' </summary>
-    Private Sub dgDetalle_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles dgDetalle.MouseUp
-        If Not cmdGrabar.Enabled Then Exit Sub
-        Dim fila As Integer = dgDetalle.HitTest(e.X, e.Y).Row
-        If fila < 0 OrElse fila >= dtDetalle.Rows.Count Then Exit Sub
-        linea = fila
-        dgDetalle.Select(fila)
-        txtProblema.Text = "" & dtDetalle.Rows(fila)("DESCRIPCION")
+    Protected Overrides Sub EditarLinea(ByVal fila As DataRow)
+        txtProblema.Text = "" & fila("DESCRIPCION")
         txtProblema.Focus()
     End Sub
 

@@ -4,20 +4,6 @@
 ''' </summary>
 Public Class OrdenTrabajoManoObra
 
-    Dim objOrdenTrabajo As New SentOrdenTrabajo.OrdenTrabajo
-
-    ''' <summary>
-    ''' True when the list of orders must be read again before the next navigation.
-    ''' </summary>
-    Dim CargarDatos As Boolean = True
-    Dim dtCodigo As New DataTable("CODIGO")
-    Dim dtDetalle As New DataTable("dtManoObra")
-
-    ''' <summary>
-    ''' 0-based index of the line loaded from the grid for editing; -1 while a new line is typed.
-    ''' </summary>
-    Dim linea As Integer = -1
-
     ''' <summary>
     ''' The shown order's branch, voucher type and dates, which the audit of its labour records.
     ''' </summary>
@@ -26,39 +12,18 @@ Public Class OrdenTrabajoManoObra
 
 #Region "FUNCIONES Y PROCEDIMIENTOS DEL SISTEMA"
 
-    Private Sub ColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopLeftColor.ColorChanged, BottomRightColor.ColorChanged
-        Refresh()
-    End Sub
-
-    Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
-        If ClientRectangle.Width = 0 Or ClientRectangle.Height = 0 Then Exit Sub
-        Using pincel As New Drawing2D.LinearGradientBrush(ClientRectangle, TopLeftColor.Color, BottomRightColor.Color, Drawing2D.LinearGradientMode.ForwardDiagonal)
-            e.Graphics.FillRectangle(pincel, ClientRectangle)
-        End Using
-    End Sub
-
-    Private Sub Salir(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = Chr(27) Then Close()
-    End Sub
-
     ''' <summary>
-    ''' Browse mode (True): the record buttons; entry mode (False): Grabar, Cancelar and the line buttons.
+    ''' The technician is typed only in entry mode.
     ''' </summary>
-    Private Sub HabilitarBotones(ByVal navegar As Boolean)
-        For Each boton As Button In {cmdNuevo, cmdModificar, cmdEliminar, cmdBuscar, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo}
-            boton.Enabled = navegar
-        Next
-        cmdGrabar.Enabled = Not navegar
-        cmdCancelar.Enabled = Not navegar
-        cmdVolcar.Visible = Not navegar
-        cmdBorrar.Visible = Not navegar
+    Protected Overrides Sub HabilitarBotones(ByVal navegar As Boolean)
+        MyBase.HabilitarBotones(navegar)
         txtTecnico.ReadOnly = navegar
     End Sub
 
     ''' <summary>
     ''' Empties the entry of a line; the date defaults to today.
     ''' </summary>
-    Private Sub NuevaLinea()
+    Protected Overrides Sub NuevaLinea()
         linea = -1
         txtDescripcion.Text = ""
         txtHora.Text = ""
@@ -78,27 +43,17 @@ Public Class OrdenTrabajoManoObra
         For Each columna As String In {"LIN", "DESCRIPCION", "HORA", "IMPORTE", "FECHA", "ESTADO"}
             dtDetalle.Columns.Add(columna, If(columna = "LIN", GetType(Long), GetType(String)))
         Next
-        Dim estilo As New DataGridTableStyle With {.MappingName = "dtManoObra", .AlternatingBackColor = Color.LightGray, .AllowSorting = False,
-            .ReadOnly = True, .SelectionBackColor = Color.PaleGreen, .PreferredRowHeight = 40}
-        estilo.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "LIN", .HeaderText = "Nº", .Width = 40})
-        estilo.GridColumnStyles.Add(New DataGridTextMultiColumn With {.MappingName = "DESCRIPCION", .HeaderText = "Descripción", .Width = 500})
-        estilo.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "HORA", .HeaderText = "Horas", .Width = 80, .Alignment = HorizontalAlignment.Right})
-        estilo.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "IMPORTE", .HeaderText = "Importe", .Width = 120, .Alignment = HorizontalAlignment.Right})
-        estilo.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "FECHA", .HeaderText = "Fecha", .Width = 80})
-        estilo.GridColumnStyles.Add(New DataGridTextBoxColumn With {.MappingName = "ESTADO", .HeaderText = "Estado", .Width = 60})
-        dgDetalle.TableStyles.Add(estilo)
-        dgDetalle.DataSource = dtDetalle
+        Grilla(New DataGridTextMultiColumn With {.MappingName = "DESCRIPCION", .HeaderText = "Descripción", .Width = 500},
+            New DataGridTextBoxColumn With {.MappingName = "HORA", .HeaderText = "Horas", .Width = 80, .Alignment = HorizontalAlignment.Right},
+            New DataGridTextBoxColumn With {.MappingName = "IMPORTE", .HeaderText = "Importe", .Width = 120, .Alignment = HorizontalAlignment.Right},
+            New DataGridTextBoxColumn With {.MappingName = "FECHA", .HeaderText = "Fecha", .Width = 80},
+            New DataGridTextBoxColumn With {.MappingName = "ESTADO", .HeaderText = "Estado", .Width = 60})
         Me.Tag = 0
         txtTecnico.Tag = 0
         NuevaLinea()
         HabilitarBotones(True)
         Ir(0)
     End Sub
-
-    Private Function Falta(ByVal condicion As Boolean, ByVal texto As String, ByVal control As Control) As Boolean
-        If condicion Then Mensaje(texto) : control.Focus()
-        Return condicion
-    End Function
 
 #End Region
 
@@ -111,10 +66,6 @@ Public Class OrdenTrabajoManoObra
         Modificar()
     End Sub
 
-    Private Sub cmdGrabar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdGrabar.Click
-        Grabar()
-    End Sub
-
     Private Sub cmdCancelar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelar.Click
         HabilitarBotones(True)
         NuevaLinea()
@@ -122,31 +73,8 @@ Public Class OrdenTrabajoManoObra
         cmdModificar.Focus()
     End Sub
 
-    Private Sub cmdEliminar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdEliminar.Click
-        Eliminar()
-    End Sub
-
-    Private Sub cmdBuscar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBuscar.Click
-        Buscar_Tabla("OTCABECERA OT INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENTE INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO",
-            "CAST(OT.NUMOT AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO +' ESN = ' + ISNULL(OT.ESN, '')", "CODOT", "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103)", "Buscar Orden de Trabajo",
-            "OT.CODEMPRESA = ", "", "", "NUMSUCURSAL", "Sucursal", "RTRIM(CL.APELLIDO)+' '+RTRIM(CL.NOMBRE)", "Cliente", "T.DESTECNICO", "Técnico", "", "", "")
-        If Campo_clave_tablas <> 0 Then
-            Me.Tag = Campo_clave_tablas
-            Mostrar()
-        End If
-    End Sub
-
-    Private Sub cmdVolcar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdVolcar.Click
-        AgregarDetalle()
-    End Sub
-
     Private Sub cmdBorrar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBorrar.Click
-        EliminarDetalle()
-    End Sub
-
-    Private Sub Navegar(ByVal sender As Object, ByVal e As EventArgs) Handles cmdPrimero.Click, cmdAnterior.Click, cmdSiguiente.Click, cmdUltimo.Click
-        Dim actual As Integer = BindingContext(dtCodigo).Position
-        Ir(If(sender Is cmdPrimero, 0, If(sender Is cmdAnterior, actual - 1, If(sender Is cmdSiguiente, actual + 1, Integer.MaxValue))))
+        EliminarDetalle(txtDescripcion)
     End Sub
 
 #End Region
@@ -199,15 +127,6 @@ Public Class OrdenTrabajoManoObra
 #Region "MODIFICAR, GRABAR Y ELIMINAR"
 
     ''' <summary>
-    ''' A closed order (with FECHACIERRE) can no longer be changed.
-    ''' </summary>
-    Private Function Cerrada(ByVal accion As String) As Boolean
-        If funcion.Descripcion_Tabla("ISNULL(CONVERT(VARCHAR(10), FECHACIERRE, 103), '')", "OTCABECERA", "CODOT", Val(Me.Tag), EmpCodigo) = "" Then Return False
-        Mensaje("Este registro no puede ser " & accion & " porque está cerrado")
-        Return True
-    End Function
-
-    ''' <summary>
     ''' Confirmation is asked only when the order already has labour.
     ''' </summary>
     Private Sub Modificar()
@@ -227,7 +146,7 @@ Public Class OrdenTrabajoManoObra
     ''' <summary>
     ''' The lines replace the labour of the order, under the technician given.
     ''' </summary>
-    Private Sub Grabar()
+    Protected Overrides Sub Grabar()
         If Falta(Val(txtTecnico.Tag) = 0, "Ingrese un Técnico", txtTecnico) OrElse
            Falta(dtDetalle.Rows.Count = 0, "Ingrese el detalle de la Mano de Obra", txtDescripcion) Then Exit Sub
         If Not objOrdenTrabajo.InsertarManoObra(CLng(Val(Me.Tag)), dtDetalle, lblNumero.Text, codComprobante, fechaMovimiento, fechaProceso, Val(txtTecnico.Tag), codSucursal, UsuCodigo, EmpCodigo) Then
@@ -241,7 +160,7 @@ Public Class OrdenTrabajoManoObra
         cmdModificar.Focus()
     End Sub
 
-    Private Sub Eliminar()
+    Protected Overrides Sub Eliminar()
         If Val(Me.Tag) = 0 OrElse Cerrada("eliminado") Then Exit Sub
         Dim form As New frmMensaje
         form.lblMensaje.Text = "¿Está seguro de eliminar todos los registros?"
@@ -261,20 +180,10 @@ Public Class OrdenTrabajoManoObra
 
 #Region "NAVEGACION Y DATOS"
 
-    Private Sub Ir(ByVal posicion As Integer)
-        If CargarDatos Then dtCodigo = objOrdenTrabajo.DsRecorrerCodigo(EmpCodigo) : CargarDatos = False
-        With BindingContext(dtCodigo)
-            If .Count = 0 Then Exit Sub
-            .Position = Math.Max(0, Math.Min(posicion, .Count - 1))
-            Me.Tag = CType(.Current, DataRowView)("CODOT")
-        End With
-        Mostrar()
-    End Sub
-
     ''' <summary>
     ''' Shows the order whose key is in Me.Tag and its labour, with the technician of its lines.
     ''' </summary>
-    Private Sub Mostrar()
+    Protected Overrides Sub Mostrar()
         Dim tabla As DataTable = objOrdenTrabajo.DsRecorrerDescripcion(CLng(Val(Me.Tag)))
         If tabla.Rows.Count = 0 Then Exit Sub
         Dim fila As DataRow = tabla.Rows(0)
@@ -309,7 +218,7 @@ Public Class OrdenTrabajoManoObra
     ''' A line needs a description, its hours and a date; it is added, or replaces the line loaded
     ''' from the grid.
     ''' </summary>
-    Private Sub AgregarDetalle()
+    Protected Overrides Sub AgregarDetalle()
         If Falta(txtDescripcion.Text.Trim = "", "Ingrese una Descripción", txtDescripcion) OrElse
            Falta(Val(txtHora.TxtMonedaBase) = 0, "Ingrese las Horas trabajadas", txtHora) OrElse
            Falta(txtFecha.FechaCadena = "", "Ingrese una Fecha", txtFecha) Then Exit Sub
@@ -328,31 +237,8 @@ Public Class OrdenTrabajoManoObra
         txtDescripcion.Focus()
     End Sub
 
-    Private Sub EliminarDetalle()
-        If linea < 0 Then Exit Sub
-        Dim form As New frmMensaje
-        form.lblMensaje.Text = "Desea eliminar este detalle?"
-        If form.ShowDialog() = DialogResult.Yes Then
-            dtDetalle.Rows.RemoveAt(linea)
-            For i As Integer = 0 To dtDetalle.Rows.Count - 1
-                dtDetalle.Rows(i)("LIN") = i + 1
-            Next
-        End If
-        form.Dispose()
-        NuevaLinea()
-        txtDescripcion.Focus()
-    End Sub
-
-    ''' <summary>
-    ''' In entry mode a click on a line loads it for editing or removal.
-    ''' </summary>
-    Private Sub dgDetalle_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles dgDetalle.MouseUp
-        If Not cmdGrabar.Enabled Then Exit Sub
-        Dim fila As Integer = dgDetalle.HitTest(e.X, e.Y).Row
-        If fila < 0 OrElse fila >= dtDetalle.Rows.Count Then Exit Sub
-        linea = fila
-        dgDetalle.Select(fila)
-        With dtDetalle.Rows(fila)
+    Protected Overrides Sub EditarLinea(ByVal fila As DataRow)
+        With fila
             txtDescripcion.Text = "" & .Item("DESCRIPCION")
             txtHora.Text = "" & .Item("HORA")
             txtImporte.Text = "" & .Item("IMPORTE")

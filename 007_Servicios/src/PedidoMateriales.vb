@@ -7,20 +7,18 @@ Option Strict Off
 ''' record buttons as in DevolucionMateriales. "*" in a code field opens its list.
 ''' </summary>
 Public Class PedidoMateriales
-    Inherits Form
+    Inherits FormRegistro
 
     Friend WithEvents TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6 As TextBox
     Friend WithEvents Label2, Label7, Label13, Label16, Label17 As Label
     Friend WithEvents Fecha1 As Fecha.Fecha
     Friend WithEvents TxtMoneda1, TxtMoneda2, TxtMoneda3 As TxtMoneda.TxtMoneda
     Friend WithEvents dgDetalle As DataGridView
-    Friend WithEvents cmdNuevo, cmdModificar, cmdGrabar, cmdCancelar, cmdEliminar, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo, cmdBuscar, cmdAgregar, cmdQuitar As Button
+    Friend WithEvents cmdNuevo, cmdModificar, cmdGrabar, cmdCancelar, cmdEliminar, cmdBuscar, cmdAgregar, cmdQuitar As Button
     Friend Tool1 As ToolTip
 
     Dim sentPedidoMateriales As New sentPedidoMateriales.PedidoMateriales
-    Dim dtCodigo As New DataTable
     Dim dtDetalle As New DataTable("dtDetalle")
-    Dim posicion As Integer
     ' The material of the detail fields: currency, costs and VAT rate of PRODUCTOS.
     Dim material As DataRow
 
@@ -67,14 +65,8 @@ Public Class PedidoMateriales
             .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right}
         Controls.AddRange(New Control() {TextBox6, TextBox5, TxtMoneda3, cmdAgregar, cmdQuitar, dgDetalle})
 
-        Dim botones() As String = {"cmdNuevo", "Nuevo", "cmdModificar", "Modificar", "cmdGrabar", "&Grabar", "cmdCancelar", "Cancelar", "cmdEliminar", "Eliminar",
-                                   "cmdPrimero", "<<", "cmdAnterior", "<", "cmdSiguiente", ">", "cmdUltimo", ">>", "cmdBuscar", "Buscar"}
-        Dim b(9) As Button
-        For i As Integer = 0 To 9
-            b(i) = New Button With {.Name = botones(2 * i), .Text = botones(2 * i + 1), .Location = New Point(580, 12 + 30 * i), .Size = New Size(80, 26),
-                .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .TabStop = False}
-            Controls.Add(b(i))
-        Next
+        Dim b() As Button = Botones({"cmdNuevo", "Nuevo", "cmdModificar", "Modificar", "cmdGrabar", "&Grabar", "cmdCancelar", "Cancelar", "cmdEliminar", "Eliminar",
+                                   "cmdPrimero", "<<", "cmdAnterior", "<", "cmdSiguiente", ">", "cmdUltimo", ">>", "cmdBuscar", "Buscar"})
         cmdNuevo = b(0) : cmdModificar = b(1) : cmdGrabar = b(2) : cmdCancelar = b(3) : cmdEliminar = b(4)
         cmdPrimero = b(5) : cmdAnterior = b(6) : cmdSiguiente = b(7) : cmdUltimo = b(8) : cmdBuscar = b(9)
         ClientSize = New Size(672, 456)
@@ -103,11 +95,7 @@ Public Class PedidoMateriales
         Tool1.SetToolTip(cmdBuscar, "Busca registros")
         Habilitar(False)
         CargarCodigos()
-        Ultimo()
-    End Sub
-
-    Private Sub Salir(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = Chr(27) Then Close()
+        posicion = dtCodigo.Rows.Count - 1 : Mostrar()
     End Sub
 
     ''' <summary>
@@ -240,55 +228,24 @@ Public Class PedidoMateriales
         Return True
     End Function
 
-    Private Function Confirmar(ByVal pregunta As String) As Boolean
-        Using obj As New frmMensaje
-            obj.lblMensaje.Text = pregunta
-            Return obj.ShowDialog() = DialogResult.Yes
-        End Using
-    End Function
-
 #End Region
 
 #Region " Navegación "
 
-    Private Sub CargarCodigos()
+    Protected Overrides Sub CargarCodigos()
         dtCodigo = sentPedidoMateriales.DsRecorrerCodigo(EmpCodigo)
-    End Sub
-
-    Private Sub cmdPrimero_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdPrimero.Click
-        posicion = 0 : Mostrar()
-    End Sub
-
-    Private Sub cmdAnterior_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdAnterior.Click
-        posicion -= 1 : Mostrar()
-    End Sub
-
-    Private Sub cmdSiguiente_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSiguiente.Click
-        posicion += 1 : Mostrar()
-    End Sub
-
-    Private Sub cmdUltimo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdUltimo.Click
-        Ultimo()
-    End Sub
-
-    Private Sub Ultimo()
-        posicion = dtCodigo.Rows.Count - 1 : Mostrar()
     End Sub
 
     Private Sub cmdBuscar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBuscar.Click
         buscar_Tabla("OTPEDIDOCABECERA P INNER JOIN TIPOCOMPROBANTE TC ON P.CODCOMPROBANTE = TC.CODCOMPROBANTE INNER JOIN SUCURSAL S ON P.CODSUCURSAL = S.CODSUCURSAL INNER JOIN OTCABECERA OT ON P.CODOT = OT.CODOT ",
             "CAST(P.NUMOTPEDIDO AS VARCHAR)+' / '+TC.NUMTIPOCOMPRO", "P.CODOTPEDIDO", "CONVERT(VARCHAR(10), P.FECHAMOV, 103)", "Buscar Pedido de Materiales", "P.CODEMPRESA = ", "", "", "S.NUMSUCURSAL", "Sucursal", "OT.NUMOT", "Orden Nº", "", "", "", "", "")
-        If Campo_clave_tablas <> 0 Then
-            CargarCodigos()
-            posicion = dtCodigo.Rows.IndexOf(dtCodigo.Select("CODOTPEDIDO = " & Campo_clave_tablas).FirstOrDefault())
-            Mostrar()
-        End If
+        If Campo_clave_tablas <> 0 Then Ir("CODOTPEDIDO = " & Campo_clave_tablas)
     End Sub
 
     ''' <summary>
     ''' Shows the order at posicion (kept within the list); an empty list shows nothing.
     ''' </summary>
-    Private Sub Mostrar()
+    Protected Overrides Sub Mostrar()
         Limpiar()
         If dtCodigo.Rows.Count = 0 Then posicion = 0 : Exit Sub
         posicion = Math.Max(0, Math.Min(posicion, dtCodigo.Rows.Count - 1))

@@ -8,16 +8,14 @@ Option Strict Off
 ''' it in the impPresupuesto report.
 ''' </summary>
 Public Class Presupuesto
-    Inherits Form
+    Inherits FormRegistro
 
     Friend WithEvents TextBox1 As TextBox
     Friend WithEvents Label2, Label3, Label4, Label5, Label6, Label7, Label16, Label17, lblEstado As Label
     Friend WithEvents dgDetalle As DataGridView
-    Friend WithEvents cmdNuevo, cmdGrabar, cmdCancelar, cmdEliminar, cmdAnular, cmdImprimir, cmdPrimero, cmdAnterior, cmdSiguiente, cmdUltimo, cmdBuscar As Button
+    Friend WithEvents cmdNuevo, cmdGrabar, cmdCancelar, cmdEliminar, cmdAnular, cmdImprimir, cmdBuscar As Button
 
-    Dim dtCodigo As New DataTable
     Dim cabecera As DataRow
-    Dim posicion As Integer
 
     Public Sub New()
         InitializeComponent()
@@ -48,14 +46,8 @@ Public Class Presupuesto
             .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right}
         Controls.AddRange(New Control() {TextBox1, Label17, Label16, lblEstado, dgDetalle})
 
-        Dim botones() As String = {"cmdNuevo", "Nuevo", "cmdGrabar", "&Grabar", "cmdCancelar", "Cancelar", "cmdEliminar", "Eliminar", "cmdAnular", "Anular",
-                                   "cmdImprimir", "Imprimir", "cmdPrimero", "<<", "cmdAnterior", "<", "cmdSiguiente", ">", "cmdUltimo", ">>", "cmdBuscar", "Buscar"}
-        Dim b(10) As Button
-        For i As Integer = 0 To 10
-            b(i) = New Button With {.Name = botones(2 * i), .Text = botones(2 * i + 1), .Location = New Point(580, 12 + 30 * i), .Size = New Size(80, 26),
-                .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .TabStop = False}
-            Controls.Add(b(i))
-        Next
+        Dim b() As Button = Botones({"cmdNuevo", "Nuevo", "cmdGrabar", "&Grabar", "cmdCancelar", "Cancelar", "cmdEliminar", "Eliminar", "cmdAnular", "Anular",
+                                   "cmdImprimir", "Imprimir", "cmdPrimero", "<<", "cmdAnterior", "<", "cmdSiguiente", ">", "cmdUltimo", ">>", "cmdBuscar", "Buscar"})
         cmdNuevo = b(0) : cmdGrabar = b(1) : cmdCancelar = b(2) : cmdEliminar = b(3) : cmdAnular = b(4) : cmdImprimir = b(5)
         cmdPrimero = b(6) : cmdAnterior = b(7) : cmdSiguiente = b(8) : cmdUltimo = b(9) : cmdBuscar = b(10)
         ClientSize = New Size(672, 430)
@@ -70,10 +62,6 @@ Public Class Presupuesto
         CargarCodigos()
         posicion = dtCodigo.Rows.Count - 1
         Mostrar()
-    End Sub
-
-    Private Sub Salir(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
-        If e.KeyChar = Chr(27) Then Close()
     End Sub
 
     Private Sub Habilitar(ByVal editando As Boolean)
@@ -106,9 +94,7 @@ Public Class Presupuesto
         Mensaje("Registro guardado correctamente")
         Dim codigo As Long = funcion.Validar_Tabla("CODPRESUPUESTO", "OTCABECERA", "CODOT", Val(TextBox1.Tag), EmpCodigo)
         Habilitar(False)
-        CargarCodigos()
-        posicion = dtCodigo.Rows.IndexOf(dtCodigo.Select("CODPRESUPUESTO = " & codigo).FirstOrDefault())
-        Mostrar()
+        Ir("CODPRESUPUESTO = " & codigo)
     End Sub
 
     Private Sub cmdCancelar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCancelar.Click
@@ -175,13 +161,6 @@ Public Class Presupuesto
         End Try
     End Function
 
-    Private Function Confirmar(ByVal pregunta As String) As Boolean
-        Using obj As New frmMensaje
-            obj.lblMensaje.Text = pregunta
-            Return obj.ShowDialog() = DialogResult.Yes
-        End Using
-    End Function
-
     ''' <summary>
     ''' The quotation shown, in the report's DataSet (Informes.xsd): the header in Cabecera, the lines
     ''' in Detalle, seen in VerInformes.
@@ -219,34 +198,14 @@ Public Class Presupuesto
 
 #Region " Navegación "
 
-    Private Sub CargarCodigos()
+    Protected Overrides Sub CargarCodigos()
         dtCodigo = LeerTabla("SELECT CODPRESUPUESTO FROM PRESUPUESTOVENTAS WHERE CODEMPRESA = @P0 ORDER BY CODPRESUPUESTO", EmpCodigo)
-    End Sub
-
-    Private Sub cmdPrimero_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdPrimero.Click
-        posicion = 0 : Mostrar()
-    End Sub
-
-    Private Sub cmdAnterior_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdAnterior.Click
-        posicion -= 1 : Mostrar()
-    End Sub
-
-    Private Sub cmdSiguiente_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSiguiente.Click
-        posicion += 1 : Mostrar()
-    End Sub
-
-    Private Sub cmdUltimo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdUltimo.Click
-        posicion = dtCodigo.Rows.Count - 1 : Mostrar()
     End Sub
 
     Private Sub cmdBuscar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdBuscar.Click
         buscar_Tabla("PRESUPUESTOVENTAS PV INNER JOIN CLIENTES C ON C.CODCLIENTE = PV.CODCLIENTE", "RTRIM(C.APELLIDO) + ' ' + RTRIM(C.NOMBRE)", "PV.CODPRESUPUESTO",
                      "PV.NUMPRESUPUESTO", "Buscar Presupuesto", "PV.CODEMPRESA = ", "", "", "CONVERT(VARCHAR(10), PV.FECHAPRESUPUESTO, 103)", "Fecha", "", "", "", "", "", "", "")
-        If Campo_clave_tablas <> 0 Then
-            CargarCodigos()
-            posicion = dtCodigo.Rows.IndexOf(dtCodigo.Select("CODPRESUPUESTO = " & Campo_clave_tablas).FirstOrDefault())
-            Mostrar()
-        End If
+        If Campo_clave_tablas <> 0 Then Ir("CODPRESUPUESTO = " & Campo_clave_tablas)
     End Sub
 
     Private Sub Limpiar()
@@ -262,7 +221,7 @@ Public Class Presupuesto
     ''' <summary>
     ''' Shows the quotation at posicion (kept within the list) with its order, lines and totals.
     ''' </summary>
-    Private Sub Mostrar()
+    Protected Overrides Sub Mostrar()
         Limpiar()
         If dtCodigo.Rows.Count = 0 Then posicion = 0 : Exit Sub
         posicion = Math.Max(0, Math.Min(posicion, dtCodigo.Rows.Count - 1))

@@ -47,19 +47,7 @@ Public Module Modulos
     ''' Runs sql with the values as @P0, @P1, ... and gives back the rows it reads.
     ''' </summary>
     Public Function LeerTabla(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
-        Dim ser As New BD.ABD
-        Dim sqlc As New SqlConnection
-        Dim tabla As New DataTable
-        ser.Abrir(sqlc)
-        Try
-            Dim cmd As New SqlCommand(sql, sqlc)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, If(valores(i), DBNull.Value))
-            Next
-            Call New SqlDataAdapter(cmd).Fill(tabla)
-        Finally
-            ser.Cerrar(sqlc)
-        End Try
-        Return tabla
+        Dim ds As DataSet = funcion.Consultar(sql, valores)
+        Return If(ds.Tables.Count = 0, New DataTable, ds.Tables(0))
     End Function
 End Module

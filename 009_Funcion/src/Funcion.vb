@@ -20,7 +20,7 @@ Public Class Funcion
     ''' <summary>
     ''' Runs one query; the values go in as @P0, @P1, ... in the order given.
     ''' </summary>
-    Private Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataSet
+    Public Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataSet
         Dim sqlc As New SqlConnection
         Dim ds As New DataSet
         ser.Abrir(sqlc)

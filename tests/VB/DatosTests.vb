@@ -1,6 +1,3 @@
-Imports System.Globalization
-Imports System.Threading
-
 ''' <summary>
 ''' The data parts' jobs (work orders, testing orders), the lookups and access control of Funcion and
 ''' the audit of SentAuditoria, through the SQL Server stand-in with db/schema.sql and db/seed.sql.
@@ -13,9 +10,8 @@ Public Class DatosTests
     Private ReadOnly funcion As New Funcion.Funcion
 
     Public Sub New()
-        ' The program works in Spanish: dates dd/mm/yyyy and a decimal comma.
-        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("es-PY")
-        Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
+        ' The program's session works in Spanish: dates dd/mm/yyyy and a decimal comma.
+        Servicios.Principal.IniciarSesion()
         If preparado Then Return
         If Escalar("SELECT COUNT(*) FROM OTTECNICO WHERE CODTECNICO = 901") = 0 Then
             Ejecutar("INSERT INTO OTTECNICO(CODTECNICO, NUMTECNICO, DESTECNICO, RECEPCION, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(901, 'T901', 'TECNICO PRUEBA', 1, 1, 1, GETDATE())")
@@ -35,23 +31,6 @@ Public Class DatosTests
     End Sub
 
 #Region "Ayudas"
-    Private Shared Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
-        Dim sqlc As New SqlConnection
-        Dim ser As New BD.ABD
-        Dim tabla As New DataTable
-        ser.Abrir(sqlc)
-        Try
-            Dim cmd As New SqlCommand(sql, sqlc)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, valores(i))
-            Next
-            Call New SqlDataAdapter(cmd).Fill(tabla)
-        Finally
-            ser.Cerrar(sqlc)
-        End Try
-        Return tabla
-    End Function
-
     Private Shared Function Escalar(ByVal sql As String, ByVal ParamArray valores() As Object) As Object
         Dim tabla As DataTable = Consultar(sql, valores)
         Return If(tabla.Rows.Count = 0, Nothing, tabla.Rows(0)(0))

@@ -73,6 +73,11 @@ Public Module Dialogos
         Return pantalla
     End Function
 
+    ''' <summary>Runs sql with the values as @P0, @P1, ... on the database of ElriVo.xml; the rows it reads.</summary>
+    Public Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
+        Return Servicios.LeerTabla(sql, valores)
+    End Function
+
     ''' <summary>The last notice that Mensaje showed.</summary>
     Public Function Aviso() As String
         Return Global.Servicios.My.MyProject.Forms.MDIServicios.WinPopup1.WinPopupMensaje

@@ -1,5 +1,3 @@
-Imports System.Globalization
-Imports System.Threading
 Imports Servicios
 
 ''' <summary>
@@ -11,35 +9,18 @@ Imports Servicios
 Public Class MaestrosTests
 
     Public Sub New()
-        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("es-PY")
-        Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
         Principal.IniciarSesion()
         ' A record before each new one, so that Primero and Buscar show different records.
         If Consultar("SELECT COUNT(*) FROM MARCA WHERE CODMARCA = 960").Rows(0)(0) = 0 Then
             For Each sql As String In {
                 "INSERT INTO MARCA(CODMARCA, NUMMARCA, DESMARCA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(960, 'M960', 'SONY', 1, 1, GETDATE())",
-                "INSERT INTO PRODUCTOS(CODPRODUCTO, CODIGOBARRA, DESPRODUCTO, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(961, 'P961', 'ANTENA', 1, 1, GETDATE())",
+                "INSERT INTO PRODUCTOS(CODPRODUCTO, CODIGOBARRA, DESPRODUCTO, CODUSUARIO, CODEMPRESA, FECGRA) SELECT ISNULL(MAX(CODPRODUCTO), 0) + 1, 'P961', 'ANTENA', 1, 1, GETDATE() FROM PRODUCTOS",
                 "INSERT INTO MOTIVO_FALLA(CODMOTIVO_FALLA, NUMMOTIVO_FALLA, DESMOTIVO_FALLA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(961, 'F961', 'SIN SONIDO', 1, 1, GETDATE())",
                 "INSERT INTO COTIZACION(FECHA, CODMONEDA, COTIZACION1VENTA, COTIZACION2VENTA, MONEDA1, MONEDA2, CODEMPRESA, CODUSUARIO, FECGRA) VALUES('01/01/2020', 1, 1, 1, 1, 1, 1, 1, GETDATE())"}
                 Consultar(sql)
             Next
         End If
     End Sub
-
-    Private Shared Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
-        Dim sqlc As New SqlConnection, ser As New BD.ABD, tabla As New DataTable
-        ser.Abrir(sqlc)
-        Try
-            Dim cmd As New SqlCommand(sql, sqlc)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, valores(i))
-            Next
-            Call New SqlDataAdapter(cmd).Fill(tabla)
-        Finally
-            ser.Cerrar(sqlc)
-        End Try
-        Return tabla
-    End Function
 
     ''' <summary>The audit rows of the module for the code: "alta modificacion baja" each.</summary>
     Private Shared Function Auditoria(ByVal modulo As String, ByVal codigo As String) As String()

@@ -1,5 +1,4 @@
 Imports Servicios
-Imports System.Globalization
 Imports CrystalDecisions.CrystalReports.Engine
 
 ''' <summary>
@@ -11,8 +10,6 @@ Public Class MaterialesPresupuestoTests
     Private Shared preparado As Boolean
 
     Public Sub New()
-        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("es-PY")
-        Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
         Principal.IniciarSesion()
         If preparado Then Return
         If Consultar("SELECT COUNT(*) FROM OTTECNICO WHERE CODTECNICO = 960").Rows(0)(0) = 0 Then
@@ -25,10 +22,6 @@ Public Class MaterialesPresupuestoTests
         End If
         preparado = True
     End Sub
-
-    Private Shared Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
-        Return LeerTabla(sql, valores)
-    End Function
 
     Private Shared Function Hoy() As String
         Return Now.ToString("dd/MM/yyyy")

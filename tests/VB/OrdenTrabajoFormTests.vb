@@ -1,5 +1,3 @@
-Imports System.Globalization
-Imports System.Threading
 Imports Servicios
 
 ''' <summary>
@@ -11,9 +9,6 @@ Public Class OrdenTrabajoFormTests
     Private Shared preparado As Boolean
 
     Public Sub New()
-        ' The program works in Spanish: dates dd/mm/yyyy and a decimal comma.
-        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("es-PY")
-        Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
         Principal.IniciarSesion()
         If preparado Then Return
         If CInt(Consultar("SELECT COUNT(*) FROM OTTECNICO WHERE CODTECNICO = 911").Rows(0)(0)) = 0 Then
@@ -23,21 +18,6 @@ Public Class OrdenTrabajoFormTests
         End If
         preparado = True
     End Sub
-
-    Private Shared Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
-        Dim sqlc As New SqlConnection, ser As New BD.ABD, tabla As New DataTable
-        ser.Abrir(sqlc)
-        Try
-            Dim cmd As New SqlCommand(sql, sqlc)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, valores(i))
-            Next
-            Call New SqlDataAdapter(cmd).Fill(tabla)
-        Finally
-            ser.Cerrar(sqlc)
-        End Try
-        Return tabla
-    End Function
 
     Private Shared Function Ultimo() As Long
         Return CLng(Consultar("SELECT ULTIMO FROM DETPC WHERE CODEMPRESA = 1 AND CODSUCURSAL = 1 AND IP = '1' AND CODCOMPROBANTE = 2").Rows(0)(0))

@@ -33,21 +33,6 @@ Public Class PantallasTests
         preparado = True
     End Sub
 
-    Private Shared Function Consultar(ByVal sql As String, ByVal ParamArray valores() As Object) As DataTable
-        Dim sqlc As New SqlConnection, ser As New BD.ABD, tabla As New DataTable
-        ser.Abrir(sqlc)
-        Try
-            Dim cmd As New SqlCommand(sql, sqlc)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, valores(i))
-            Next
-            Call New SqlDataAdapter(cmd).Fill(tabla)
-        Finally
-            ser.Cerrar(sqlc)
-        End Try
-        Return tabla
-    End Function
-
     Private Shared Function Hoy() As String
         Return Now.ToShortDateString
     End Function

@@ -10,29 +10,15 @@ Public Class RangoTests
         Principal.IniciarSesion()
     End Sub
 
-    Private Shared Sub Ejecutar(ByVal sql As String, ByVal ParamArray valores() As Object)
-        Dim ser As New BD.ABD, con As New SqlConnection
-        ser.Abrir(con)
-        Try
-            Dim cmd As New SqlCommand(sql, con)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, valores(i))
-            Next
-            cmd.ExecuteNonQuery()
-        Finally
-            ser.Cerrar(con)
-        End Try
-    End Sub
-
     ' A currency with a rate in January and one in February: the report of January shows the first
     ' only; a reversed date range and a reversed currency range show their notice and no report.
     <Fact>
     Public Sub MonedaCotizacionShowsTheReportOfItsRangesAndRefusesAReversedRange()
         Const borrar As String = "DELETE FROM COTIZACION WHERE CODMONEDA = 9801 DELETE FROM MONEDA WHERE CODMONEDA = 9801"
-        Ejecutar(borrar)
-        Ejecutar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (9801, 'R9', 'REAL', 2, 0, 1)")
+        Consultar(borrar)
+        Consultar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (9801, 'R9', 'REAL', 2, 0, 1)")
         For Each fila In {New Object() {"10/01/2025", 1400D}, New Object() {"10/02/2025", 1450D}}
-            Ejecutar("INSERT INTO COTIZACION (FECHA, CODMONEDA, COTIZACION1VENTA, COTIZACION2VENTA, MONEDA1, MONEDA2, CODEMPRESA) VALUES (@P0, 9801, @P1, 1, 1, 9801, 1)", fila)
+            Consultar("INSERT INTO COTIZACION (FECHA, CODMONEDA, COTIZACION1VENTA, COTIZACION2VENTA, MONEDA1, MONEDA2, CODEMPRESA) VALUES (@P0, 9801, @P1, 1, 1, 9801, 1)", fila)
         Next
         Dim pantalla As RangoMonedaCotizacion = Abrir(New RangoMonedaCotizacion)
         Dim cajas As List(Of TextBox) = pantalla.Controls.OfType(Of TextBox)().ToList()
@@ -59,7 +45,7 @@ Public Class RangoTests
             Assert.Equal(antes, visores())
         Finally
             pantalla.Close()
-            Ejecutar(borrar)
+            Consultar(borrar)
         End Try
     End Sub
 End Class

@@ -5,24 +5,6 @@ Imports System.Globalization
 ''' sentDevolucionMateriales), against the SQL Server stand-in named in ElriVo.xml.
 ''' </summary>
 Public Class RecepcionDevolucionTests
-    Private ReadOnly ser As New BD.ABD
-
-    Private Function Consultar(sql As String, ParamArray valores() As Object) As DataTable
-        Dim con As New SqlConnection
-        ser.Abrir(con)
-        Try
-            Dim cmd As New SqlCommand(sql, con)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@P" & i, valores(i))
-            Next
-            Dim tabla As New DataTable
-            Call New SqlDataAdapter(cmd).Fill(tabla)
-            Return tabla
-        Finally
-            ser.Cerrar(con)
-        End Try
-    End Function
-
     ''' <summary>
     ''' Inserts a row of company 1 under the next free key of the table and returns that key.
     ''' </summary>
