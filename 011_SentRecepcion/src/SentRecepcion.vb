@@ -156,7 +156,7 @@ Public Class SentRecepcion
     ''' The company's receptions, oldest first, so a new one is the last.
     ''' </summary>
     Public Function DsRecorrerCodigo(codEmpresa As Int64) As DataTable
-        Return Leer(New DataTable("CODIGO"), "SELECT CODRECEPCION FROM OTRECEPCION WHERE CODEMPRESA = @CODIGO ORDER BY CODRECEPCION", codEmpresa)
+        Return Leer("CODIGO", "SELECT CODRECEPCION FROM OTRECEPCION WHERE CODEMPRESA = @P0 ORDER BY CODRECEPCION", codEmpresa)
     End Function
 
     ''' <summary>
@@ -174,8 +174,8 @@ Public Class SentRecepcion
               " INNER JOIN SUCURSAL S ON S.CODSUCURSAL = R.CODSUCURSAL " & vbNewLine &
               " INNER JOIN OTTECNICO T ON T.CODTECNICO = R.CODTECNICO " & vbNewLine &
               " INNER JOIN CLIENTES C ON C.CODCLIENTE = R.CODCLIENTE " & vbNewLine &
-              " WHERE R.CODRECEPCION = @CODIGO"
-        Return Leer(New DataTable("DESCRIPCION"), sql, codigo)
+              " WHERE R.CODRECEPCION = @P0"
+        Return Leer("DESCRIPCION", sql, codigo)
     End Function
 
     ''' <summary>
@@ -186,8 +186,8 @@ Public Class SentRecepcion
               " RD.CANTIDAD, ISNULL(RD.FALLA, '') AS FALLA, ISNULL(RD.OBSERVACION, '') AS OBSERVACION " & vbNewLine &
               " FROM OTRECEPCIONDETALLE RD " & vbNewLine &
               " INNER JOIN PRODUCTOS P ON P.CODPRODUCTO = RD.CODPRODUCTO " & vbNewLine &
-              " WHERE RD.CODRECEPCION = @CODIGO ORDER BY RD.LINEA"
-        Return Leer(New DataTable("DETALLE"), sql, codigo)
+              " WHERE RD.CODRECEPCION = @P0 ORDER BY RD.LINEA"
+        Return Leer("DETALLE", sql, codigo)
     End Function
 
     '================================================================================
@@ -243,22 +243,17 @@ Public Class SentRecepcion
     End Function
 
     ''' <summary>
-    ''' Fills tabla from sql with @CODIGO = codigo. A failure is shown and the table comes back as
-    ''' far as it was filled.
+    ''' The rows of consulta with @P0 = codigo, through Funcion.Consultar, in a table of that name. A
+    ''' failure is shown and the table comes back empty.
     ''' </summary>
-    Private Function Leer(ByVal tabla As DataTable, consulta As String, codigo As Int64) As DataTable
-        Dim con As New SqlConnection
+    Private Function Leer(ByVal nombre As String, consulta As String, codigo As Int64) As DataTable
         Try
-            ser.Abrir(con)
-            Dim cmdLeer As New SqlCommand(consulta, con)
-            cmdLeer.Parameters.AddWithValue("@CODIGO", codigo)
-            Dim da As New SqlDataAdapter(cmdLeer)
-            da.Fill(tabla)
+            Dim tabla As DataTable = objFuncion.Consultar(consulta, codigo).Tables(0)
+            tabla.TableName = nombre
+            Return tabla
         Catch ex As Exception
             MsgBox(ex.ToString)
-        Finally
-            ser.Cerrar(con)
+            Return New DataTable(nombre)
         End Try
-        Return tabla
     End Function
 End Class

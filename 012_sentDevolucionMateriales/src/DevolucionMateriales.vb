@@ -152,7 +152,7 @@ Public Class DevolucionMateriales
     ''' The company's returns, oldest first, so a new one is the last.
     ''' </summary>
     Public Function DsRecorrerCodigo(codEmpresa As Int64) As DataTable
-        Return Leer(New DataTable("CODIGO"), "SELECT CODOTDEVOLUCION FROM OTDEVOLUCIONCABECERA WHERE CODEMPRESA = @CODIGO ORDER BY CODOTDEVOLUCION", codEmpresa)
+        Return Leer("CODIGO", "SELECT CODOTDEVOLUCION FROM OTDEVOLUCIONCABECERA WHERE CODEMPRESA = @P0 ORDER BY CODOTDEVOLUCION", codEmpresa)
     End Function
 
     ''' <summary>
@@ -169,8 +169,8 @@ Public Class DevolucionMateriales
               " INNER JOIN TIPOCOMPROBANTE TC ON TC.CODCOMPROBANTE = D.CODCOMPROBANTE " & vbNewLine &
               " INNER JOIN OTPEDIDOCABECERA P ON P.CODOTPEDIDO = D.CODOTPEDIDO " & vbNewLine &
               " INNER JOIN MONEDA M ON M.CODMONEDA = D.CODMONEDA " & vbNewLine &
-              " WHERE D.CODOTDEVOLUCION = @CODIGO"
-        Return Leer(New DataTable("DESCRIPCION"), sql, codigo)
+              " WHERE D.CODOTDEVOLUCION = @P0"
+        Return Leer("DESCRIPCION", sql, codigo)
     End Function
 
     ''' <summary>
@@ -182,8 +182,8 @@ Public Class DevolucionMateriales
               " ISNULL(DD.COSTOPP, 0) AS COSTOPP, ISNULL(DD.PORCENTAJEIVA, 0) AS PORCENTAJEIVA " & vbNewLine &
               " FROM OTDEVOLUCIONDETALLE DD " & vbNewLine &
               " INNER JOIN PRODUCTOS P ON P.CODPRODUCTO = DD.CODPRODUCTO " & vbNewLine &
-              " WHERE DD.CODOTDEVOLUCION = @CODIGO ORDER BY DD.LINEA"
-        Return Leer(New DataTable("DETALLE"), sql, codigo)
+              " WHERE DD.CODOTDEVOLUCION = @P0 ORDER BY DD.LINEA"
+        Return Leer("DETALLE", sql, codigo)
     End Function
 
     '================================================================================
@@ -246,22 +246,17 @@ Public Class DevolucionMateriales
     End Function
 
     ''' <summary>
-    ''' Fills tabla from sql with @CODIGO = codigo. A failure is shown and the table comes back as
-    ''' far as it was filled.
+    ''' The rows of consulta with @P0 = codigo, through Funcion.Consultar, in a table of that name. A
+    ''' failure is shown and the table comes back empty.
     ''' </summary>
-    Private Function Leer(ByVal tabla As DataTable, consulta As String, codigo As Int64) As DataTable
-        Dim con As New SqlConnection
+    Private Function Leer(ByVal nombre As String, consulta As String, codigo As Int64) As DataTable
         Try
-            ser.Abrir(con)
-            Dim cmdLeer As New SqlCommand(consulta, con)
-            cmdLeer.Parameters.AddWithValue("@CODIGO", codigo)
-            Dim da As New SqlDataAdapter(cmdLeer)
-            da.Fill(tabla)
+            Dim tabla As DataTable = objFuncion.Consultar(consulta, codigo).Tables(0)
+            tabla.TableName = nombre
+            Return tabla
         Catch ex As Exception
             MsgBox(ex.ToString)
-        Finally
-            ser.Cerrar(con)
+            Return New DataTable(nombre)
         End Try
-        Return tabla
     End Function
 End Class

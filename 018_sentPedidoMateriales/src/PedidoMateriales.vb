@@ -91,14 +91,14 @@ Public Class PedidoMateriales
     ''' The company's material orders, oldest first, so a new one is the last.
     ''' </summary>
     Public Function DsRecorrerCodigo(codEmpresa As Int64) As DataTable
-        Return Leer(New DataTable("CODIGO"), "SELECT CODOTPEDIDO FROM OTPEDIDOCABECERA WHERE CODEMPRESA = @CODIGO ORDER BY CODOTPEDIDO", codEmpresa)
+        Return Leer("CODIGO", "SELECT CODOTPEDIDO FROM OTPEDIDOCABECERA WHERE CODEMPRESA = @P0 ORDER BY CODOTPEDIDO", codEmpresa)
     End Function
 
     ''' <summary>
     ''' The header of one material order with the numbers and descriptions of its codes; dates dd/mm/yyyy.
     ''' </summary>
     Public Function DsRecorrerDescripcion(codigo As Int64) As DataTable
-        Return Leer(New DataTable("DESCRIPCION"),
+        Return Leer("DESCRIPCION",
               " SELECT P.CODOTPEDIDO, P.CODSUCURSAL, RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUCURSAL) AS DESSUCURSAL, " & vbNewLine &
               " P.CODCOMPROBANTE, RTRIM(TC.NUMTIPOCOMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS TIPOCOMPROBANTE, " & vbNewLine &
               " P.NUMOTPEDIDO AS NUMERO, CONVERT(VARCHAR(10),P.FECHAMOV,103) AS FECHAMOVIMIENTO, P.CODOT, OT.NUMOT, " & vbNewLine &
@@ -108,20 +108,20 @@ Public Class PedidoMateriales
               " INNER JOIN TIPOCOMPROBANTE TC ON TC.CODCOMPROBANTE = P.CODCOMPROBANTE " & vbNewLine &
               " INNER JOIN OTCABECERA OT ON OT.CODOT = P.CODOT " & vbNewLine &
               " INNER JOIN MONEDA M ON M.CODMONEDA = P.CODMONEDA " & vbNewLine &
-              " WHERE P.CODOTPEDIDO = @CODIGO", codigo)
+              " WHERE P.CODOTPEDIDO = @P0", codigo)
     End Function
 
     ''' <summary>
     ''' The lines of one material order in their order, with the costs and VAT rate stored with them.
     ''' </summary>
     Public Function DsRecorrerDetalle(codigo As Int64) As DataTable
-        Return Leer(New DataTable("DETALLE"),
+        Return Leer("DETALLE",
               " SELECT PD.CODPRODUCTO, RTRIM(P.CODIGOBARRA) AS CODIGOBARRA, RTRIM(P.DESPRODUCTO) AS DESCRIPCION, " & vbNewLine &
               " ISNULL(PD.CODMONEDA, 0) AS CODMONEDA, PD.CANTIDAD, ISNULL(PD.COSTOULTIMO, 0) AS COSTOULTIMO, " & vbNewLine &
               " ISNULL(PD.COSTOPP, 0) AS COSTOPP, ISNULL(PD.PORCENTAJEIVA, 0) AS PORCENTAJEIVA " & vbNewLine &
               " FROM OTPEDIDODETALLE PD " & vbNewLine &
               " INNER JOIN PRODUCTOS P ON P.CODPRODUCTO = PD.CODPRODUCTO " & vbNewLine &
-              " WHERE PD.CODOTPEDIDO = @CODIGO ORDER BY PD.LINEA", codigo)
+              " WHERE PD.CODOTPEDIDO = @P0 ORDER BY PD.LINEA", codigo)
     End Function
 
     '================================================================================
@@ -202,21 +202,17 @@ Public Class PedidoMateriales
     End Function
 
     ''' <summary>
-    ''' Fills tabla from sql with @CODIGO = codigo. A failure is shown and the table comes back as
-    ''' far as it was filled.
+    ''' The rows of consulta with @P0 = codigo, through Funcion.Consultar, in a table of that name. A
+    ''' failure is shown and the table comes back empty.
     ''' </summary>
-    Private Function Leer(ByVal tabla As DataTable, consulta As String, codigo As Int64) As DataTable
-        Dim con As New SqlConnection
+    Private Function Leer(ByVal nombre As String, consulta As String, codigo As Int64) As DataTable
         Try
-            ser.Abrir(con)
-            Dim cmdLeer As New SqlCommand(consulta, con)
-            cmdLeer.Parameters.AddWithValue("@CODIGO", codigo)
-            Call New SqlDataAdapter(cmdLeer).Fill(tabla)
+            Dim tabla As DataTable = objFuncion.Consultar(consulta, codigo).Tables(0)
+            tabla.TableName = nombre
+            Return tabla
         Catch ex As Exception
             MsgBox(ex.ToString)
-        Finally
-            ser.Cerrar(con)
+            Return New DataTable(nombre)
         End Try
-        Return tabla
     End Function
 End Class
