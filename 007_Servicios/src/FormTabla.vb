@@ -22,10 +22,11 @@ Public Class FormTabla
     ''' <summary>
     ''' A field: its column, caption and control; Falta is the message when it is left empty ("" if
     ''' it may be); EsClave marks the fields that name the record (fixed while it is modified). A
-    ''' Busqueda keeps the picked key in the Tag of its box, the description in Etiqueta.
+    ''' Busqueda keeps the picked key in the Tag of its box, the description in Etiqueta. A field
+    ''' kept in another table is read through its Lectura and saved by the subclass (Aparte).
     ''' </summary>
     Protected Class Campo
-        Public Columna, Titulo, Falta, Tabla, CampoClave, CampoNumero, CampoDescripcion As String
+        Public Columna, Titulo, Falta, Tabla, CampoClave, CampoNumero, CampoDescripcion, Lectura As String
         Public Tipo As TipoCampo
         Public EsClave As Boolean
         Public Control As Control
@@ -79,9 +80,9 @@ Public Class FormTabla
     ''' </summary>
     Protected Sub Agregar(ByVal tipo As TipoCampo, ByVal columna As String, ByVal titulo As String, Optional ByVal falta As String = "",
                           Optional ByVal esClave As Boolean = False, Optional ByVal tabla As String = "", Optional ByVal campoClave As String = "",
-                          Optional ByVal campoNumero As String = "", Optional ByVal campoDescripcion As String = "")
+                          Optional ByVal campoNumero As String = "", Optional ByVal campoDescripcion As String = "", Optional ByVal lectura As String = Nothing)
         Dim c As New Campo With {.Tipo = tipo, .Columna = columna, .Titulo = titulo, .Falta = falta, .EsClave = esClave, .Tabla = tabla,
-                                 .CampoClave = campoClave, .CampoNumero = campoNumero, .CampoDescripcion = campoDescripcion}
+                                 .CampoClave = campoClave, .CampoNumero = campoNumero, .CampoDescripcion = campoDescripcion, .Lectura = lectura}
         Dim y As Integer = 16 + 24 * Campos.Count
         Controls.Add(New Label With {.Text = titulo, .Location = New Point(-8, y), .Size = New Size(160, 20), .TextAlign = ContentAlignment.MiddleRight})
         If tipo = TipoCampo.Marca Then
@@ -400,6 +401,7 @@ Public Class FormTabla
     End Function
 
     Private Function Expresion(ByVal c As Campo) As String
+        If c.Lectura IsNot Nothing Then Return c.Lectura
         Select Case c.Tipo
             Case TipoCampo.Texto : Return "RTRIM(" & c.Columna & ")"
             Case TipoCampo.Fecha : Return "CONVERT(VARCHAR(10), " & c.Columna & ", 103)"
@@ -430,7 +432,7 @@ Public Class FormTabla
     Protected Overridable Function Insertar() As Boolean
         Dim columnas As New List(Of String), valores As New List(Of String)
         For i As Integer = 0 To Campos.Count - 1
-            columnas.Add(Campos(i).Columna) : valores.Add("@C" & i)
+            If Campos(i).Lectura Is Nothing Then columnas.Add(Campos(i).Columna) : valores.Add("@C" & i)
         Next
         columnas.Add("CODUSUARIO") : valores.Add("@USU")
         If PorEmpresa Then columnas.Add("CODEMPRESA") : valores.Add("@EMP")
@@ -440,15 +442,23 @@ Public Class FormTabla
             sql = "DECLARE @CODIGO AS NUMERIC(18) SET @CODIGO = (SELECT ISNULL(MAX(" & Clave & "), 0) + 1 FROM " & Tabla & ") "
             columnas.Insert(0, Clave) : valores.Insert(0, "@CODIGO")
         End If
-        Return Cambiar(sql & "INSERT INTO " & Tabla & "(" & String.Join(", ", columnas) & ", FECGRA) VALUES(" & String.Join(", ", valores) & ", GETDATE())", 1, 0, 0)
+        Return Cambiar(sql & "INSERT INTO " & Tabla & "(" & String.Join(", ", columnas) & ", FECGRA) VALUES(" & String.Join(", ", valores) & ", GETDATE())" & Aparte("@CODIGO"), 1, 0, 0)
     End Function
 
     Protected Overridable Function Modificar() As Boolean
         Dim valores As New List(Of String)
         For i As Integer = 0 To Campos.Count - 1
-            If Not Campos(i).EsClave Then valores.Add(Campos(i).Columna & " = @C" & i)
+            If Not Campos(i).EsClave AndAlso Campos(i).Lectura Is Nothing Then valores.Add(Campos(i).Columna & " = @C" & i)
         Next
-        Return Cambiar("UPDATE " & Tabla & " SET " & String.Join(", ", valores) & ", CODUSUARIO = @USU, FECGRA = GETDATE() WHERE " & Filtro(), 0, 1, 0)
+        Return Cambiar("UPDATE " & Tabla & " SET " & String.Join(", ", valores) & ", CODUSUARIO = @USU, FECGRA = GETDATE() WHERE " & Filtro() & Aparte("@CLAVE"), 0, 1, 0)
+    End Function
+
+    ''' <summary>
+    ''' What a subclass saves besides the row, in the same batch (the fields with a Lectura): codigo
+    ''' is the record's key, @CODIGO for a new one.
+    ''' </summary>
+    Protected Overridable Function Aparte(ByVal codigo As String) As String
+        Return ""
     End Function
 
     Protected Overridable Function Eliminar() As Boolean

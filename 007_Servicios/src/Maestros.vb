@@ -27,8 +27,8 @@ Public Class Cliente
         Agregar(TipoCampo.Fecha, "FECHAINGRESO", "Fecha de Ingreso")
         Agregar(TipoCampo.Marca, "MAYORISTA", "Mayorista")
         Agregar(TipoCampo.Marca, "CLIENTEEXENTO", "Exento")
-        Agregar(TipoCampo.Busqueda, "CODLISTA", "Lista de Precios", "", False, "TIPOLISTA", "CODLISTA", "NUMLISTA", "DESLISTA")
-        Agregar(TipoCampo.Busqueda, "CODTIPOCLIENTE", "Tipo de Cliente", "", False, "TIPOCLIENTE", "CODTIPOCLIENTE", "NUMTIPOCLIENTE", "DESTIPOCLIENTE")
+        Agregar(TipoCampo.Busqueda, "CODLISTA", "Lista de Precios", "Ingrese una Lista de Precios", False, "TIPOLISTA", "CODLISTA", "NUMLISTA", "DESLISTA")
+        Agregar(TipoCampo.Busqueda, "CODTIPOCLIENTE", "Tipo de Cliente", "Ingrese un Tipo de Cliente", False, "TIPOCLIENTE", "CODTIPOCLIENTE", "NUMTIPOCLIENTE", "DESTIPOCLIENTE")
     End Sub
 End Class
 
@@ -39,8 +39,8 @@ Public Class Producto
         Extra = "CODIGOORIGINAL" : TituloExtra = "Código Original"
         Agregar(TipoCampo.Texto, "CODIGOORIGINAL", "Código Original")
         Agregar(TipoCampo.Fecha, "FECHAINGRESO", "Fecha de Ingreso")
-        Agregar(TipoCampo.Busqueda, "CODMARCA", "Marca", "", False, "MARCA", "CODMARCA", "NUMMARCA", "DESMARCA")
-        Agregar(TipoCampo.Busqueda, "CODFAMILIA", "Familia", "", False, "FAMILIA", "CODFAMILIA", "NUMFAMILIA", "DESFAMILIA")
+        Agregar(TipoCampo.Busqueda, "CODMARCA", "Marca", "Ingrese una Marca", False, "MARCA", "CODMARCA", "NUMMARCA", "DESMARCA")
+        Agregar(TipoCampo.Busqueda, "CODFAMILIA", "Familia", "Ingrese una Familia", False, "FAMILIA", "CODFAMILIA", "NUMFAMILIA", "DESFAMILIA")
         Agregar(TipoCampo.Busqueda, "CODIVA", "IVA", "", False, "IVA", "CODIVA", "NUMIVA", "DESIVA")
         Agregar(TipoCampo.Busqueda, "CODMONEDA", "Moneda", "", False, "MONEDA", "CODMONEDA", "NUMMONEDA", "DESMONEDA")
         Agregar(TipoCampo.Marca, "ACTUALIZARSTOCK", "Actualiza Stock")
@@ -48,7 +48,27 @@ Public Class Producto
         Agregar(TipoCampo.Numero, "ULTIMOCOSTO", "Último Costo")
         Agregar(TipoCampo.Numero, "COSTOPP", "Costo Promedio")
         Agregar(TipoCampo.Numero, "punto_producto", "Punto de Pedido")
+        ' The sale price in a price list (PRECIO), shown for the first list that has one.
+        Const lista As String = "(SELECT MIN(CODLISTA) FROM PRECIO WHERE CODPRODUCTO = PRODUCTOS.CODPRODUCTO)"
+        Agregar(TipoCampo.Busqueda, "CODLISTA", "Lista de Precios", "Ingrese una Lista de Precios", False, "TIPOLISTA", "CODLISTA", "NUMLISTA", "DESLISTA", lista)
+        Agregar(TipoCampo.Numero, "PRECIOVENTA", "Precio de Venta",
+                lectura:="(SELECT PRECIOVENTA FROM PRECIO WHERE CODPRODUCTO = PRODUCTOS.CODPRODUCTO AND CODLISTA = " & lista & ")")
     End Sub
+
+    ''' <summary>
+    ''' The price of the list (@C13, @C14) in the list's currency, under the first client type (the
+    ''' join of OrdenTrabajo.sugerirprecio); a new product also gets its stock row, CANTIDAD 0, in
+    ''' each branch of the company.
+    ''' </summary>
+    Protected Overrides Function Aparte(ByVal codigo As String) As String
+        Aparte = " DELETE FROM PRECIO WHERE CODPRODUCTO = " & codigo & " AND CODLISTA = @C13" &
+            " INSERT INTO PRECIO (CODPRODUCTO, CODLISTA, CODTIPOCLIENTE, CODMONEDA, PRECIOVENTA, CODUSUARIO, CODEMPRESA, FECGRA)" &
+            " SELECT " & codigo & ", CODLISTA, (SELECT MIN(CODTIPOCLIENTE) FROM TIPOCLIENTE), CODMONEDA, @C14, @USU, @EMP, GETDATE() FROM TIPOLISTA WHERE CODLISTA = @C13"
+        If codigo = "@CODIGO" Then
+            Aparte &= " INSERT INTO PRODUCTOSUCURSAL (CODPRODUCTO, CODSUCURSAL, CANTIDAD, CODUSUARIO, CODEMPRESA, FECGRA)" &
+                " SELECT @CODIGO, CODSUCURSAL, 0, @USU, @EMP, GETDATE() FROM SUCURSAL WHERE CODEMPRESA = @EMP"
+        End If
+    End Function
 End Class
 
 Public Class Tecnico

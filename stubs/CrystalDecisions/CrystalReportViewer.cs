@@ -31,7 +31,7 @@ namespace CrystalDecisions.Windows.Forms
             set { reportSource = value; texto.Text = Texto((value as ReportDocument)?.DataSource); }
         }
 
-        private static string Texto(DataSet ds)
+        internal static string Texto(DataSet ds)
         {
             StringBuilder sb = new StringBuilder();
             if (ds == null) return "";

@@ -1,5 +1,6 @@
 // A plain stand-in for the Crystal Reports renderer: a report keeps the data it is given; nothing
-// is laid out or printed.
+// is laid out. Printing writes the printer's name and copies, then the viewer's text of the data,
+// to the program's standard output.
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
@@ -13,7 +14,11 @@ namespace CrystalDecisions.CrystalReports.Engine
 
         public void SetDataSource(DataSet dataSet) { DataSource = dataSet; }
 
-        public void PrintToPrinter(int nCopies, bool collated, int startPageN, int endPageN) { }
+        public void PrintToPrinter(int nCopies, bool collated, int startPageN, int endPageN)
+        {
+            System.Console.WriteLine("Impresora: " + PrintOptions.PrinterName + ", copias: " + nCopies);
+            System.Console.WriteLine(CrystalDecisions.Windows.Forms.CrystalReportViewer.Texto(DataSource));
+        }
     }
 
     public class PrintOptions

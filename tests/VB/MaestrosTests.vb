@@ -36,7 +36,8 @@ Public Class MaestrosTests
                End Sub
     End Function
 
-    ' A product with its brand, family, IVA and currency picked by number, flags and amounts.
+    ' A product with its brand, family, IVA and currency picked by number, flags and amounts, and its
+    ' price in a list; it gets its stock row in the branch. Brand and family are required.
     <Fact>
     Public Sub Producto_SeGrabaBuscaRecorreModificaYElimina()
         Dim f As Producto = Abrir(New Producto)
@@ -55,34 +56,50 @@ Public Class MaestrosTests
         CType(c("PRODUCTOACTIVO"), CheckBox).Checked = True
         c("ULTIMOCOSTO").Text = "1500,5"
         f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese una Familia", Aviso())
+        Escribir(c("CODFAMILIA"), "1")
+        Escribir(c("CODLISTA"), "1")
+        c("PRECIOVENTA").Text = "2500"
+        f.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", Aviso())
         Dim fila As DataRow = Consultar("SELECT CODPRODUCTO, DESPRODUCTO, CONVERT(VARCHAR(10), FECHAINGRESO, 103), CODMARCA, CODIVA, CODMONEDA, CODFAMILIA, PRODUCTOACTIVO, ACTUALIZARSTOCK, ULTIMOCOSTO, CODEMPRESA FROM PRODUCTOS WHERE CODIGOBARRA = 'P960'").Rows(0)
-        Assert.Equal({"RADIO", "02/03/2026", "960", "1", "1", "", "1", "0", "1500,5", "1"}, fila.ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0.##"), "" & v)).ToArray())
+        Assert.Equal({"RADIO", "02/03/2026", "960", "1", "1", "1", "1", "0", "1500,5", "1"}, fila.ItemArray.Skip(1).Select(Function(v) If(TypeOf v Is Decimal, CDec(v).ToString("0.##"), "" & v)).ToArray())
         Dim codigo As Long = fila(0)
         Assert.Equal(codigo, Consultar("SELECT MAX(CODPRODUCTO) FROM PRODUCTOS").Rows(0)(0))
+        Dim precio = Function() String.Join(" ", Consultar("SELECT CODLISTA, CODTIPOCLIENTE, CODMONEDA, PRECIOVENTA FROM PRECIO WHERE CODPRODUCTO = @P0", codigo).Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1) & " " & r(2) & " " & CInt(r(3))))
+        Assert.Equal("1 1 1 2500", precio())
+        Assert.Equal("1 0", String.Join(" ", Consultar("SELECT CODSUCURSAL, CANTIDAD FROM PRODUCTOSUCURSAL WHERE CODPRODUCTO = @P0", codigo).Rows(0).ItemArray.Select(Function(v) CInt(v))))
 
         ' The first product, then the last one (the new) through the navigation; then Buscar.
         f.cmdPrimero.PerformClick()
         Assert.NotEqual("P960", c("CODIGOBARRA").Text)
         f.cmdUltimo.PerformClick()
-        Assert.Equal({"P960", "RADIO", "M960", "SONY", "1500,50"}, {c("CODIGOBARRA").Text, c("DESPRODUCTO").Text, c("CODMARCA").Text, c("lblCODMARCA").Text, c("ULTIMOCOSTO").Text})
+        Assert.Equal({"P960", "RADIO", "M960", "SONY", "1500,50", "LISTA GENERAL", "2500,00"}, {c("CODIGOBARRA").Text, c("DESPRODUCTO").Text, c("CODMARCA").Text, c("lblCODMARCA").Text, c("ULTIMOCOSTO").Text, c("lblCODLISTA").Text, c("PRECIOVENTA").Text})
         f.cmdPrimero.PerformClick()
         Assert.NotEqual("RADIO", c("DESPRODUCTO").Text)
         Responder(Sub() f.cmdBuscar.PerformClick(), Elegir("P960"))
         Assert.Equal("RADIO", c("DESPRODUCTO").Text)
 
-        ' Modificar keeps the code; the brand is taken away.
+        ' Modificar keeps the code; without its brand it is not saved; the price changes in its list.
         f.cmdModificar.PerformClick()
         Assert.True(CType(c("CODIGOBARRA"), TextBox).ReadOnly)
         c("DESPRODUCTO").Text = "RADIO AM"
         Escribir(c("CODMARCA"), "")
         f.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese una Marca", Aviso())
+        Escribir(c("CODMARCA"), "1")
+        c("PRECIOVENTA").Text = "2600"
+        f.cmdGrabar.PerformClick()
         Assert.Equal("Registro Modificado", Aviso())
-        Assert.Equal({"RADIO AM", ""}, Consultar("SELECT DESPRODUCTO, CODMARCA FROM PRODUCTOS WHERE CODPRODUCTO = @P0", codigo).Rows(0).ItemArray.Select(Function(v) "" & v))
+        Assert.Equal({"RADIO AM", "1"}, Consultar("SELECT DESPRODUCTO, CODMARCA FROM PRODUCTOS WHERE CODPRODUCTO = @P0", codigo).Rows(0).ItemArray.Select(Function(v) "" & v))
+        Assert.Equal("1 1 1 2600", precio())
 
         ' A second product with the same code is refused.
         f.cmdNuevo.PerformClick()
         c("CODIGOBARRA").Text = "P960" : c("DESPRODUCTO").Text = "OTRA"
+        For Each campo In {"CODMARCA", "CODFAMILIA", "CODLISTA"}
+            Escribir(c(campo), "1")
+        Next
         f.cmdGrabar.PerformClick()
         Assert.Equal("El código ingresado ya existe", Aviso())
         f.cmdCancelar.PerformClick()

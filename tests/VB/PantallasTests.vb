@@ -38,14 +38,14 @@ Public Class PantallasTests
     End Function
 
     ''' <summary>
-    ''' A new work order of client 950 (its number, then its key), solved with two units of P951 at
-    ''' 1.100 when asked.
+    ''' A new work order of the client (950) for the product (950) (its number, then its key), solved
+    ''' with two units of P951 at 1.100 when asked.
     ''' </summary>
-    Private Shared Function NuevaOrden(ByVal solucionada As Boolean) As Long()
+    Private Shared Function NuevaOrden(ByVal solucionada As Boolean, Optional ByVal cliente As Long = 950, Optional ByVal producto As Long = 950) As Long()
         Dim ot As New SentOrdenTrabajo.OrdenTrabajo, esn As String = Guid.NewGuid.ToString("N").Substring(0, 12)
         Dim problemas As New DataTable, solucion As New DataTable
         problemas.Columns.Add("DESCRIPCION") : problemas.Rows.Add("NO ENCIENDE")
-        Assert.True(ot.Insertar(Hoy, Hoy, 951, 950, "SONY", "X1", esn, 0, "", problemas, "1", 1, 2, 1, 1, Hoy, "09:00:00", Hoy, "18:00:00", 950, 951, 0, "0", ""))
+        Assert.True(ot.Insertar(Hoy, Hoy, 951, cliente, "SONY", "X1", esn, 0, "", problemas, "1", 1, 2, 1, 1, Hoy, "09:00:00", Hoy, "18:00:00", producto, 951, 0, "0", ""))
         Dim orden As DataRow = Consultar("SELECT NUMOT, CODOT FROM OTCABECERA WHERE ESN = @P0", esn).Rows(0)
         If solucionada Then
             For Each c As String In {"DESCRIPCION", "CODPRODUCTO", "CODMONEDA", "PRECIO", "CANTIDAD", "PORCENTAJEIVA"}
@@ -108,6 +108,63 @@ Public Class PantallasTests
         Dim solucion As DataTable = New SentOrdenTrabajo.OrdenTrabajo().DsRecorrerSolucion(o(1))
         Assert.Equal({"CONTROL REMOTO 1100 2"}, solucion.Rows.Cast(Of DataRow).Select(Function(r) r("DESCRIPCION").ToString.Trim & " " & CInt(r("PRECIO")) & " " & CInt(r("CANTIDAD"))))
         Assert.Equal(2200D, CDec(Consultar("SELECT TOTALOT FROM OTCABECERA WHERE CODOT = @P0", o(1)).Rows(0)(0)))
+    End Sub
+
+    ' On the seed's price list, client type, family and brand: a client and a product made in their
+    ' screens as the menu opens them go into a solution line with the list's price (1.000 with IVA),
+    ' and the order is listed by Informes › OT › Por Fecha.
+    <Fact>
+    Public Sub ClienteYProductoNuevos_SolucionConElPrecioDeLaListaEInformePorFecha()
+        Dim m As MDIServicios = Global.Servicios.My.MyProject.Forms.MDIServicios
+        m.Show()
+        Dim menu = Function(item As ToolStripMenuItem) As Form
+                       item.PerformClick()
+                       Application.DoEvents()
+                       Return m.ActiveMdiChild
+                   End Function
+        Dim cli As Cliente = menu(m.ClienteToolStripMenuItem)
+        cli.cmdNuevo.PerformClick()
+        cli.Controls("NUMCLIENTE").Text = "C940" : cli.Controls("APELLIDO").Text = "ROJAS"
+        cli.cmdGrabar.PerformClick()
+        Assert.Equal("Ingrese una Lista de Precios", Aviso())
+        Escribir(cli.Controls("CODLISTA"), "1")
+        Escribir(cli.Controls("CODTIPOCLIENTE"), "1")
+        cli.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", Aviso())
+        Dim pro As Producto = menu(m.ProductoToolStripMenuItem)
+        pro.cmdNuevo.PerformClick()
+        pro.Controls("CODIGOBARRA").Text = "P940" : pro.Controls("DESPRODUCTO").Text = "PARLANTE"
+        For Each campo In {"CODMARCA", "CODFAMILIA", "CODMONEDA", "CODLISTA", "CODIVA"}
+            Escribir(pro.Controls(campo), If(campo = "CODIVA", "10", "1"))
+        Next
+        pro.Controls("PRECIOVENTA").Text = "1000"
+        pro.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", Aviso())
+        Dim codigos As DataRow = Consultar("SELECT C.CODCLIENTE, P.CODPRODUCTO FROM CLIENTES C, PRODUCTOS P WHERE C.NUMCLIENTE = 'C940' AND P.CODIGOBARRA = 'P940'").Rows(0)
+        Dim o As Long() = NuevaOrden(False, codigos(0), codigos(1))
+
+        Dim f As OrdenTrabajoSolucion = menu(m.SoluciónDeOrdenDeTrabajoToolStripMenuItem)
+        f.cmdUltimo.PerformClick()
+        f.cmdModificar.PerformClick()
+        f.Fecha5.Text = Hoy()
+        Escribir(f.TxtProducto, "P940")
+        Assert.Equal({"PARLANTE", "1.100"}, {f.TextBox6.Text, f.TxtMoneda1.Text})
+        f.TxtMoneda4.Text = "1"
+        Intro(f.TxtMoneda1)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", f.WinPopup1.WinPopupMensaje)
+        Assert.Equal(1100D, CDec(Consultar("SELECT TOTALOT FROM OTCABECERA WHERE CODOT = @P0", o(1)).Rows(0)(0)))
+
+        Dim r As RangoOrdenTrabajoFecha = menu(m.PorFechaToolStripMenuItem)
+        Dim cajas As List(Of TextBox) = r.Controls.OfType(Of TextBox)().ToList()
+        Escribir(cajas(8), "C940") : Escribir(cajas(9), "C940")
+        Disparar(r.cmdMostrar, "Click")
+        Dim visor As VerInformes = Application.OpenForms.OfType(Of VerInformes)().Last()
+        Assert.Contains("Campo6: " & o(0), visor.MyCrystalReportViewer1.Controls(0).Text)
+        visor.Close()
+        For Each hija As Form In m.MdiChildren
+            hija.Close()
+        Next
     End Sub
 
     <Fact>
