@@ -292,7 +292,7 @@ Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Ha
         AbreForm(movimiento)
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                              "SISTEMAS", "MODULOUSUARIO", RangoSoluciones.cmdMostrar, EmpCodigo) = False Then
+                                              "SISTEMAS", "MODULOUSUARIO", movimiento.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
@@ -309,7 +309,7 @@ Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Ha
         End If
 
         If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                          "SISTEMAS", "MODULOUSUARIO", Presupuesto.cmdAnterior, Presupuesto.cmdPrimero, Presupuesto.cmdSiguiente, Presupuesto.cmdUltimo, Presupuesto.cmdEliminar, Presupuesto.cmdImprimir, Presupuesto.cmdNuevo, Presupuesto.cmdBuscar, EmpCodigo) = False Then
+                                                          "SISTEMAS", "MODULOUSUARIO", movimiento.cmdAnterior, movimiento.cmdPrimero, movimiento.cmdSiguiente, movimiento.cmdUltimo, movimiento.cmdEliminar, movimiento.cmdBuscar, movimiento.cmdNuevo, movimiento.cmdModificar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
         End If
 
@@ -328,7 +328,7 @@ Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Ha
         End If
 
         If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                          "SISTEMAS", "MODULOUSUARIO", Presupuesto.cmdAnterior, Presupuesto.cmdPrimero, Presupuesto.cmdSiguiente, Presupuesto.cmdUltimo, Presupuesto.cmdEliminar, Presupuesto.cmdImprimir, Presupuesto.cmdNuevo, Presupuesto.cmdBuscar, EmpCodigo) = False Then
+                                                          "SISTEMAS", "MODULOUSUARIO", movimiento.cmdAnterior, movimiento.cmdPrimero, movimiento.cmdSiguiente, movimiento.cmdUltimo, movimiento.cmdEliminar, movimiento.cmdBuscar, movimiento.cmdNuevo, movimiento.cmdModificar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
         End If
 
@@ -349,7 +349,7 @@ Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Ha
         AbreForm(movimiento)
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                  "SISTEMAS", "MODULOUSUARIO", RangoSoluciones.cmdMostrar, EmpCodigo) = False Then
+                                                  "SISTEMAS", "MODULOUSUARIO", movimiento.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If

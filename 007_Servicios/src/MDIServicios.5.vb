@@ -9,7 +9,7 @@ Partial Public Class MDIServicios
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
             Exit Sub
         End If
-        Dim retorno = sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", Presupuesto.cmdAnterior, Presupuesto.cmdPrimero, Presupuesto.cmdSiguiente, Presupuesto.cmdUltimo, Presupuesto.cmdEliminar, Presupuesto.cmdImprimir, Presupuesto.cmdNuevo, Presupuesto.cmdBuscar, EmpCodigo)
+        Dim retorno = sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO", "SISTEMAS", "MODULOUSUARIO", Motivo_Falla.cmdAnterior, Motivo_Falla.cmdPrimero, Motivo_Falla.cmdSiguiente, Motivo_Falla.cmdUltimo, Motivo_Falla.cmdEliminar, Motivo_Falla.cmdBuscar, Motivo_Falla.cmdNuevo, Motivo_Falla.cmdModificar, EmpCodigo)
         If retorno = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
         End If
