@@ -206,6 +206,7 @@ Public Class Sucursal
         TextBox4.Text = ""
         TextBox5.Text = ""
         TextBox3.Text = ""
+        TextBox3.Tag = 0
         TextBox6.Text = ""
         Label7.Text = ""
         Label8.Text = ""
@@ -901,6 +902,7 @@ Public Class Sucursal
             If TextBox3.Text = TextBox1.Text Then
                 Mensaje("No puede pertenecer a la misma Sucursal")
                 TextBox3.ResetText()
+                TextBox3.Tag = 0
                 Label7.Text = ""
                 TextBox3.Focus()
                 Exit Sub
@@ -910,6 +912,7 @@ Public Class Sucursal
                 If Val(TextBox1.Tag) = pertenece Then
                     Mensaje("No puede pertenecer a la misma Sucursal")
                     TextBox3.ResetText()
+                    TextBox3.Tag = 0
                     Label7.Text = ""
                     TextBox3.Focus()
 

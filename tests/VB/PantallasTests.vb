@@ -261,7 +261,17 @@ Public Class PantallasTests
         Escribir(f.TextBox3, "95")
         Assert.Equal("No puede pertenecer a la misma Sucursal", Aviso())
         Assert.Equal("", f.TextBox3.Text)
-        f.cmdCancelar.PerformClick()
+        ' Nor to itself; a refused parent is not saved, nor, after Nuevo, the parent shown before.
+        Escribir(f.TextBox3, "1")
+        Assert.Equal("No puede pertenecer a la misma Sucursal", Aviso())
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", Aviso())
+        f.cmdUltimo.PerformClick()
+        f.cmdNuevo.PerformClick()
+        Escribir(f.TextBox1, "96")
+        f.TextBox2.Text = "SUCURSAL SUR"
+        f.cmdGrabar.PerformClick()
         f.Close()
+        Assert.Equal({0, 0}, Consultar("SELECT ISNULL(CODSUCURSALPERTENECE, 0) FROM SUCURSAL WHERE NUMSUCURSAL IN ('1', '96') ORDER BY NUMSUCURSAL").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
     End Sub
 End Class
