@@ -714,7 +714,7 @@ Public Class SentTesteo
         ' strings. CODMOTIVO_FALLA is converted to text so it can compare with "" in the insert
         ' methods.
         sql = " SELECT RD.CODPRODUCTO, RTRIM(P.CODIGOBARRA) AS CODIGOBARRA, " & vbNewLine &
-                " ISNULL(RTRIM(P.DESPRODUCTO), '') AS DESPRODUCTO, RD.CANTIDAD CANTIDAD,  " & vbNewLine &
+                " ISNULL(RTRIM(P.DESPRODUCTO), '') AS DESPRODUCTO, RD.CANTIDAD CANTIDAD, RD.ESTADO ESTADO,  " & vbNewLine &
                 " ISNULL(RD.OBSERVACION, '') OBSERVACION, ISNULL(M.DESMOTIVO_FALLA, '') DESMOTIVO_FALLA, ISNULL(RTRIM(M.NUMMOTIVO_FALLA), '') NUMMOTIVO_FALLA,  " & vbNewLine &
                 " ISNULL(CONVERT(VARCHAR(20),M.CODMOTIVO_FALLA), '') CODMOTIVO_FALLA, ISNULL(RD.FECGRA, '') FECGRA" & vbNewLine &
                 " FROM TESTEODETALLE_OBS RD  " & vbNewLine &

@@ -307,6 +307,7 @@ Partial Public Class Testeo
                     lblProducto.Text = TableDetalle.Rows(Row)("DESPRODUCTO")
                     Cantidad = TableDetalle.Rows(Row)("CANTIDAD")
                     txtCantidad.TextoSQL(Cantidad)
+                    If TableDetalle.Rows(Row)("ESTADO") <> 0 Then cb_estado.SelectedItem = "FALLA"
                     txt_motivo.Tag = TableDetalle.Rows(Row)("CODMOTIVO_FALLA")
                     txt_motivo.Text = TableDetalle.Rows(Row)("NUMMOTIVO_FALLA")
                     txt_motivo.lbl.Text = TableDetalle.Rows(Row)("DESMOTIVO_FALLA")

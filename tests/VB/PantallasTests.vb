@@ -232,6 +232,11 @@ Public Class PantallasTests
         Dim resultados As DataTable = Consultar("SELECT CANTIDAD, ESTADO, ISNULL(CODMOTIVO_FALLA, 0) FROM TESTEODETALLE_OBS WHERE CODTESTEO = @P0 ORDER BY LINEA", cod)
         Assert.Equal({"2 0 0", "1 1 950"}, resultados.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & " " & r(1) & " " & r(2)))
         Assert.False(IsDBNull(Consultar("SELECT FECHATESTEO FROM TESTEO WHERE CODTESTEO = @P0", cod).Rows(0)(0)))
+        ' Reopened, the failed line still shows its ESTADO 1.
+        t = Abrir(New Testeo)
+        t.cmdUltimo.PerformClick()
+        Assert.Equal({"0", "1"}, {t.dgDetalle(0, 4).ToString, t.dgDetalle(1, 4).ToString})
+        t.Close()
     End Sub
 
     <Fact>
