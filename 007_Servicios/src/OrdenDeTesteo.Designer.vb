@@ -471,6 +471,7 @@ Partial Class OrdenDeTesteo
         Me.dgDetalle.ReadOnly = True
         Me.dgDetalle.Size = New System.Drawing.Size(807, 256)
         Me.dgDetalle.TabIndex = 552
+        Me.dgDetalle.TabStop = False
         '
         'lblProducto
         '

@@ -527,6 +527,7 @@ Partial Class Testeo
         Me.dgDetalle.ReadOnly = True
         Me.dgDetalle.Size = New System.Drawing.Size(860, 256)
         Me.dgDetalle.TabIndex = 552
+        Me.dgDetalle.TabStop = False
         '
         'lblProducto
         '

@@ -239,6 +239,17 @@ Public Class PantallasTests
         t.Close()
     End Sub
 
+    ' Tab in the product goes on to the quantity, not into the detail grid (under Mono an empty grid
+    ' keeps Tab and Enter and throws when it loses the focus).
+    <Fact>
+    Public Sub OrdenDeTesteoYTesteo_TabDelProductoPasaALaCantidad()
+        Dim o As OrdenDeTesteo = Abrir(New OrdenDeTesteo), t As Testeo = Abrir(New Testeo)
+        o.SelectNextControl(o.txtProducto, True, True, True, False)
+        t.SelectNextControl(t.txtProducto, True, True, True, False)
+        Assert.Equal({"txtCantidad", "txtCantidad"}, {o.ActiveControl.Name, t.ActiveControl.Name})
+        o.Close() : t.Close()
+    End Sub
+
     <Fact>
     Public Sub Sucursal_GrabaNavegaYNoPerteneceASiMisma()
         Dim f As Sucursal = Abrir(New Sucursal)
