@@ -109,7 +109,7 @@ namespace TalnoTec
                 row["Campo25"] = fecha_hasta;
 
                 row["Campo14"] = moneda_informe;
-                row["Numero2"] = cotizacion;
+                row["Numero2"] = Convert.ToDecimal(cotizacion);
 
                 ds.Tables["Cabecera"].Rows.Add(row);
             }

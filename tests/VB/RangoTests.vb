@@ -48,4 +48,20 @@ Public Class RangoTests
             Consultar(borrar)
         End Try
     End Sub
+
+    ' Presupuestos › Movimiento in a currency whose rate of the day is 8000 (held as 8000,000000):
+    ' its header shows 8000.
+    <Fact>
+    Public Sub MovimientoPresupuestoShowsTheRateOfTheDayInItsHeader()
+        Consultar("DELETE FROM COTIZACION WHERE CODMONEDA = 9802 DELETE FROM MONEDA WHERE CODMONEDA = 9802")
+        Consultar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (9802, 'U9', 'DOLAR', 2, 0, 1)")
+        Consultar("INSERT INTO COTIZACION (FECHA, CODMONEDA, COTIZACION1VENTA, COTIZACION2VENTA, MONEDA1, MONEDA2, CODEMPRESA) VALUES (@P0, 9802, 8000, 1, 1, 9802, 1)", Today.ToString("dd/MM/yyyy"))
+        Dim pantalla As MovimientoPresupuesto = Abrir(New MovimientoPresupuesto)
+        Escribir(pantalla.Controls.OfType(Of TextBox)().First(), "U9")
+        Disparar(pantalla.cmdMostrar, "Click")
+        Dim visor As VerInformes = Application.OpenForms.OfType(Of VerInformes)().Last()
+        Dim datos As DataSet = CType(visor.MyCrystalReportViewer1.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument).DataSource
+        visor.Close() : pantalla.Close()
+        Assert.Equal(8000D, CDec(datos.Tables("Cabecera").Rows(0)("Numero2")))
+    End Sub
 End Class
