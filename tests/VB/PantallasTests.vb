@@ -289,6 +289,22 @@ Public Class PantallasTests
         Dim resultados As DataTable = Consultar("SELECT CANTIDAD, ESTADO, ISNULL(CODMOTIVO_FALLA, 0) FROM TESTEODETALLE_OBS WHERE CODTESTEO = @P0 ORDER BY LINEA", cod)
         Assert.Equal({"2 0 0", "1 1 950"}, resultados.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)) & " " & r(1) & " " & r(2)))
         Assert.False(IsDBNull(Consultar("SELECT FECHATESTEO FROM TESTEO WHERE CODTESTEO = @P0", cod).Rows(0)(0)))
+        ' Reopened, the failed line still shows its ESTADO 1.
+        t = Abrir(New Testeo)
+        t.cmdUltimo.PerformClick()
+        Assert.Equal({"0", "1"}, {t.dgDetalle(0, 4).ToString, t.dgDetalle(1, 4).ToString})
+        t.Close()
+    End Sub
+
+    ' Tab in the product goes on to the quantity, not into the detail grid (under Mono an empty grid
+    ' keeps Tab and Enter and throws when it loses the focus).
+    <Fact>
+    Public Sub OrdenDeTesteoYTesteo_TabDelProductoPasaALaCantidad()
+        Dim o As OrdenDeTesteo = Abrir(New OrdenDeTesteo), t As Testeo = Abrir(New Testeo)
+        o.SelectNextControl(o.txtProducto, True, True, True, False)
+        t.SelectNextControl(t.txtProducto, True, True, True, False)
+        Assert.Equal({"txtCantidad", "txtCantidad"}, {o.ActiveControl.Name, t.ActiveControl.Name})
+        o.Close() : t.Close()
     End Sub
 
     <Fact>
@@ -318,7 +334,17 @@ Public Class PantallasTests
         Escribir(f.TextBox3, "95")
         Assert.Equal("No puede pertenecer a la misma Sucursal", Aviso())
         Assert.Equal("", f.TextBox3.Text)
-        f.cmdCancelar.PerformClick()
+        ' Nor to itself; a refused parent is not saved, nor, after Nuevo, the parent shown before.
+        Escribir(f.TextBox3, "1")
+        Assert.Equal("No puede pertenecer a la misma Sucursal", Aviso())
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", Aviso())
+        f.cmdUltimo.PerformClick()
+        f.cmdNuevo.PerformClick()
+        Escribir(f.TextBox1, "96")
+        f.TextBox2.Text = "SUCURSAL SUR"
+        f.cmdGrabar.PerformClick()
         f.Close()
+        Assert.Equal({0, 0}, Consultar("SELECT ISNULL(CODSUCURSALPERTENECE, 0) FROM SUCURSAL WHERE NUMSUCURSAL IN ('1', '96') ORDER BY NUMSUCURSAL").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
     End Sub
 End Class
