@@ -192,7 +192,6 @@ Partial Class CierreOrdenTrabajo
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Cerrar Orden de Trabajo"
-        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         CType(Me.dgDetalle, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 

@@ -53,7 +53,8 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
     ''' <summary>
     ''' Reads ElriVo.xml from the executable's folder. Under configuration/Usuario, the key equal
     ''' to the form name holds "1" for maximized and anything else for normal. The keys
-    ''' name+"Color1" and name+"Color2" hold colour names that are read back with Color.FromName.
+    ''' name+"Color1" and name+"Color2" hold colour names that are read back with Color.FromName. The
+    ''' designer leaves the state Normal: Mono autoscales a form after maximizing it, past the window.
     ''' </summary>
     Private Sub Configuraciones()
         Dim program As System.Reflection.Assembly = GetExecutingAssembly()

@@ -27,6 +27,7 @@ Public Class PedidoMateriales
     End Sub
 
     Private Sub InitializeComponent()
+        ClientSize = New Size(672, 456)
         Tool1 = New ToolTip
         Dim filas() As String = {"Sucursal*", "Tipo de Comprobante*", "Fecha de Movimiento", "Orden Nº*", "Moneda*", "Cotización 1", "Cotización 2"}
         TextBox1 = New TextBox : TextBox2 = New TextBox : Fecha1 = New Fecha.Fecha : TextBox4 = New TextBox
@@ -69,7 +70,6 @@ Public Class PedidoMateriales
                                    "cmdPrimero", "<<", "cmdAnterior", "<", "cmdSiguiente", ">", "cmdUltimo", ">>", "cmdBuscar", "Buscar"})
         cmdNuevo = b(0) : cmdModificar = b(1) : cmdGrabar = b(2) : cmdCancelar = b(3) : cmdEliminar = b(4)
         cmdPrimero = b(5) : cmdAnterior = b(6) : cmdSiguiente = b(7) : cmdUltimo = b(8) : cmdBuscar = b(9)
-        ClientSize = New Size(672, 456)
         KeyPreview = True
         Name = "PedidoMateriales"
         Text = "Pedido de Materiales"

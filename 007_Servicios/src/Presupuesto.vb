@@ -22,6 +22,7 @@ Public Class Presupuesto
     End Sub
 
     Private Sub InitializeComponent()
+        ClientSize = New Size(672, 430)
         Dim filas() As String = {"Orden Nº*", "Fecha", "Sucursal", "Tipo de Comprobante", "Cliente", "Moneda / Cotización", "Totales"}
         TextBox1 = New TextBox With {.Name = "TextBox1", .Location = New Point(152, 15), .Size = New Size(90, 20), .TabIndex = 0}
         Label17 = New Label With {.Name = "Label17", .Location = New Point(248, 15), .Size = New Size(200, 20)}
@@ -45,12 +46,12 @@ Public Class Presupuesto
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells,
             .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right}
         Controls.AddRange(New Control() {TextBox1, Label17, Label16, lblEstado, dgDetalle})
+        lblEstado.BringToFront()
 
         Dim b() As Button = Botones({"cmdNuevo", "Nuevo", "cmdGrabar", "&Grabar", "cmdCancelar", "Cancelar", "cmdEliminar", "Eliminar", "cmdAnular", "Anular",
                                    "cmdImprimir", "Imprimir", "cmdPrimero", "<<", "cmdAnterior", "<", "cmdSiguiente", ">", "cmdUltimo", ">>", "cmdBuscar", "Buscar"})
         cmdNuevo = b(0) : cmdGrabar = b(1) : cmdCancelar = b(2) : cmdEliminar = b(3) : cmdAnular = b(4) : cmdImprimir = b(5)
         cmdPrimero = b(6) : cmdAnterior = b(7) : cmdSiguiente = b(8) : cmdUltimo = b(9) : cmdBuscar = b(10)
-        ClientSize = New Size(672, 430)
         KeyPreview = True
         Name = "Presupuesto"
         Text = "Presupuesto"

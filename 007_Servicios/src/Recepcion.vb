@@ -85,7 +85,8 @@ Public Class Recepcion
     ''' <summary>
     ''' Reads per-form settings from ElriVo.xml beside the executable: a key equal to the form name
     ''' with "1" for maximized, plus name+"Color1" and name+"Color2" holding color names. The file
-    ''' and its configuration/Usuario section must exist, because there is no handler here.
+    ''' and its configuration/Usuario section must exist, because there is no handler here. The
+    ''' designer leaves the state Normal: Mono autoscales a form after maximizing it, past the window.
     ''' </summary>
     Private Sub Configuraciones()
         Dim dir As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly

@@ -10,6 +10,7 @@ Public Class frmBuscador
     Friend WithEvents cmdAceptar As Button
     Friend WithEvents cmdCancelar As Button
     Private dv As DataView
+    Private encabezados As List(Of String)
 
     Public Elegida As DataRowView
 
@@ -18,6 +19,13 @@ Public Class frmBuscador
         Text = titulo
         dv = dt.DefaultView
         dgLista.DataSource = dv
+        Me.encabezados = encabezados
+    End Sub
+
+    ''' <summary>
+    ''' The columns are set up once the grid has made its own: Mono's makes them again with its window.
+    ''' </summary>
+    Private Sub frmBuscador_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         dgLista.Columns("CLAVE").Visible = False
         dgLista.Columns("NUMERO").HeaderText = "Número"
         dgLista.Columns("DESCRIPCION").HeaderText = "Descripción"
@@ -28,6 +36,7 @@ Public Class frmBuscador
     End Sub
 
     Private Sub InitializeComponent()
+        ClientSize = New Size(600, 373)
         txtBuscar = New TextBox With {.Name = "txtBuscar", .Location = New Point(8, 8), .Size = New Size(584, 20),
             .CharacterCasing = CharacterCasing.Upper, .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
         dgLista = New DataGridView With {.Name = "dgLista", .Location = New Point(8, 34), .Size = New Size(584, 300),
@@ -42,7 +51,6 @@ Public Class frmBuscador
         Controls.AddRange(New Control() {txtBuscar, dgLista, cmdAceptar, cmdCancelar})
         AcceptButton = cmdAceptar
         CancelButton = cmdCancelar
-        ClientSize = New Size(600, 373)
         StartPosition = FormStartPosition.CenterScreen
         MinimizeBox = False
         ShowInTaskbar = False

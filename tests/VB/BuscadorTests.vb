@@ -15,12 +15,14 @@ Public Class BuscadorTests
         Responder(Sub() Buscar_Tabla("TIPOCOMPROBANTE", "DESCOMPROBANTE", "CODCOMPROBANTE", "NUMTIPOCOMPRO", "Buscar Tipo de Comprobante", "", "", "", "", "", "", "", "", "", "", "", ""), respuesta)
     End Sub
 
-    ' Typing narrows the list to the rows holding the text; Down and Aceptar choose the second of them.
+    ' The list shows its titles without the key; typing narrows it to the rows holding the text, and
+    ' Down and Aceptar choose the second of them.
     <Fact>
     Public Sub ListFiltersAsTheUserTypesAndReturnsTheChosenRow()
-        Dim filas As New List(Of Integer)
+        Dim filas As New List(Of Integer), titulos As String = ""
         BuscarTipoComprobante(CType(Sub(f As Form)
                                         Dim lista = CType(f, frmBuscador)
+                                        titulos = String.Join(", ", lista.dgLista.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText))
                                         filas.Add(lista.dgLista.Rows.Count)
                                         lista.txtBuscar.Text = "MATERIALES"
                                         filas.Add(lista.dgLista.Rows.Count)
@@ -28,6 +30,7 @@ Public Class BuscadorTests
                                         lista.cmdAceptar.PerformClick()
                                     End Sub, Action(Of Form)))
 
+        Assert.Equal("Número, Descripción", titulos)
         Assert.Equal({7, 2}, filas)
         Assert.Equal(6L, Campo_clave_tablas)
         Assert.Equal("DM", Campo_numero_tablas)

@@ -136,6 +136,56 @@ Public Class MaterialesPresupuestoTests
         f.Close()
     End Sub
 
+    ' Opened from the menu of the shown main window, each of these screens keeps its enabled buttons
+    ' and input boxes inside its client area as the window shows it, as does the list of its Buscar,
+    ' and an annulled quotation shows ANULADO above the labels of its data.
+    <Fact>
+    Public Sub Pantallas_MuestranSusBotonesYCamposEnLaVentana()
+        Consultar("UPDATE PRESUPUESTOVENTAS SET ESTADO = 1 WHERE CODPRESUPUESTO = (SELECT CODPRESUPUESTO FROM OTCABECERA WHERE CODOT = @P0)", NuevaOrden(True)(1))
+        Global.Servicios.My.MyProject.Forms.MDIServicios = Nothing
+        Dim m As MDIServicios = Global.Servicios.My.MyProject.Forms.MDIServicios, nombres As New List(Of String)
+        m.Show()
+        Application.DoEvents()
+        Try
+            For Each item In {m.PedidoDeMaterialesToolStripMenuItem, m.PresupuestoToolStripMenuItem, m.RecepciónDeMercaderíasToolStripMenuItem,
+                              m.CerrarOrdenDeTrabajoToolStripMenuItem, m.ManoDeObraPorTécnicoToolStripMenuItem}
+                item.PerformClick()
+                Application.DoEvents()
+                Dim f As Form = m.ActiveMdiChild
+                nombres.AddRange(Fuera(f))
+                If TypeOf f Is Presupuesto Then
+                    Dim p As Presupuesto = f
+                    Responder(AddressOf p.cmdBuscar.PerformClick, New Action(Of Form)(Sub(lista)
+                                                                                       nombres.AddRange(Fuera(lista))
+                                                                                       lista.DialogResult = DialogResult.Cancel
+                                                                                   End Sub))
+                    Assert.Equal("ANULADO", p.lblEstado.Text)
+                    Assert.Same(p.lblEstado, p.GetChildAtPoint(p.lblEstado.Location + New Size(10, 10)))
+                End If
+                f.Close()
+            Next
+            Assert.Empty(nombres)
+        Finally
+            m.CerrarTodasToolStripMenuItem.PerformClick()
+            Global.Servicios.My.MyProject.Forms.MDIServicios = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>The enabled buttons and input boxes of f that lie outside its client area as the main window shows it.</summary>
+    Private Shared Function Fuera(ByVal f As Form) As List(Of String)
+        Dim area As Rectangle = f.ClientRectangle, nombres As New List(Of String), pendientes As New Queue(Of Control)(f.Controls.Cast(Of Control))
+        If f.IsMdiChild Then area.Intersect(f.RectangleToClient(f.Parent.RectangleToScreen(f.Parent.ClientRectangle)))
+        Do While pendientes.Count > 0
+            Dim c As Control = pendientes.Dequeue()
+            For Each hijo As Control In c.Controls
+                pendientes.Enqueue(hijo)
+            Next
+            If (TypeOf c Is ButtonBase OrElse TypeOf c Is TextBoxBase) AndAlso c.Visible AndAlso c.Enabled AndAlso
+               Not area.Contains(f.RectangleToClient(c.Parent.RectangleToScreen(c.Bounds))) Then nombres.Add(f.Name & "." & c.Name)
+        Loop
+        Return nombres
+    End Function
+
     ' Deleting a quotation frees its order, and Nuevo makes it again from that authorized order; an
     ' order that is not authorized gets none.
     <Fact>
