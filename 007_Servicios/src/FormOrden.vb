@@ -19,7 +19,7 @@ Public MustInherit Class FormOrden
     ''' </summary>
     Protected CargarDatos As Boolean = True
     Protected dtCodigo As New DataTable("CODIGO")
-    Protected dtDetalle As New DataTable("dtDetalle")
+    Protected WithEvents dtDetalle As New DataTable("dtDetalle")
 
     ''' <summary>
     ''' 0-based index of the line loaded from the grid for editing; -1 while a new line is typed.
@@ -241,6 +241,14 @@ Public MustInherit Class FormOrden
         form.Dispose()
         NuevaLinea()
         caja.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' Under Mono the read-only grid makes no row for the first line of an empty table (the move to
+    ''' that line fails in the grid before the list tells it of the line), so the list is read again.
+    ''' </summary>
+    Private Sub dtDetalle_RowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs) Handles dtDetalle.RowChanged
+        If e.Action = DataRowAction.Add AndAlso dtDetalle.Rows.Count = 1 Then CType(BindingContext(dtDetalle), CurrencyManager).Refresh()
     End Sub
 
     ''' <summary>

@@ -106,8 +106,8 @@ Public Class OrdenTrabajoFormTests
         frm.Close()
     End Sub
 
-    ' The labour of a technician is entered on an order, saved and read back with its hours, amounts
-    ' and states, and deleted when the user confirms.
+    ' The labour of a technician is entered on an order (each line shows in the grid as it is added),
+    ' saved and read back with its hours, amounts and states, and deleted when the user confirms.
     <Fact>
     Public Sub ManoDeObraSeGrabaYEliminaEnSuPantalla()
         Dim ot As New SentOrdenTrabajo.OrdenTrabajo, esn As String = Guid.NewGuid.ToString("N").Substring(0, 12)
@@ -128,6 +128,7 @@ Public Class OrdenTrabajoFormTests
             frm.chkEstado.Checked = linea.Item2
             Escribir(frm.txtFecha, "12/12/2026")
             Intro(frm.txtFecha)
+            Assert.Equal(CType(frm.dgDetalle.DataSource, DataTable).Rows.Count, frm.dgDetalle.VisibleRowCount)
         Next
         frm.cmdGrabar.PerformClick()
 
