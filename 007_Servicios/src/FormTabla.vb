@@ -331,7 +331,7 @@ Public Class FormTabla
 #End Region
 
 #Region "Datos"
-    Private Function Filtro() As String
+    Protected Function Filtro() As String
         Return Clave & " = @CLAVE" & If(Compuesta, " AND " & Numero & " = @NUMERO", "") & If(PorEmpresa, " AND CODEMPRESA = @EMP", "")
     End Function
 
@@ -367,7 +367,7 @@ Public Class FormTabla
     ''' <summary>
     ''' Runs the change and its audit row (alta, modificacion, baja) in one transaction.
     ''' </summary>
-    Private Function Cambiar(ByVal sql As String, ByVal alta As Integer, ByVal modificacion As Integer, ByVal baja As Integer) As Boolean
+    Protected Function Cambiar(ByVal sql As String, ByVal alta As Integer, ByVal modificacion As Integer, ByVal baja As Integer) As Boolean
         Dim ser As New BD.ABD
         Dim sqlc As New SqlConnection
         ser.Abrir(sqlc)

@@ -69,6 +69,14 @@ Public Class Producto
                 " SELECT @CODIGO, CODSUCURSAL, 0, @USU, @EMP, GETDATE() FROM SUCURSAL WHERE CODEMPRESA = @EMP"
         End If
     End Function
+
+    ''' <summary>
+    ''' Its prices and stock rows go with it, so that a new product that takes its key again
+    ''' (MAX + 1) starts without them.
+    ''' </summary>
+    Protected Overrides Function Eliminar() As Boolean
+        Return Cambiar("DELETE FROM PRECIO WHERE CODPRODUCTO = @CLAVE DELETE FROM PRODUCTOSUCURSAL WHERE CODPRODUCTO = @CLAVE DELETE FROM PRODUCTOS WHERE " & Filtro(), 0, 0, 1)
+    End Function
 End Class
 
 Public Class Tecnico

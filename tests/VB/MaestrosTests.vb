@@ -110,7 +110,7 @@ Public Class MaestrosTests
         Assert.Equal(1, Consultar("SELECT COUNT(*) FROM PRODUCTOS WHERE CODPRODUCTO = @P0", codigo).Rows(0)(0))
         Responder(Sub() f.cmdEliminar.PerformClick(), DialogResult.Yes)
         Assert.Equal("Registro Eliminado", Aviso())
-        Assert.Equal(0, Consultar("SELECT COUNT(*) FROM PRODUCTOS WHERE CODPRODUCTO = @P0", codigo).Rows(0)(0))
+        Assert.Equal(0, Consultar("SELECT (SELECT COUNT(*) FROM PRODUCTOS WHERE CODPRODUCTO = @P0) + (SELECT COUNT(*) FROM PRECIO WHERE CODPRODUCTO = @P0) + (SELECT COUNT(*) FROM PRODUCTOSUCURSAL WHERE CODPRODUCTO = @P0)", codigo).Rows(0)(0))
         Assert.Equal({"1 0 0", "0 1 0", "0 0 1"}, Auditoria("Producto", "P960"))
         f.Close()
     End Sub
