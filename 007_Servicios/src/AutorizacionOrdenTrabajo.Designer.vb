@@ -98,6 +98,7 @@ Partial Class AutorizacionOrdenTrabajo
         Me.dgDetalle.Name = "dgDetalle"
         Me.dgDetalle.Size = New System.Drawing.Size(679, 328)
         Me.dgDetalle.TabIndex = 522
+        Me.dgDetalle.TabStop = False
         '
         'BottomRightColor
         '

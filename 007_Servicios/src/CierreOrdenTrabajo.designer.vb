@@ -161,6 +161,7 @@ Partial Class CierreOrdenTrabajo
         Me.dgDetalle.Name = "dgDetalle"
         Me.dgDetalle.Size = New System.Drawing.Size(759, 376)
         Me.dgDetalle.TabIndex = 532
+        Me.dgDetalle.TabStop = False
         '
         'TextBox4
         '

@@ -501,6 +501,7 @@ Partial Class DevolucionMateriales
         Me.dgDetalle.ReadOnly = True
         Me.dgDetalle.Size = New System.Drawing.Size(648, 224)
         Me.dgDetalle.TabIndex = 544
+        Me.dgDetalle.TabStop = False
         '
         'TxtMoneda1
         '

@@ -91,7 +91,7 @@ Public MustInherit Class FormOrden
         cmdBuscar = Boton("cmdBuscar", "&Buscar", 246)
         cmdVolcar = New Button With {.Name = "cmdVolcar", .Text = "Agregar", .Location = New Point(680, yLinea), .Size = New Size(76, 24), .FlatStyle = FlatStyle.Popup}
         cmdBorrar = New Button With {.Name = "cmdBorrar", .Text = "Quitar", .Location = New Point(760, yLinea), .Size = New Size(76, 24), .FlatStyle = FlatStyle.Popup}
-        dgDetalle = New DataGrid With {.Name = "dgDetalle", .Location = New Point(8, yGrilla), .Size = New Size(956, alto - 10 - yGrilla), .ReadOnly = True, .CaptionVisible = False,
+        dgDetalle = New DataGrid With {.Name = "dgDetalle", .Location = New Point(8, yGrilla), .Size = New Size(956, alto - 10 - yGrilla), .ReadOnly = True, .CaptionVisible = False, .TabStop = False,
             .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right}
     End Sub
 

@@ -542,7 +542,7 @@ Partial Public Class OrdenTrabajoSolucion
         If TextBox6.Tag > 0 Then
             Dim CantidadStock As Integer
             CantidadStock = Principal.funcion.Descripcion_Tabla2("CANTIDAD", "PRODUCTOSUCURSAL", "CODSUCURSAL = " & TextBox1.Tag & " AND CODPRODUCTO", TextBox6.Tag).Replace(".", ",")
-            If TxtMoneda4.Text > CantidadStock Then
+            If IsNumeric(TxtMoneda4.Text) AndAlso TxtMoneda4.Text > CantidadStock Then
                 Mensaje("La cantidad supera el stock actual, favor verifique")
                 TxtMoneda4.Focus()
             End If

@@ -475,6 +475,7 @@ Partial Class OrdenTrabajoSolucion
         Me.dgDetalle.Name = "dgDetalle"
         Me.dgDetalle.Size = New System.Drawing.Size(832, 180)
         Me.dgDetalle.TabIndex = 32
+        Me.dgDetalle.TabStop = False
         Me.dgDetalle.DataMember = ""
         Me.dgDetalle.ReadOnly = True
         Me.dgDetalle.CaptionVisible = False

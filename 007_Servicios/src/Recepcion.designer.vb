@@ -590,6 +590,7 @@
         Me.dgDetalle.ReadOnly = True
         Me.dgDetalle.Size = New System.Drawing.Size(807, 256)
         Me.dgDetalle.TabIndex = 552
+        Me.dgDetalle.TabStop = False
         '
         'lblProducto
         '

@@ -945,7 +945,7 @@ Public Class Sucursal
             Dim repo As String = InputBox("Ingrese el orden del reporte" & vbCrLf & "1 Orden Alfabético" & vbCrLf & "2 Orden Numerico")
 
 
-            If repo = 2 Then
+            If Val(repo) = 2 Then
                 tipo = 1
             Else
                 tipo = 0

@@ -110,6 +110,23 @@ Public Class PantallasTests
         Assert.Equal(2200D, CDec(Consultar("SELECT TOTALOT FROM OTCABECERA WHERE CODOT = @P0", o(1)).Rows(0)(0)))
     End Sub
 
+    ' An emptied quantity lets the product's line go on to its price (the comparison with the stock
+    ' passes the empty box), where adding the line answers "Ingrese una cantidad"; the lines stay.
+    <Fact>
+    Public Sub OrdenTrabajoSolucion_CantidadVaciaPideUnaCantidadYConservaLasLineas()
+        Dim o As Long() = NuevaOrden(True)
+        Dim f As OrdenTrabajoSolucion = Abrir(New OrdenTrabajoSolucion With {.codOrdenTrabajo = o(1)})
+        Responder(AddressOf f.cmdModificar.PerformClick, DialogResult.Yes)
+        Escribir(f.TxtProducto, "P951")
+        f.TxtMoneda4.Text = ""
+        Intro(f.TxtMoneda4)
+        Disparar(f.TxtMoneda4, "Validated")
+        Intro(f.TxtMoneda1)
+        Assert.Equal("Ingrese una cantidad", f.WinPopup1.WinPopupMensaje)
+        Assert.Equal(1, CType(f.dgDetalle.DataSource, DataTable).Rows.Count)
+        f.Close()
+    End Sub
+
     ' On the seed's price list, client type, family and brand: a client and a product made in their
     ' screens as the menu opens them go into a solution line with the list's price (1.000 with IVA),
     ' and the order is listed by Informes › OT › Por Fecha.
@@ -299,12 +316,13 @@ Public Class PantallasTests
     ' Tab in the product goes on to the quantity, not into the detail grid (under Mono an empty grid
     ' keeps Tab and Enter and throws when it loses the focus).
     <Fact>
-    Public Sub OrdenDeTesteoYTesteo_TabDelProductoPasaALaCantidad()
-        Dim o As OrdenDeTesteo = Abrir(New OrdenDeTesteo), t As Testeo = Abrir(New Testeo)
+    Public Sub RecepcionOrdenDeTesteoYTesteo_TabDelProductoPasaALaCantidad()
+        Dim o As OrdenDeTesteo = Abrir(New OrdenDeTesteo), t As Testeo = Abrir(New Testeo), r As Recepcion = Abrir(New Recepcion)
         o.SelectNextControl(o.txtProducto, True, True, True, False)
         t.SelectNextControl(t.txtProducto, True, True, True, False)
-        Assert.Equal({"txtCantidad", "txtCantidad"}, {o.ActiveControl.Name, t.ActiveControl.Name})
-        o.Close() : t.Close()
+        r.SelectNextControl(r.txtProducto, True, True, True, False)
+        Assert.Equal({"txtCantidad", "txtCantidad", "txtCantidad"}, {o.ActiveControl.Name, t.ActiveControl.Name, r.ActiveControl.Name})
+        o.Close() : t.Close() : r.Close()
     End Sub
 
     <Fact>
