@@ -554,7 +554,7 @@ Public Class Sucursal
         ' A zone code of 0 or an empty one means no zone. The selection is then cleared instead of
         ' keeping the previous branch's zone.
         If Val(FlatComboBox1.Tag) <> 0 Then
-            FlatComboBox1.SelectedValue = Val(FlatComboBox1.Tag)
+            FlatComboBox1.SelectedValue = CInt(FlatComboBox1.Tag)
         Else
             FlatComboBox1.SelectedIndex = -1
         End If
@@ -579,7 +579,7 @@ Public Class Sucursal
         TextBox5.DataBindings.Add(New Binding("Text", dtDescripcion, "TELEFONO"))
         FlatComboBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODZONA"))
         If Val(FlatComboBox1.Tag) <> 0 Then
-            FlatComboBox1.SelectedValue = Val(FlatComboBox1.Tag)
+            FlatComboBox1.SelectedValue = CInt(FlatComboBox1.Tag)
         Else
             FlatComboBox1.SelectedIndex = -1
         End If

@@ -63,10 +63,11 @@ Public Class WinPopup
 
     Private Sub Mostrar()
         tmrGosth.Stop()
-        If altura > 0 Then Height = altura
+        If altura > 0 Then SetBounds(Left, Bottom - altura, Width, altura)
         altura = Height
         Visible = True
         BringToFront()
+        tmrMostrar.Stop()
         tmrMostrar.Enabled = WinPopupAutoHide
     End Sub
 
@@ -77,11 +78,11 @@ Public Class WinPopup
 
     Private Sub tmrGosth_Tick(sender As Object, e As EventArgs) Handles tmrGosth.Tick
         If Height > 10 Then
-            Top += 10 : Height -= 10
+            SetBounds(Left, Top + 10, Width, Height - 10)
         Else
             tmrGosth.Stop()
             Visible = False
-            Top -= altura - Height : Height = altura
+            SetBounds(Left, Bottom - altura, Width, altura)
         End If
     End Sub
 End Class

@@ -8,6 +8,8 @@ Option Strict Off
 ''' </summary>
 Public Class PedidoMateriales
     Private Const Modulo As String = "Pedido de Materiales"
+    ' An order carries the technician assigned to its work order.
+    Private Const Tecnico As String = "(SELECT CODTECNICOASIGNADO FROM OTCABECERA WHERE CODOT = @CODOT)"
     Private objFuncion As New Global.Funcion.Funcion()
     Private objAuditoria As New Global.SentAuditoria.Auditoria()
     Private ser As New Global.BD.ABD
@@ -32,9 +34,9 @@ Public Class PedidoMateriales
                       "SET @NUMERO = (SELECT ISNULL(D.ULTIMO+1,1) FROM DETPC D " &
                                      "WHERE D.CODEMPRESA = @CODEMPRESA AND D.CODSUCURSAL = @CODSUCURSAL " &
                                        "AND D.IP = @IP AND D.CODCOMPROBANTE = @CODCOMPROBANTE) " &
-                      "INSERT INTO OTPEDIDOCABECERA(CODOTPEDIDO, NUMOTPEDIDO, CODOT, CODCOMPROBANTE, CODSUCURSAL, FECHAMOV, " &
+                      "INSERT INTO OTPEDIDOCABECERA(CODOTPEDIDO, NUMOTPEDIDO, CODOT, CODCOMPROBANTE, CODSUCURSAL, CODTECNICO, FECHAMOV, " &
                              "CODMONEDA, COTIZACION1, COTIZACION2, OBSERVACION, CODUSUARIO, CODEMPRESA, FECGRA) " &
-                      "VALUES(@CODIGO, @NUMERO, @CODOT, @CODCOMPROBANTE, @CODSUCURSAL, @FECHAMOV, " &
+                      "VALUES(@CODIGO, @NUMERO, @CODOT, @CODCOMPROBANTE, @CODSUCURSAL, " & Tecnico & ", @FECHAMOV, " &
                              "@CODMONEDA, @COTIZACION1, @COTIZACION2, @OBSERVACION, @CODUSUARIO, @CODEMPRESA, GETDATE()) " & vbNewLine &
                       Lineas(detalle, codUsuario, codEmpresa) &
                       "UPDATE DETPC SET ULTIMO = @NUMERO " &
@@ -61,7 +63,7 @@ Public Class PedidoMateriales
                               codEmpresa As Int64, observacion As String) As Boolean
         Return Transaccion("ModificarPedido", codComprobante, codOT, codSucursal, fechaMovimiento, detalle, 0, 1, 0, codUsuario, codEmpresa, observacion, numero,
             Sub()
-                cmd.CommandText = "UPDATE OTPEDIDOCABECERA SET FECHAMOV = @FECHAMOV, CODOT = @CODOT, CODMONEDA = @CODMONEDA, " &
+                cmd.CommandText = "UPDATE OTPEDIDOCABECERA SET FECHAMOV = @FECHAMOV, CODOT = @CODOT, CODTECNICO = " & Tecnico & ", CODMONEDA = @CODMONEDA, " &
                              "COTIZACION1 = @COTIZACION1, COTIZACION2 = @COTIZACION2, OBSERVACION = @OBSERVACION, CODUSUARIO = @CODUSUARIO " &
                        "WHERE CODOTPEDIDO = @CODIGO " & vbNewLine &
                       "DELETE FROM OTPEDIDODETALLE WHERE CODOTPEDIDO = @CODIGO " & vbNewLine &

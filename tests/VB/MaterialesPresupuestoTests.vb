@@ -33,9 +33,10 @@ Public Class MaterialesPresupuestoTests
 
     ''' <summary>
     ''' A new work order of client 960 with the given ESN (its number, then its key), solved with two
-    ''' units of M960 at 1.100 and authorized (which makes its quotation) when asked.
+    ''' units of M960 at 1.100 on the given rate of the day and authorized (which makes its
+    ''' quotation) when asked.
     ''' </summary>
-    Private Shared Function NuevaOrden(ByVal autorizada As Boolean, Optional ByVal esn As String = Nothing) As Long()
+    Private Shared Function NuevaOrden(ByVal autorizada As Boolean, Optional ByVal esn As String = Nothing, Optional ByVal cotizacion As Decimal = 1D) As Long()
         Dim ot As New SentOrdenTrabajo.OrdenTrabajo, problemas As New DataTable, solucion As New DataTable
         esn = If(esn, Guid.NewGuid.ToString("N").Substring(0, 12))
         problemas.Columns.Add("DESCRIPCION") : problemas.Rows.Add("NO CARGA")
@@ -46,7 +47,7 @@ Public Class MaterialesPresupuestoTests
                 solucion.Columns.Add(c)
             Next
             solucion.Rows.Add("CAMBIO DE CABLE", "960", "1", "1.100", "2", "10")
-            Assert.True(ot.InsertarSolucion(orden("CODOT"), "1", 2, solucion, Hoy, Hoy, 960, 960, 1, 1, 1, "2200", Hoy, "SE CAMBIA EL CABLE", 960, 1D, 1D))
+            Assert.True(ot.InsertarSolucion(orden("CODOT"), "1", 2, solucion, Hoy, Hoy, 960, 960, 1, 1, 1, "2200", Hoy, "SE CAMBIA EL CABLE", 960, cotizacion, 1D))
             Dim autorizar As DataTable = ot.DsRecorrerAutorizacion(orden("CODOT"))
             autorizar.Rows(0)("AUTORIZADO") = 1
             Assert.True(ot.Autorizacion(autorizar, 960, 1, 1))
@@ -108,6 +109,50 @@ Public Class MaterialesPresupuestoTests
         Assert.Equal("Este registro no puede ser eliminado por que tiene devoluciones", Aviso())
         Assert.Equal(1, Consultar("SELECT CODOTPEDIDO FROM OTPEDIDOCABECERA WHERE CODOTPEDIDO = @P0", pedido).Rows.Count)
         f.Close()
+    End Sub
+
+    ' A material order carries the technician of its work order, by whom Informes › Materiales ›
+    ' Pedido Movimiento selects and shows it.
+    <Fact>
+    Public Sub PedidoMateriales_LlevaElTecnicoDeSuOrdenAlInforme()
+        Dim orden() As Long = NuevaOrden(False)
+        Dim f As PedidoMateriales = Abrir(New PedidoMateriales)
+        f.cmdNuevo.PerformClick()
+        Escribir(f.TextBox2, "PM")
+        Dim numero As String = f.Label16.Text
+        Escribir(f.TextBox4, CStr(orden(0)))
+        f.TxtMoneda1.TextoSQL(1D) : f.TxtMoneda2.TextoSQL(1D)
+        Escribir(f.TextBox6, "M960")
+        Escribir(f.TxtMoneda3, "1")
+        Intro(f.TxtMoneda3)
+        f.cmdGrabar.PerformClick()
+        f.Close()
+        Dim r As MovimientoPedidoMateriales = Abrir(New MovimientoPedidoMateriales)
+        Dim cajas As List(Of TextBox) = r.Controls.OfType(Of TextBox)().ToList()
+        Escribir(cajas(4), "T960") : Escribir(cajas(5), "T960")
+        Disparar(r.cmdMostrar, "Click")
+        Dim visor As VerInformes = Application.OpenForms.OfType(Of VerInformes)().Last()
+        Dim datos As DataSet = CType(visor.MyCrystalReportViewer1.ReportSource, ReportDocument).DataSource
+        visor.Close() : r.Close()
+        Assert.Equal({"TECNICO MATERIALES"}, datos.Tables("Detalle").Rows.Cast(Of DataRow).Where(Function(d) CStr(d("Campo7")) = numero).Select(Function(d) CStr(d("Campo9"))))
+    End Sub
+
+    ' A quotation in guaraníes (2.200) of an order whose rate of the day is the dollar's 7.350:
+    ' Presupuestos › Movimiento in dollars shows it as 2.200 / 7.350 = 0,30.
+    <Fact>
+    Public Sub Presupuesto_EnGuaraniesSeInformaEnDolaresConLaCotizacionDelDolar()
+        Consultar("DELETE FROM COTIZACION WHERE CODMONEDA = 9803 DELETE FROM MONEDA WHERE CODMONEDA = 9803")
+        Consultar("INSERT INTO MONEDA (CODMONEDA, NUMMONEDA, DESMONEDA, DECIMALES, PRIORIDAD, CODEMPRESA) VALUES (9803, 'U8', 'DOLAR', 2, 0, 1)")
+        Consultar("INSERT INTO COTIZACION (FECHA, CODMONEDA, COTIZACION1VENTA, COTIZACION2VENTA, MONEDA1, MONEDA2, CODEMPRESA) VALUES (@P0, 9803, 7350, 1, 1, 9803, 1)", Hoy)
+        Dim orden() As Long = NuevaOrden(True, cotizacion:=7350D)
+        Dim numero As String = CStr(Consultar("SELECT PV.NUMPRESUPUESTO FROM PRESUPUESTOVENTAS PV INNER JOIN OTCABECERA OT ON OT.CODPRESUPUESTO = PV.CODPRESUPUESTO WHERE OT.CODOT = @P0", orden(1)).Rows(0)(0))
+        Dim r As MovimientoPresupuesto = Abrir(New MovimientoPresupuesto)
+        Escribir(r.Controls.OfType(Of TextBox)().First(), "U8")
+        Disparar(r.cmdMostrar, "Click")
+        Dim visor As VerInformes = Application.OpenForms.OfType(Of VerInformes)().Last()
+        Dim datos As DataSet = CType(visor.MyCrystalReportViewer1.ReportSource, ReportDocument).DataSource
+        visor.Close() : r.Close()
+        Assert.Equal({0.3D}, datos.Tables("Detalle").Rows.Cast(Of DataRow).Where(Function(d) CStr(d("Campo4")) = numero).Select(Function(d) CDec(d("Numero6"))))
     End Sub
 
     ' The quotation that authorizing an order makes is shown with its order, client, lines and

@@ -24,7 +24,11 @@ Public Class PantallasTests
                 "INSERT INTO PRODUCTOS(CODPRODUCTO, CODIGOBARRA, DESPRODUCTO, CODIVA, CODFAMILIA, CODMONEDA, ACTUALIZARSTOCK, PRODUCTOACTIVO, ULTIMOCOSTO, COSTOPP, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, 'P951', 'CONTROL REMOTO', 1, 950, 1, 1, 1, 50, 45, 1, 1, GETDATE())",
                 "INSERT INTO PRECIO(CODPRODUCTO, CODLISTA, CODTIPOCLIENTE, CODMONEDA, PRECIOVENTA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, 950, 950, 1, 1000, 1, 1, GETDATE())",
                 "INSERT INTO PRODUCTOSUCURSAL(CODPRODUCTO, CODSUCURSAL, CANTIDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, 1, 9, 1, 1, GETDATE())",
-                "INSERT INTO MOTIVO_FALLA(CODMOTIVO_FALLA, NUMMOTIVO_FALLA, DESMOTIVO_FALLA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, 'F950', 'SIN IMAGEN', 1, 1, GETDATE())"}
+                "INSERT INTO MOTIVO_FALLA(CODMOTIVO_FALLA, NUMMOTIVO_FALLA, DESMOTIVO_FALLA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, 'F950', 'SIN IMAGEN', 1, 1, GETDATE())",
+                "INSERT INTO PAIS(CODPAIS, NUMPAIS, DESPAIS, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 'PARAGUAY', 1, 1, GETDATE())",
+                "INSERT INTO DEPARTAMENTO(CODDEPARTAMENTO, NUMDEPARTAMENTO, CODPAIS, DESDEPARTAMENTO, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 950, 'CENTRAL', 1, 1, GETDATE())",
+                "INSERT INTO CIUDAD(CODCIUDAD, NUMCIUDAD, CODDEPARTAMENTO, DESCIUDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 950, 'LUQUE', 1, 1, GETDATE())",
+                "INSERT INTO ZONA(CODZONA, NUMZONA, DESZONA, CODCIUDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 'ESTE', 950, 1, 1, GETDATE())"}
                 Consultar(sql)
             Next
             ' The rate of the day, which a return of materials takes.
@@ -364,5 +368,23 @@ Public Class PantallasTests
         f.cmdGrabar.PerformClick()
         f.Close()
         Assert.Equal({0, 0}, Consultar("SELECT ISNULL(CODSUCURSALPERTENECE, 0) FROM SUCURSAL WHERE NUMSUCURSAL IN ('1', '96') ORDER BY NUMSUCURSAL").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
+    End Sub
+
+    ' A branch saved with a zone shows that zone, and Modificar + Grabar Mod. keeps it.
+    <Fact>
+    Public Sub Sucursal_MuestraSuZonaYModificadaLaConserva()
+        Dim f As Sucursal = Abrir(New Sucursal)
+        f.cmdNuevo.PerformClick()
+        Escribir(f.TextBox1, "97")
+        f.TextBox2.Text = "SUCURSAL ESTE"
+        f.FlatComboBox1.SelectedValue = 950
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro guardado correctamente", Aviso())
+        Assert.Equal({"97", "950"}, {f.TextBox1.Text, CStr(f.FlatComboBox1.SelectedValue)})
+        f.cmdModificar.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", Aviso())
+        f.Close()
+        Assert.Equal(950, CInt(Consultar("SELECT CODZONA FROM SUCURSAL WHERE NUMSUCURSAL = '97'").Rows(0)(0)))
     End Sub
 End Class
