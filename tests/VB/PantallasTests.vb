@@ -186,6 +186,8 @@ Public Class PantallasTests
         For Each hija As Form In m.MdiChildren
             hija.Close()
         Next
+        ' The window goes with the test, so that the start (StartTests) runs its own.
+        Global.Servicios.My.MyProject.Forms.MDIServicios = Nothing
     End Sub
 
     <Fact>
