@@ -462,7 +462,9 @@ Partial Public Class OrdenTrabajoSolucion
             Return
         End If
         ' Rates are re-read just before saving so the values sent match the date in Fecha1.
+        ' Without them MonedaCotizacion has asked for the rate, and nothing is saved.
         MonedaCotizacion()
+        If cotizacion1.Text.Length = 0 Or cotizacion2.Text.Length = 0 Then Return
         If cmdGrabar.Text = "&Grabar Mod." Then
             If sentOrdenTrabajo.InsertarSolucion(Val(Me.Tag), Label16.Text, Val(TextBox2.Tag), dtDetalleSolucion, Fecha1.FechaCadena, Fecha2.FechaCadena, Val(TextBox7.Tag), Val(TextBox4.Tag), Val(TextBox1.Tag), UsuCodigo, EmpCodigo, TxtMoneda3.TxtMonedaBase, Fecha5.FechaCadena, TextBox16.Text.Trim, TextBox15.Tag, cotizacion1.Text, cotizacion2.Text) Then
                 Mensaje("Registro Modificado")

@@ -29,6 +29,8 @@ Module Principal
 
     Sub Main()
         Application.EnableVisualStyles()
+        ' An exception in a screen's event shows its message, and the program goes on.
+        AddHandler Application.ThreadException, Sub(sender, e) Mensaje(e.Exception.Message)
         IniciarSesion()
         Application.Run(MDIServicios)
     End Sub

@@ -553,9 +553,11 @@ Public Class Sucursal
         FlatComboBox1.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODZONA"))
         ' A zone code of 0 or an empty one means no zone. The selection is then cleared instead of
         ' keeping the previous branch's zone.
+        ' Twice, since on a bound ComboBox the first -1 may only move to the first zone.
         If Val(FlatComboBox1.Tag) <> 0 Then
             FlatComboBox1.SelectedValue = CInt(FlatComboBox1.Tag)
         Else
+            FlatComboBox1.SelectedIndex = -1
             FlatComboBox1.SelectedIndex = -1
         End If
         TextBox3.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODSUCURSALPERTENECE"))
@@ -581,6 +583,7 @@ Public Class Sucursal
         If Val(FlatComboBox1.Tag) <> 0 Then
             FlatComboBox1.SelectedValue = CInt(FlatComboBox1.Tag)
         Else
+            FlatComboBox1.SelectedIndex = -1
             FlatComboBox1.SelectedIndex = -1
         End If
         TextBox3.DataBindings.Add(New Binding("Tag", dtDescripcion, "CODSUCURSALPERTENECE"))

@@ -28,7 +28,8 @@ Public Class PantallasTests
                 "INSERT INTO PAIS(CODPAIS, NUMPAIS, DESPAIS, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 'PARAGUAY', 1, 1, GETDATE())",
                 "INSERT INTO DEPARTAMENTO(CODDEPARTAMENTO, NUMDEPARTAMENTO, CODPAIS, DESDEPARTAMENTO, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 950, 'CENTRAL', 1, 1, GETDATE())",
                 "INSERT INTO CIUDAD(CODCIUDAD, NUMCIUDAD, CODDEPARTAMENTO, DESCIUDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 950, 'LUQUE', 1, 1, GETDATE())",
-                "INSERT INTO ZONA(CODZONA, NUMZONA, DESZONA, CODCIUDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 'ESTE', 950, 1, 1, GETDATE())"}
+                "INSERT INTO ZONA(CODZONA, NUMZONA, DESZONA, CODCIUDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 'ESTE', 950, 1, 1, GETDATE())",
+                "INSERT INTO ZONA(CODZONA, NUMZONA, DESZONA, CODCIUDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, '951', 'OESTE', 950, 1, 1, GETDATE())"}
                 Consultar(sql)
             Next
             ' The rate of the day, which a return of materials takes.
@@ -129,6 +130,28 @@ Public Class PantallasTests
         Assert.Equal("Ingrese una cantidad", f.WinPopup1.WinPopupMensaje)
         Assert.Equal(1, CType(f.dgDetalle.DataSource, DataTable).Rows.Count)
         f.Close()
+    End Sub
+
+    ' On a date with no rate Grabar asks for one, saves nothing and keeps the lines; once the date
+    ' has its rate, Grabar saves them.
+    <Fact>
+    Public Sub OrdenTrabajoSolucion_SinCotizacionDeLaFechaNoGrabaHastaQueSeCargue()
+        Dim o As Long() = NuevaOrden(False), fecha As New Date(2021, 2, 1)
+        Consultar("UPDATE OTCABECERA SET FECHAMOVIMIENTO = @P0 WHERE CODOT = @P1", fecha, o(1))
+        Dim f As OrdenTrabajoSolucion = Abrir(New OrdenTrabajoSolucion With {.codOrdenTrabajo = o(1)})
+        f.cmdModificar.PerformClick()
+        f.Fecha5.Text = Hoy()
+        Escribir(f.TxtProducto, "P951")
+        f.TxtMoneda4.Text = "2"
+        Intro(f.TxtMoneda1)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("No existe una cotización cargada para la fecha 01/02/2021 , por favor ingrese una", f.WinPopup1.WinPopupMensaje)
+        Assert.Equal({"&Grabar Mod.", "1", "0"}, {f.cmdGrabar.Text, CStr(CType(f.dgDetalle.DataSource, DataTable).Rows.Count), CStr(New SentOrdenTrabajo.OrdenTrabajo().DsRecorrerSolucion(o(1)).Rows.Count)})
+        Consultar("INSERT INTO COTIZACION(FECHA, CODMONEDA, COTIZACION1VENTA, COTIZACION2VENTA, MONEDA1, MONEDA2, CODEMPRESA, CODUSUARIO, FECGRA) VALUES(@P0, 1, 1, 1, 1, 1, 1, 1, GETDATE())", fecha)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", f.WinPopup1.WinPopupMensaje)
+        f.Close()
+        Assert.Equal(1, New SentOrdenTrabajo.OrdenTrabajo().DsRecorrerSolucion(o(1)).Rows.Count)
     End Sub
 
     ' On the seed's price list, client type, family and brand: a client and a product made in their
@@ -372,21 +395,29 @@ Public Class PantallasTests
         Assert.Equal({0, 0}, Consultar("SELECT ISNULL(CODSUCURSALPERTENECE, 0) FROM SUCURSAL WHERE NUMSUCURSAL IN ('1', '96') ORDER BY NUMSUCURSAL").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))))
     End Sub
 
-    ' A branch saved with a zone shows that zone, and Modificar + Grabar Mod. keeps it.
+    ' A branch saved with a zone (not the first of the list) shows that zone, and Modificar + Grabar
+    ' Mod. keeps it; the branch without zone shown after it shows none, and keeps none.
     <Fact>
     Public Sub Sucursal_MuestraSuZonaYModificadaLaConserva()
         Dim f As Sucursal = Abrir(New Sucursal)
         f.cmdNuevo.PerformClick()
         Escribir(f.TextBox1, "97")
-        f.TextBox2.Text = "SUCURSAL ESTE"
-        f.FlatComboBox1.SelectedValue = 950
+        f.TextBox2.Text = "SUCURSAL OESTE"
+        f.FlatComboBox1.SelectedValue = 951
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", Aviso())
-        Assert.Equal({"97", "950"}, {f.TextBox1.Text, CStr(f.FlatComboBox1.SelectedValue)})
+        Assert.Equal({"97", "951"}, {f.TextBox1.Text, CStr(f.FlatComboBox1.SelectedValue)})
+        f.cmdPrimero.PerformClick()
+        Assert.Equal(-1, f.FlatComboBox1.SelectedIndex)
+        f.cmdModificar.PerformClick()
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", Aviso())
+        f.cmdUltimo.PerformClick()
         f.cmdModificar.PerformClick()
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro Modificado", Aviso())
         f.Close()
-        Assert.Equal(950, CInt(Consultar("SELECT CODZONA FROM SUCURSAL WHERE NUMSUCURSAL = '97'").Rows(0)(0)))
+        Assert.Equal(951, CInt(Consultar("SELECT CODZONA FROM SUCURSAL WHERE NUMSUCURSAL = '97'").Rows(0)(0)))
+        Assert.True(IsDBNull(Consultar("SELECT CODZONA FROM SUCURSAL WHERE NUMSUCURSAL = '1'").Rows(0)(0)))
     End Sub
 End Class

@@ -2,10 +2,11 @@ Imports Servicios
 
 Public Class StartTests
 
-    ' The start (Sub Main) runs the main window maximized, with every menu item it declares in its menu.
+    ' The start (Sub Main) runs the main window maximized, with every menu item it declares in its menu;
+    ' an exception in an event shows its message and the program goes on.
     <Fact>
     Public Sub StartRunsMainWindowMaximizedWithItsWholeMenu()
-        Dim mdi As MDIServicios = Nothing, estado As FormWindowState, enMenu As New List(Of ToolStripItem), arriba As String() = Nothing
+        Dim mdi As MDIServicios = Nothing, estado As FormWindowState, pintado As Boolean, enMenu As New List(Of ToolStripItem), arriba As String() = Nothing
         Dim recorrer As Action(Of ToolStripItemCollection) =
             Sub(items)
                 For Each item As ToolStripItem In items
@@ -20,9 +21,17 @@ Public Class StartTests
                                   estado = mdi.WindowState
                                   recorrer(mdi.msMenuPrincipal.Items)
                                   arriba = mdi.msMenuPrincipal.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray()
-                                  mdi.Close()
+                                  ' The first paint after Shown fails; the window still closes.
+                                  AddHandler mdi.Paint, Sub()
+                                                            If pintado Then Return
+                                                            pintado = True
+                                                            mdi.BeginInvoke(Sub() mdi.Close())
+                                                            Throw New InvalidOperationException("Falla en una pantalla")
+                                                        End Sub
+                                  mdi.Invalidate()
                               End Sub
         Principal.Main()
+        Assert.Equal("Falla en una pantalla", mdi.WinPopup1.WinPopupMensaje)
 
         Assert.Equal(FormWindowState.Maximized, estado)
         Assert.True(mdi.IsMdiContainer)
