@@ -32,7 +32,15 @@ Module Principal
         ' An exception in a screen's event shows its message, and the program goes on.
         AddHandler Application.ThreadException, Sub(sender, e) Mensaje(e.Exception.Message)
         IniciarSesion()
-        Application.Run(MDIServicios)
+        ' One that leaves the message loop (Mono handles Tab before dispatching) does too: the same window runs on.
+        Do
+            Try
+                Application.Run(MDIServicios)
+                Exit Do
+            Catch ex As Exception
+                Mensaje(ex.Message)
+            End Try
+        Loop
     End Sub
 
     ''' <summary>

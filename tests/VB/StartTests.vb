@@ -3,10 +3,11 @@ Imports Servicios
 Public Class StartTests
 
     ' The start (Sub Main) runs the main window maximized, with every menu item it declares in its menu;
-    ' an exception in an event shows its message and the program goes on.
+    ' an exception in an event, or outside one in the message loop, shows its message and the program goes on.
     <Fact>
     Public Sub StartRunsMainWindowMaximizedWithItsWholeMenu()
         Dim mdi As MDIServicios = Nothing, estado As FormWindowState, pintado As Boolean, enMenu As New List(Of ToolStripItem), arriba As String() = Nothing
+        Dim enReposo As EventHandler = Nothing, enPantalla As String = Nothing
         Dim recorrer As Action(Of ToolStripItemCollection) =
             Sub(items)
                 For Each item As ToolStripItem In items
@@ -21,17 +22,26 @@ Public Class StartTests
                                   estado = mdi.WindowState
                                   recorrer(mdi.msMenuPrincipal.Items)
                                   arriba = mdi.msMenuPrincipal.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray()
-                                  ' The first paint after Shown fails; the window still closes.
+                                  ' The first paint after Shown fails, then the first idle moment, outside any event's
+                                  ' dispatch; the same window still closes.
                                   AddHandler mdi.Paint, Sub()
                                                             If pintado Then Return
                                                             pintado = True
-                                                            mdi.BeginInvoke(Sub() mdi.Close())
+                                                            AddHandler Application.Idle, enReposo
                                                             Throw New InvalidOperationException("Falla en una pantalla")
                                                         End Sub
                                   mdi.Invalidate()
                               End Sub
+        enReposo = Sub()
+                       RemoveHandler Application.Idle, enReposo
+                       enPantalla = mdi.WinPopup1.WinPopupMensaje
+                       mdi.BeginInvoke(Sub() mdi.Close())
+                       Throw New InvalidOperationException("Falla fuera de un evento")
+                   End Sub
         Principal.Main()
-        Assert.Equal("Falla en una pantalla", mdi.WinPopup1.WinPopupMensaje)
+        Assert.Equal("Falla en una pantalla", enPantalla)
+        Assert.Equal("Falla fuera de un evento", mdi.WinPopup1.WinPopupMensaje)
+        Assert.True(mdi.IsDisposed)
 
         Assert.Equal(FormWindowState.Maximized, estado)
         Assert.True(mdi.IsMdiContainer)
