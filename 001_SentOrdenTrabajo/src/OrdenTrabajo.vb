@@ -82,8 +82,10 @@ Public Class OrdenTrabajo
                 sql = sql & "INSERT INTO OTPROBLEMADETALLE(CODDETALLE, CODOT, DESCRIPCION, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(" & i + 1 & ", " & codigoGenerado & ", @DESCRIPCION" & i & ", " & codUsuario & ", " & codEmpresa & ", GETDATE())" & vbCrLf
                 cmd.Parameters.AddWithValue("@DESCRIPCION" & i, "" & detalle.Rows(i).Item("DESCRIPCION"))
             Next
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
 
             sql = ""
             sql = "UPDATE VENTASGARANTIA SET CODCLIENTEFINAL = " & codCliente & " WHERE SERIE = @ESN"
@@ -157,8 +159,10 @@ Public Class OrdenTrabajo
                 sql = sql & "INSERT INTO OTPROBLEMADETALLE(CODDETALLE, CODOT, DESCRIPCION, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(" & i + 1 & ", " & codigo & ", @DESCRIPCION" & i & ", " & codUsuario & ", " & codEmpresa & ", GETDATE())" & vbCrLf
                 cmd.Parameters.AddWithValue("@DESCRIPCION" & i, "" & detalle.Rows(i).Item("DESCRIPCION"))
             Next
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
 
             sql = ""
             sql = "UPDATE VENTASGARANTIA SET CODCLIENTEFINAL = " & codCliente & " WHERE SERIE = @ESN"
@@ -263,8 +267,10 @@ Public Class OrdenTrabajo
                 cmd.Parameters.AddWithValue("@CANTIDAD" & i, cantidad)
                 i = i + 1
             End While
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
 
             sql = ""
             sql = " UPDATE OTCABECERA SET TOTALOT = @TOTAL, FECHASOLUCION = @FECHASOLUCION, " &
@@ -335,8 +341,10 @@ Public Class OrdenTrabajo
                 cmd.Parameters.AddWithValue("@FECHA" & i, "" & detalle.Rows(i).Item("FECHA"))
                 i = i + 1
             End While
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
             cmd.Parameters.Clear()
 
             'INSERTAR AUDITORIA
@@ -634,8 +642,10 @@ Public Class OrdenTrabajo
                     cmd.Parameters.AddWithValue("@CODOT" & i, detalle.Rows(i).Item("CODOT"))
                 End If
             Next
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
             cmd.Parameters.Clear()
 
             'INSERTAR AUDITORIA
@@ -722,8 +732,10 @@ Public Class OrdenTrabajo
                     num = num + "  " & detalle.Rows(i).Item("NUMOT")
                 End If
             Next
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
             cmd.Parameters.Clear()
 
             'INSERTAR AUDITORIA

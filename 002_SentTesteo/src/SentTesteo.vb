@@ -332,7 +332,7 @@ Public Class SentTesteo
                 ' Only rows without FECGRA are new. Rows read back through DsRecorrerDetalleTesteo
                 ' already carry a FECGRA, so they are skipped and nothing already stored is
                 ' inserted twice.
-                If detalle.Rows(i).Item("FECGRA") = "" Or IsDBNull(detalle.Rows(i).Item("FECGRA")) Then
+                If ("" & detalle.Rows(i).Item("FECGRA")) = "" Then
                     Dim cantidad As String = detalle.Rows(i).Item("CANTIDAD")
                     cantidad = cantidad.Replace(".", "").Replace(",", ".")
                     Dim cod_motivo As Object = If(detalle.Rows(i).Item("CODMOTIVO_FALLA") = "", DBNull.Value, detalle.Rows(i).Item("CODMOTIVO_FALLA"))
@@ -350,10 +350,11 @@ Public Class SentTesteo
                 End If
             Next
 
-            ' If every row already has FECGRA, the command text is empty and ExecuteNonQuery
-            ' throws, so the call is rolled back and returns False.
-            cmd.CommandText = sql
-            cmd.ExecuteNonQuery()
+            ' If every row already has FECGRA, there is nothing to insert and only the date changes.
+            If sql <> "" Then
+                cmd.CommandText = sql
+                cmd.ExecuteNonQuery()
+            End If
             cmd.Parameters.Clear()
 
             objAuditoria.InsertarMovimiento("Testeo", objFuncion.Descripcion_Tabla("DESSUCURSAL",

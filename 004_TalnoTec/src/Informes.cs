@@ -265,7 +265,7 @@ namespace TalnoTec
                     row["Numero3"] = dr["CANTIDADTESTEO"];
                     row["Campo12"] = dr["CODIGOBARRA"];
                     row["Campo13"] = dr["PRODUCTO"];
-                    if (!(Convert.ToDouble(dr["CANTIDADTESTEO"]) == 0)) row["Campo11"] = (Convert.ToDouble(dr["CANTIDADTESTEO"]) * 100) / Convert.ToDouble(dr["CANTIDADASIGNADA"]);
+                    if (!(Convert.ToDouble(dr["CANTIDADTESTEO"]) == 0) && Convert.ToDouble(dr["CANTIDADASIGNADA"]) != 0) row["Campo11"] = (Convert.ToDouble(dr["CANTIDADTESTEO"]) * 100) / Convert.ToDouble(dr["CANTIDADASIGNADA"]);
                     ds.Tables["Detalle"].Rows.Add(row);
                 }
                 row = ds.Tables["Cabecera"].NewRow();

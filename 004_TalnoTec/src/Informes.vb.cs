@@ -106,6 +106,9 @@ namespace TalnoTec {
                     case 1:
                         row["Campo15"] = "Fecha Recepción";
                         break;
+                    case 2:
+                        row["Campo15"] = "Número";
+                        break;
                 }
                 switch(estado) {
                     case 0:

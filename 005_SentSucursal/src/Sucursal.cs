@@ -327,8 +327,10 @@ namespace SentSucursal
             {
                 Microsoft.VisualBasic.Interaction.MsgBox(ex.ToString());
             }
-            // This method does not close the connection in a finally block as the others do; the
-            // next Abrir receives it still open.
+            finally
+            {
+                ser.Cerrar(ref sqlc);
+            }
             return dtZona;
         }
 

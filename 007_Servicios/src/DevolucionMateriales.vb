@@ -304,7 +304,10 @@ Public Class DevolucionMateriales
     End Sub
 
     Private Sub Volcar2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Volcar2.Click
-        AgregarDetalle()
+        TxtMoneda3_Validated(sender, e)
+        If agregaDetalle Then
+            AgregarDetalle()
+        End If
     End Sub
 
     Private Sub Borrar2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Borrar2.Click
@@ -425,6 +428,7 @@ Public Class DevolucionMateriales
         TextBox2.ReadOnly = False
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            estadoDetalle = 0
         Else
             Limpiar()
             actualizaDetalle = False
@@ -449,6 +453,7 @@ Public Class DevolucionMateriales
                 dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)
             Catch ex As Exception
             End Try
+            AsignarDataBindsBuscar()
         Else
             Limpiar()
             VerificarDatos()
@@ -1368,7 +1373,7 @@ Public Class DevolucionMateriales
     End Sub
 
     Private Sub EliminarDetalle()
-        If linea >= 0 Then
+        If estadoDetalle = 2 Then
             If TextBox6.Text = "" Then
                 Try
                     dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)

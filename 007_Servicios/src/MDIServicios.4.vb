@@ -321,7 +321,6 @@ Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Ha
         Dim movimiento As New Testeo
 
         ModuloCodigo = "Testeo" 'Codigo del Modulo
-        ModuloCodigo = "EMPRESA"
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
             Exit Sub
@@ -339,7 +338,7 @@ Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Ha
     Private Sub ResumenOrdenDeTesteoToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ResumenOrdenDeTesteoToolStripMenuItem1.Click
         Dim movimiento As New RangoOrdenTesteo
 
-        ModuloCodigo = "EMPRESA"
+        ModuloCodigo = "Resumen Orden de Testeo" 'Codigo del Modulo
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
             Exit Sub

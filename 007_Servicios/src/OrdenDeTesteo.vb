@@ -693,7 +693,7 @@ Public Class OrdenDeTesteo
                 txtFechaAsignacion.Focus()
                 KeyAscii = 0
             End If
-            If KeyAscii = 42 Then
+            If KeyAscii = 42 And Not txtTecnico.ReadOnly Then
                 Buscar_Tabla("OTTECNICO", "DESTECNICO", "CODTECNICO", "NUMTECNICO", "Buscar Recepción", "RECEPCION = 1 AND CODEMPRESA = ", "", "", "", "", "", "", "", "", "", "", "")
                 If Not Campo_clave_tablas = 0 Then
                     txtTecnico.Tag = Campo_clave_tablas
@@ -989,7 +989,7 @@ Public Class OrdenDeTesteo
                 cargoDetallePreviamente = True
             End If
 
-            If Me.SentTesteo.ModificarOrdenTesteo(Val(Me.Tag), txtTecnico.Tag, txtFechaAsignacion.FechaCadena, txt_fechaFin.FechaCadena, UsuCodigo, dtDetalle, EmpCodigo, SucCodigo, Me.lblNumero.Text, Val(Me.txtTipoComprobante.Tag), False) Then
+            If Me.SentTesteo.ModificarOrdenTesteo(Val(Me.Tag), txtTecnico.Tag, txtFechaAsignacion.FechaCadena, txt_fechaFin.FechaCadena, UsuCodigo, dtDetalle, EmpCodigo, SucCodigo, Me.lblNumero.Text, Val(Me.txtTipoComprobante.Tag), cargoDetallePreviamente) Then
                 Mensaje("Registro Modificado")
             Else
                 Mensaje("Registro No se Modifico")
@@ -1006,6 +1006,7 @@ Public Class OrdenDeTesteo
         txtTipoComprobante.ReadOnly = False
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            estadoDetalle = 0
         Else
             ' After an insert the form is cleared and the list reloaded so the new order can be
             ' shown. After an update the loaded record stays on screen.
@@ -1020,7 +1021,7 @@ Public Class OrdenDeTesteo
 
     End Sub
     ''' <summary>
-    ''' Cancelling a modification keeps the loaded record and only drops the line selection.
+    ''' Cancelling a modification drops the line selection and reads the loaded record again.
     ''' Cancelling a new entry clears the form and reloads the list.
     ''' </summary>
     Private Sub Cancelar()
@@ -1040,6 +1041,7 @@ Public Class OrdenDeTesteo
             Catch ex As Exception
 
             End Try
+            AsignarDataBindsBuscar()
         Else
             Limpiar()
             VerificarDatos()
@@ -1287,7 +1289,7 @@ Public Class OrdenDeTesteo
     ''' entry fields (txtProducto.Tag not 0).
     ''' </summary>
     Private Sub EliminarDetalle()
-        If Not linea < 0 Then
+        If estadoDetalle = 2 Then
             If txtProducto.Tag = 0 Then
                 Try
                     dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)

@@ -267,8 +267,7 @@ Partial Public Class OrdenTrabajoSolucion
     Private Sub Textbox10_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox10.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
-                ' Up from TextBox10 goes to TextBox5, not back to TextBox6.
-                TextBox5.Focus()
+                TextBox6.Focus()
                 e.Handled = True
             Case Keys.Down
                 TextBox11.Focus()

@@ -104,7 +104,7 @@ Partial Public Class OrdenTrabajoSolucion
         Siesta = 0
         If dtDetalleSolucion.Rows.Count > 0 Then
             For Each dr As DataRow In dtDetalleSolucion.Rows
-                If dr.Item("CODPRODUCTO").ToString = TextBox6.Tag Then Siesta = 1
+                If dr.Item("CODPRODUCTO").ToString = TextBox6.Tag Then Siesta = 1 : linea = dtDetalleSolucion.Rows.IndexOf(dr)
             Next
             If Siesta = 0 Then
                 MakeDatasetDetalleSolucion()

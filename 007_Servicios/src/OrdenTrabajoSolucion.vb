@@ -453,7 +453,7 @@ Partial Public Class OrdenTrabajoSolucion
 
         If Fecha5.FechaCadena = "" Then
             Mensaje("Ingrese una Fecha de Presupuesto")
-            Fecha2.Focus()
+            Fecha5.Focus()
             Return
         End If
         If dtDetalleSolucion.Rows.Count = 0 Then

@@ -1114,6 +1114,7 @@ Public Class Recepcion
         txtTipoComprobante.ReadOnly = False
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
+            estadoDetalle = 0
         Else
             Limpiar()
             ' Detail loading is off while the list reloads, so the bind at the list's starting
@@ -1133,7 +1134,7 @@ Public Class Recepcion
 #Region "EVENTOS DEL BOTON CANCELAR"
 
     ''' <summary>
-    ''' In update mode the shown record stays on screen, and CargarDatos forces a reload at the next
+    ''' In update mode the shown record is read again, and CargarDatos forces a reload at the next
     ''' navigation. In insert mode the form is cleared and the list reloaded. Both modes leave
     ''' branch and voucher type read-only until Nuevo.
     ''' </summary>
@@ -1151,6 +1152,7 @@ Public Class Recepcion
                 dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)
             Catch ex As Exception
             End Try
+            Call AsignarDataBindsBuscar()
         Else
             Limpiar()
             VerificarDatos()
@@ -1393,11 +1395,11 @@ Public Class Recepcion
     End Sub
 
     ''' <summary>
-    ''' With no product loaded there is nothing to delete, so the grid selection is dropped and
-    ''' focus goes to Sucursal.
+    ''' Only a line picked in the grid is deleted. With no product loaded there is nothing to delete,
+    ''' so the grid selection is dropped and focus goes to Sucursal.
     ''' </summary>
     Private Sub EliminarDetalle()
-        If linea >= 0 Then
+        If estadoDetalle = 2 Then
             If txtProducto.Tag = 0 Then
                 Try
                     dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)

@@ -577,10 +577,10 @@ Partial Public Class Testeo
                 If Not dtDetalle.Rows(linea)("FECGRA") = "" Then
                     Mensaje("No puede modificar esta linea del detalle")
                 Else
+                    ' Loads the row and remembers which product is being edited, so
+                    ' txtProducto_Validated does not count that product as a second entry.
+                    CargarLineaDetalle()
                     estadoDetalle = 2
-                    ' Remembers which product is being edited, so txtProducto_Validated does not
-                    ' count that product as a second entry.
-                    codproducto = dtDetalle.Rows(linea)("CODPRODUCTO")
                 End If
             Catch ex As Exception
                 ' A click outside any row, or a failure reading the row, restores the previous
@@ -1058,9 +1058,9 @@ Partial Public Class Testeo
         ElseIf dtDetalle.Rows.Count = 0 Then
             Mensaje("Ingrese el detalle deL Testeo")
             AgregarNuevoDetalle()
-        ElseIf txt_fechaFin.FechaCadena = "" Then
+        ElseIf txt_fechaTesteo.FechaCadena = "" Then
             Mensaje("Ingrese una fecha de Testeo")
-            txt_fechaFin.Focus()
+            txt_fechaTesteo.Focus()
         ElseIf txt_fechaTesteo.FechaDate > txt_fechaFin.FechaDate Then
             Mensaje("La fecha de testeo supera a la fecha fin, favor hablas con Administracion")
             txt_fechaTesteo.Focus()
@@ -1091,6 +1091,7 @@ Partial Public Class Testeo
             txtTipoComprobante.ReadOnly = False
             If cmdGrabar.Text = "&Grabar Mod." Then
                 cmdGrabar.Text = "&Grabar"
+                estadoDetalle = 0
                 'NO LIMPIAR EL DETALLE
             Else
                 Limpiar()
@@ -1113,8 +1114,8 @@ Partial Public Class Testeo
         CargarDatos = True
         txtSucursal.ReadOnly = True
         txtTipoComprobante.ReadOnly = True
-        ' When cancelling a modification, the loaded record is kept and only a pending line edit
-        ' is dropped. When cancelling a new test, the form is cleared and reloaded.
+        ' When cancelling a modification, a pending line edit is dropped and the loaded record is
+        ' read again. When cancelling a new test, the form is cleared and reloaded.
         If cmdGrabar.Text = "&Grabar Mod." Then
             cmdGrabar.Text = "&Grabar"
             linea = 0
@@ -1123,6 +1124,7 @@ Partial Public Class Testeo
                 dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)
             Catch ex As Exception
             End Try
+            AsignarDataBindsBuscar()
         Else
             Limpiar()
             VerificarDatos()
@@ -1412,10 +1414,11 @@ Partial Public Class Testeo
 
 
     ''' <summary>
-    ''' Nothing is deleted while linea is negative or the product field is empty (Tag 0).
+    ''' Nothing is deleted unless a line was picked in the grid, nor while the product field is empty
+    ''' (Tag 0).
     ''' </summary>
     Private Sub EliminarDetalle()
-        If Not linea < 0 Then
+        If estadoDetalle = 2 Then
             If txtProducto.Tag = 0 Then
                 Try
                     dgDetalle.UnSelect(dgDetalle.CurrentRowIndex)

@@ -95,6 +95,12 @@ Public Class DatosTests
         Assert.Equal("REVISADO", cabecera.Rows(0)("OBSERVACION"))
         Assert.Equal("11/12/2026", cabecera.Rows(0)("FECHAMOVIMIENTO"))
         Assert.Equal({"NO CARGA"}, ot.DsRecorrerDetalle(cod).Rows.Cast(Of DataRow).Select(Function(f) f("DESCRIPCION").ToString))
+        ' An order without problem lines is saved and modified as well.
+        Assert.True(ot.Modificar(cod, numero, 2, "11/12/2026", "11/12/2026", Tec, Cli, "SAMSUNG", "A20", "X", 1, "REVISADO", Tabla("DESCRIPCION"),
+                                 Suc, Usu, Emp, "11/12/2026", "10:00:00", "21/12/2026", "18:00:00", Pro, Tec, 1, "0", "MARIA"))
+        Assert.Equal(0, ot.DsRecorrerDetalle(cod).Rows.Count)
+        Assert.True(ot.Insertar("10/12/2026", "10/12/2026", Tec, Cli, "SAMSUNG", "A10", Guid.NewGuid.ToString("N").Substring(0, 12), 0, "", Tabla("DESCRIPCION"),
+                                "1", Suc, 2, Usu, Emp, "10/12/2026", "09:30:00", "20/12/2026", "18:00:00", Pro, Tec, 0, "0", "MARIA"))
 
         Assert.True(ot.Eliminar(cod, numero, 2, "11/12/2026", "11/12/2026", Tec, Cli, New DataTable, Suc, Usu, Emp))
         Assert.Equal(0, ot.DsRecorrerDescripcion(cod).Rows.Count)
@@ -278,6 +284,12 @@ Public Class DatosTests
         ' Lines read back keep their FECGRA and are not inserted again; the new one is.
         Dim detalle As DataTable = Tabla(columnas, {"901", "2", "", "0", "", resultados.Rows(0)("FECGRA").ToString}, {"901", "0,5", "NO CARGA", "1", "901", resultados.Rows(1)("FECGRA").ToString}, {"901", "1", "", "0", "", ""})
         Assert.True(st.ModificarTesteo(cod, "13/12/2026", detalle, Suc, Emp, 4, Usu, Tec, "1"))
+        Assert.Equal(3, st.DsRecorrerDetalleTesteo(cod).Rows.Count)
+        ' The lines as read back, all stored: only the date changes.
+        Dim hecho As Boolean
+        Assert.Empty(Responder(Sub() hecho = st.ModificarTesteo(cod, "14/12/2026", st.DsRecorrerDetalleTesteo(cod).Copy, Suc, Emp, 4, Usu, Tec, "1")))
+        Assert.True(hecho)
+        Assert.Equal("14/12/2026", st.DsRecorrerDescripcion(cod).Rows(0)("FECHATESTEO"))
         Assert.Equal(3, st.DsRecorrerDetalleTesteo(cod).Rows.Count)
 
         Assert.True(st.EliminarTesteo(cod, Tec, "10/12/2026", detalle, Suc, 4, Usu, Emp))

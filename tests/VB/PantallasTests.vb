@@ -23,6 +23,9 @@ Public Class PantallasTests
                 "INSERT INTO PRODUCTOS(CODPRODUCTO, CODIGOBARRA, DESPRODUCTO, CODIVA, CODFAMILIA, CODMONEDA, ACTUALIZARSTOCK, PRODUCTOACTIVO, ULTIMOCOSTO, COSTOPP, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, 'P950', 'TELEVISOR', 1, 950, 1, 1, 1, 1000, 900, 1, 1, GETDATE())",
                 "INSERT INTO PRODUCTOS(CODPRODUCTO, CODIGOBARRA, DESPRODUCTO, CODIVA, CODFAMILIA, CODMONEDA, ACTUALIZARSTOCK, PRODUCTOACTIVO, ULTIMOCOSTO, COSTOPP, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, 'P951', 'CONTROL REMOTO', 1, 950, 1, 1, 1, 50, 45, 1, 1, GETDATE())",
                 "INSERT INTO PRECIO(CODPRODUCTO, CODLISTA, CODTIPOCLIENTE, CODMONEDA, PRECIOVENTA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, 950, 950, 1, 1000, 1, 1, GETDATE())",
+                "INSERT INTO PRODUCTOS(CODPRODUCTO, CODIGOBARRA, DESPRODUCTO, CODIVA, CODFAMILIA, CODMONEDA, ACTUALIZARSTOCK, PRODUCTOACTIVO, ULTIMOCOSTO, COSTOPP, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(952, 'P952', 'FUENTE', 1, 950, 1, 0, 1, 400, 380, 1, 1, GETDATE())",
+                "INSERT INTO PRECIO(CODPRODUCTO, CODLISTA, CODTIPOCLIENTE, CODMONEDA, PRECIOVENTA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(952, 950, 950, 1, 500, 1, 1, GETDATE())",
+                "INSERT INTO PRODUCTOSUCURSAL(CODPRODUCTO, CODSUCURSAL, CANTIDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(952, 1, 9, 1, 1, GETDATE())",
                 "INSERT INTO PRODUCTOSUCURSAL(CODPRODUCTO, CODSUCURSAL, CANTIDAD, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(951, 1, 9, 1, 1, GETDATE())",
                 "INSERT INTO MOTIVO_FALLA(CODMOTIVO_FALLA, NUMMOTIVO_FALLA, DESMOTIVO_FALLA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, 'F950', 'SIN IMAGEN', 1, 1, GETDATE())",
                 "INSERT INTO PAIS(CODPAIS, NUMPAIS, DESPAIS, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(950, '950', 'PARAGUAY', 1, 1, GETDATE())",
@@ -80,6 +83,9 @@ Public Class PantallasTests
             f.txtObservacion.Text = "CAJA"
             Intro(f.txtObservacion)
         Next
+        ' A product typed and not picked in the grid deletes no line.
+        Escribir(f.txtProducto, "P950")
+        Assert.Empty(Responder(Sub() Disparar(f.Borrar2, "Click"), DialogResult.Yes))
         f.cmdGrabar.PerformClick()
         Assert.Equal("Ingrese un Cliente", Aviso())
         Assert.Equal(0, Consultar("SELECT * FROM OTRECEPCION WHERE NUMRECEPCION = @P0", numero).Rows.Count)
@@ -94,6 +100,13 @@ Public Class PantallasTests
         Dim impreso As DataSet = CType(Ver.MyCrystalReportViewer1.ReportSource, ReportDocument).DataSource
         Assert.Equal({"TELEVISOR", "CONTROL REMOTO"}, impreso.Tables("Detalle").Rows.Cast(Of DataRow).Select(Function(r) r("Campo2").ToString))
         Ver.Close()
+        ' Modified with a line picked and saved, the reception is read again with its lines.
+        Responder(AddressOf f.cmdModificar.PerformClick, DialogResult.Yes)
+        ClicCelda(f.dgDetalle, 0, 0)
+        f.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", Aviso())
+        Assert.Empty(Responder(AddressOf f.cmdUltimo.PerformClick))
+        Assert.Equal(2, CType(f.dgDetalle.DataSource, DataTable).Rows.Count)
         f.Close()
     End Sub
 
@@ -103,16 +116,21 @@ Public Class PantallasTests
         Dim f As OrdenTrabajoSolucion = Abrir(New OrdenTrabajoSolucion With {.codOrdenTrabajo = o(1)})
         f.cmdModificar.PerformClick()
         f.Fecha5.Text = Hoy()
-        ' The product brings its description, currency, IVA and the client's price with IVA (1.100).
-        Escribir(f.TxtProducto, "P951")
-        f.TxtMoneda4.Text = "2"
+        Escribir(f.TxtProducto, "P952")
         Intro(f.TxtMoneda1)
+        ' The product brings its description, currency, IVA and the client's price with IVA (1.100);
+        ' added again, it replaces its own line.
+        For Each cantidad In {"1", "2"}
+            Escribir(f.TxtProducto, "P951")
+            f.TxtMoneda4.Text = cantidad
+            Intro(f.TxtMoneda1)
+        Next
         f.cmdGrabar.PerformClick()
         Assert.Equal("Registro Modificado", f.WinPopup1.WinPopupMensaje)
         f.Close()
         Dim solucion As DataTable = New SentOrdenTrabajo.OrdenTrabajo().DsRecorrerSolucion(o(1))
-        Assert.Equal({"CONTROL REMOTO 1100 2"}, solucion.Rows.Cast(Of DataRow).Select(Function(r) r("DESCRIPCION").ToString.Trim & " " & CInt(r("PRECIO")) & " " & CInt(r("CANTIDAD"))))
-        Assert.Equal(2200D, CDec(Consultar("SELECT TOTALOT FROM OTCABECERA WHERE CODOT = @P0", o(1)).Rows(0)(0)))
+        Assert.Equal({"FUENTE 550 1", "CONTROL REMOTO 1100 2"}, solucion.Rows.Cast(Of DataRow).Select(Function(r) r("DESCRIPCION").ToString.Trim & " " & CInt(r("PRECIO")) & " " & CInt(r("CANTIDAD"))))
+        Assert.Equal(2750D, CDec(Consultar("SELECT TOTALOT FROM OTCABECERA WHERE CODOT = @P0", o(1)).Rows(0)(0)))
     End Sub
 
     ' An emptied quantity lets the product's line go on to its price (the comparison with the stock
@@ -280,13 +298,18 @@ Public Class PantallasTests
         Dim pedido As Long = Consultar("SELECT ISNULL(MAX(CODOTPEDIDO), 0) + 1 FROM OTPEDIDOCABECERA").Rows(0)(0)
         Consultar("INSERT INTO OTPEDIDOCABECERA(CODOTPEDIDO, NUMOTPEDIDO, CODOT, CODCOMPROBANTE, CODSUCURSAL, CODTECNICO, FECHAMOV, CODMONEDA, COTIZACION1, COTIZACION2, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@P0, @P0, @P1, 5, 1, 951, GETDATE(), 1, 1, 1, 1, 1, GETDATE())", pedido, o(1))
         Consultar("INSERT INTO OTPEDIDODETALLE(CODOTPEDIDO, LINEA, CODPRODUCTO, CANTIDAD, COSTOULTIMO, COSTOPP, PORCENTAJEIVA, CODMONEDA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@P0, 1, 951, 5, 50, 45, 10, 1, 1, 1, GETDATE())", pedido)
+        Consultar("INSERT INTO OTPEDIDODETALLE(CODOTPEDIDO, LINEA, CODPRODUCTO, CANTIDAD, COSTOULTIMO, COSTOPP, PORCENTAJEIVA, CODMONEDA, CODUSUARIO, CODEMPRESA, FECGRA) VALUES(@P0, 2, 950, 1, 1000, 900, 10, 1, 1, 1, GETDATE())", pedido)
         Dim f As DevolucionMateriales = Abrir(New DevolucionMateriales)
         f.cmdNuevo.PerformClick()
         Escribir(f.TextBox2, "DM")
         Escribir(f.TextBox4, pedido)
         Escribir(f.TextBox6, "P951")
         Assert.Equal("5,00", f.TxtMoneda3.Text)
+        ' The add button checks the quantity as Enter does.
         f.TxtMoneda3.Text = "6,00"
+        Disparar(f.Volcar2, "Click")
+        Assert.Equal("La cantidad devuelta excede a la pedida", Aviso())
+        Assert.Null(f.dgDetalle.DataSource)
         Intro(f.TxtMoneda3)
         Assert.Equal("La cantidad devuelta excede a la pedida", Aviso())
         Assert.Null(f.dgDetalle.DataSource)
@@ -294,6 +317,26 @@ Public Class PantallasTests
         f.TxtMoneda3.Text = "2"
         Intro(f.TxtMoneda3)
         Assert.Equal({"Desea imprimir este Comprobante"}, Responder(AddressOf f.cmdGrabar.PerformClick, DialogResult.No))
+
+        ' Modified with a line picked and saved: the next record read shows its lines.
+        Dim lineas As DataTable = f.dgDetalle.DataSource
+        Responder(AddressOf f.cmdModificar.PerformClick, DialogResult.Yes)
+        ClicCelda(f.dgDetalle, 0, 0)
+        Assert.Equal({"Desea imprimir este Comprobante"}, Responder(AddressOf f.cmdGrabar.PerformClick, DialogResult.No))
+        Assert.Empty(Responder(AddressOf f.cmdUltimo.PerformClick))
+        Assert.Equal(1, lineas.Rows.Count)
+        ' A material typed and not picked in the grid deletes no line; a line changed and then
+        ' cancelled shows as saved again.
+        Responder(AddressOf f.cmdModificar.PerformClick, DialogResult.Yes)
+        Escribir(f.TextBox6, "P950")
+        Assert.Empty(Responder(Sub() Disparar(f.Borrar2, "Click"), DialogResult.Yes))
+        Assert.Equal(1, lineas.Rows.Count)
+        ClicCelda(f.dgDetalle, 0, 0)
+        f.TxtMoneda3.Text = "1"
+        Intro(f.TxtMoneda3)
+        Assert.Equal(1D, CDec(lineas.Rows(0)("CANTIDAD")))
+        f.cmdCancelar.PerformClick()
+        Assert.Equal(2D, CDec(lineas.Rows(0)("CANTIDAD")))
         f.Close()
         Dim devuelto As DataTable = Consultar("SELECT D.CODPRODUCTO, D.CANTIDAD FROM OTDEVOLUCIONCABECERA C INNER JOIN OTDEVOLUCIONDETALLE D ON D.CODOTDEVOLUCION = C.CODOTDEVOLUCION WHERE C.CODOTPEDIDO = @P0", pedido)
         Assert.Equal(1, devuelto.Rows.Count)
@@ -311,17 +354,23 @@ Public Class PantallasTests
         o.txtCantidad.Text = "3"
         o.txtObservacion.Text = "LOTE A"
         Intro(o.txtObservacion)
+        ' A product typed and not picked in the grid deletes no line.
+        Escribir(o.txtProducto, "P951")
+        Assert.Empty(Responder(Sub() Disparar(o.Borrar2, "Click"), DialogResult.Yes))
+        Escribir(o.txtProducto, "P951")
+        o.txtCantidad.Text = "1"
+        Intro(o.txtObservacion)
         o.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", Aviso())
         o.Close()
         Dim cod As Long = Consultar("SELECT CODTESTEO FROM TESTEO WHERE NUMTESTEO = @P0 AND CODCOMPROBANTE = 3", numero).Rows(0)(0)
-        Assert.Equal(3D, CDec(Consultar("SELECT CANTIDADASIGNADA FROM TESTEODETALLE WHERE CODTESTEO = @P0", cod).Rows(0)(0)))
+        Assert.Equal({3D, 1D}, Consultar("SELECT CANTIDADASIGNADA FROM TESTEODETALLE WHERE CODTESTEO = @P0 ORDER BY LINEA", cod).Rows.Cast(Of DataRow).Select(Function(r) CDec(r(0))))
 
         ' Testeo: the last order, which has no results yet; two units pass and one fails.
         Dim t As Testeo = Abrir(New Testeo)
         t.cmdUltimo.PerformClick()
         Assert.Equal(numero, t.lblNumero.Text)
-        For Each resultado In {({"2", "OK", "", ""}), ({"1", "FALLA", "F950", "NO ENCIENDE"})}
+        For Each resultado In {({"9", "OK", "", ""}), ({"2", "OK", "", ""}), ({"1", "FALLA", "F950", "NO ENCIENDE"})}
             Escribir(t.txtProducto, "P950")
             Escribir(t.txtCantidad, resultado(0))
             t.cb_estado.SelectedItem = resultado(1)
@@ -329,6 +378,10 @@ Public Class PantallasTests
             t.txtObservacion.Text = resultado(3)
             Intro(t.txtObservacion)
         Next
+        ' A line picked in the grid shows in the entry and is deleted.
+        ClicCelda(t.dgDetalle, 0, 0)
+        Assert.Equal("9", t.txtCantidad.Text)
+        Assert.Equal({"Desea eliminar este detalle?"}, Responder(Sub() Disparar(t.Borrar2, "Click"), DialogResult.Yes))
         t.cmdGrabar.PerformClick()
         Assert.Equal("Registro guardado correctamente", Aviso())
         t.Close()
@@ -340,6 +393,24 @@ Public Class PantallasTests
         t.cmdUltimo.PerformClick()
         Assert.Equal({"0", "1"}, {t.dgDetalle(0, 4).ToString, t.dgDetalle(1, 4).ToString})
         t.Close()
+
+        ' The order, once tested, keeps its lines when modified; a line picked and saved leaves none
+        ' picked, so the order is shown again with its lines.
+        o = Abrir(New OrdenDeTesteo)
+        o.cmdCancelar.PerformClick()
+        o.cmdUltimo.PerformClick()
+        Assert.Equal(numero, o.lblNumero.Text)
+        Responder(AddressOf o.cmdModificar.PerformClick, DialogResult.Yes)
+        ClicCelda(o.dgDetalle, 0, 0)
+        o.txtCantidad.Text = "5"
+        Intro(o.txtObservacion)
+        ClicCelda(o.dgDetalle, 0, 0)
+        o.cmdGrabar.PerformClick()
+        Assert.Equal("Registro Modificado", Aviso())
+        Assert.Equal(3D, CDec(Consultar("SELECT CANTIDADASIGNADA FROM TESTEODETALLE WHERE CODTESTEO = @P0 AND LINEA = 1", cod).Rows(0)(0)))
+        Assert.Empty(Responder(AddressOf o.cmdUltimo.PerformClick))
+        Assert.Equal(2, CType(o.dgDetalle.DataSource, DataTable).Rows.Count)
+        o.Close()
     End Sub
 
     ' Tab in the product goes on to the quantity, not into the detail grid (under Mono an empty grid
