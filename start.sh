@@ -8,9 +8,9 @@ set -e
 cd "$(dirname "$0")"
 dotnet build Servicios.sln -nologo -v q -clp:ErrorsOnly
 dotnet build stubs/SqlServer/SqlServer.csproj -nologo -v q -clp:ErrorsOnly
-PORT=$(sed -n 's/.*key="Puerto" value="\([0-9]*\)".*/\1/p' 007_Servicios/src/bin/Debug/ElriVo.xml)
+PORT=$(sed -n 's/.*key="Puerto" value="\([0-9]*\)".*/\1/p' Servicios/bin/Debug/ElriVo.xml)
 if ! (echo > /dev/tcp/127.0.0.1/$PORT) 2>/dev/null; then
   dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll $PORT db/servicios.db db/schema.sql db/seed.sql &
   until (echo > /dev/tcp/127.0.0.1/$PORT) 2>/dev/null; do kill -0 $!; sleep 0.5; done
 fi
-MONO_IOMAP=all mono 007_Servicios/src/bin/Debug/Servicios.exe
+MONO_IOMAP=all mono Servicios/bin/Debug/Servicios.exe

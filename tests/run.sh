@@ -13,7 +13,7 @@ done
 
 # Each test run starts from the shipped settings, pointed at this run's stand-in.
 for d in tests/VB/bin/Debug tests/CS/bin/Debug; do
-  sed "s/key=\"Puerto\" value=\"[0-9]*\"/key=\"Puerto\" value=\"$PORT\"/" 007_Servicios/src/ElriVo.xml > $d/ElriVo.xml
+  sed "s/key=\"Puerto\" value=\"[0-9]*\"/key=\"Puerto\" value=\"$PORT\"/" Servicios/ElriVo.xml > $d/ElriVo.xml
 done
 
 OUT=$(mktemp -d)

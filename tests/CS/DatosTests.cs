@@ -7,7 +7,7 @@ using Xunit;
 namespace ServiciosTestsCS
 {
     /// <summary>
-    /// The branch (005) and failure reason (006) data classes through the SQL Server stand-in with
+    /// The branch (SentSucursal) and failure reason (sentTipoCliente) data classes through the SQL Server stand-in with
     /// db/schema.sql and db/seed.sql. A zone with its city, department and country is added once
     /// with the code 901.
     /// </summary>
