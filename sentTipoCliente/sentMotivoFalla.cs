@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace sentTipoCliente
 {
@@ -58,14 +57,14 @@ namespace sentTipoCliente
                       "INSERT INTO MOTIVO_FALLA(CODMOTIVO_FALLA, NUMMOTIVO_FALLA, DESMOTIVO_FALLA, CODUSUARIO, CODEMPRESA, FECGRA) " +
                       "VALUES(@CODIGO, @NUMMOTIVO_FALLA, " +
                       "@DESMOTIVO_FALLA, " +
-                      "" + Conversions.ToString(codUsuario) + ", " +
-                      "" + Conversions.ToString(codEmpresa) + ", GETDATE())";
+                      codUsuario + ", " +
+                      codEmpresa + ", GETDATE())";
 
                 cmd.CommandText = sql;
                 cmd.Parameters.Clear();
                 // A null code or description is stored as an empty string rather than DBNull.
-                cmd.Parameters.AddWithValue("@NUMMOTIVO_FALLA", (object)codigo ?? "");
-                cmd.Parameters.AddWithValue("@DESMOTIVO_FALLA", (object)descripcion ?? "");
+                cmd.Parameters.AddWithValue("@NUMMOTIVO_FALLA", codigo ?? "");
+                cmd.Parameters.AddWithValue("@DESMOTIVO_FALLA", descripcion ?? "");
                 cmd.ExecuteNonQuery();
                 // Parameters are cleared before the audit call because the same command object is
                 // handed to it and still carries the open transaction.
@@ -117,12 +116,12 @@ namespace sentTipoCliente
                 sql = "";
                 sql = "UPDATE MOTIVO_FALLA SET " +
                       "DESMOTIVO_FALLA = @DESMOTIVO_FALLA, " +
-                      "CODUSUARIO = " + Conversions.ToString(codUsuario) + ", FECGRA = GETDATE() " +
-                      "WHERE CODMOTIVO_FALLA = " + Conversions.ToString(codigo);
+                      "CODUSUARIO = " + codUsuario + ", FECGRA = GETDATE() " +
+                      "WHERE CODMOTIVO_FALLA = " + codigo;
 
                 cmd.CommandText = sql;
                 cmd.Parameters.Clear();
-                cmd.Parameters.AddWithValue("@DESMOTIVO_FALLA", (object)descripcion ?? "");
+                cmd.Parameters.AddWithValue("@DESMOTIVO_FALLA", descripcion ?? "");
                 cmd.ExecuteNonQuery();
                 cmd.Parameters.Clear();
 
@@ -148,7 +147,7 @@ namespace sentTipoCliente
 
                 // Unlike Insertar and Eliminar, a failed edit shows the exception text in a
                 // message box before returning false.
-                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
                 return false;
             }
             finally
@@ -172,7 +171,7 @@ namespace sentTipoCliente
             {
                 sql = "";
                 sql = "DELETE FROM MOTIVO_FALLA " +
-                      "WHERE CODMOTIVO_FALLA = " + Conversions.ToString(codigo) + " ";
+                      "WHERE CODMOTIVO_FALLA = " + codigo + " ";
 
                 cmd.CommandText = sql;
                 // Any parameters left on the shared command are not cleared here; the DELETE text
@@ -217,7 +216,7 @@ namespace sentTipoCliente
             sql = "";
             // Here the argument is a company code, not a reason code.
             sql = "SELECT CODMOTIVO_FALLA FROM MOTIVO_FALLA " +
-                  "WHERE CODEMPRESA = " + Conversions.ToString(codigo);
+                  "WHERE CODEMPRESA = " + codigo;
 
             try
             {
@@ -248,7 +247,7 @@ namespace sentTipoCliente
             // description without trailing spaces.
             sql = "SELECT RTRIM(NUMMOTIVO_FALLA) AS  NUMMOTIVO_FALLA, RTRIM(DESMOTIVO_FALLA) AS DESMOTIVO_FALLA " +
                   "FROM MOTIVO_FALLA " +
-                  "WHERE CODMOTIVO_FALLA = " + Conversions.ToString(codigo);
+                  "WHERE CODMOTIVO_FALLA = " + codigo;
             try
             {
                 cmd.Connection = sqlc;
