@@ -46,9 +46,9 @@ Public Class Funcion
     Private Function Valor(ByVal campo As String, ByVal tabla As String, ByVal clave As String, ByVal dato As Object, ByVal codEmpresa As Object) As Object
         Dim sql As String = "SELECT RTRIM(" & campo & ") AS VALOR FROM " & tabla & " WHERE " & clave & " = @P0"
         If codEmpresa IsNot Nothing Then sql = sql & " AND CODEMPRESA = @P1"
-        Dim tabla1 As DataTable = Consultar(sql, dato, codEmpresa).Tables(0)
-        If tabla1.Rows.Count = 0 Then Return DBNull.Value
-        Return tabla1.Rows(0)("VALOR")
+        Dim resultado As DataTable = Consultar(sql, dato, codEmpresa).Tables(0)
+        If resultado.Rows.Count = 0 Then Return DBNull.Value
+        Return resultado.Rows(0)("VALOR")
     End Function
 
     Public Function Descripcion_Tabla(ByVal campo As String, ByVal tabla As String, ByVal clave As String, ByVal dato As Object, ByVal codEmpresa As Long) As String
@@ -98,15 +98,15 @@ Public Class Funcion
             etiqueta.Text = ""
             Return "0"
         End If
-        Dim tabla1 As DataTable = Consultar("SELECT " & campoCodigo & " AS CODIGO, RTRIM(" & campoDescripcion & ") AS DESCRIPCION FROM " & tabla & " WHERE " & campoNumero & " = @P0 AND CODEMPRESA = @P1", texto.Text.Trim, codEmpresa).Tables(0)
-        If tabla1.Rows.Count = 0 Then
+        Dim resultado As DataTable = Consultar("SELECT " & campoCodigo & " AS CODIGO, RTRIM(" & campoDescripcion & ") AS DESCRIPCION FROM " & tabla & " WHERE " & campoNumero & " = @P0 AND CODEMPRESA = @P1", texto.Text.Trim, codEmpresa).Tables(0)
+        If resultado.Rows.Count = 0 Then
             texto.Text = ""
             texto.Tag = 0
             etiqueta.Text = ""
             Return "El código ingresado no existe"
         End If
-        texto.Tag = tabla1.Rows(0)("CODIGO")
-        etiqueta.Text = "" & tabla1.Rows(0)("DESCRIPCION")
+        texto.Tag = resultado.Rows(0)("CODIGO")
+        etiqueta.Text = "" & resultado.Rows(0)("DESCRIPCION")
         Return "0"
     End Function
 
@@ -133,8 +133,8 @@ Public Class Funcion
     ''' </summary>
     Public Function crear_validated_codigo(ByVal boton As Button, ByVal codigo As TextBox, ByVal descripcion As TextBox, ByVal campoCodigo As String, ByVal tabla As String, ByVal campoNumero As String, ByVal codEmpresa As Long) As String
         If Not boton.Enabled OrElse codigo.Text.Trim = "" Then Return "0"
-        Dim tabla1 As DataTable = Consultar("SELECT " & campoCodigo & " AS CODIGO FROM " & tabla & " WHERE " & campoNumero & " = @P0 AND CODEMPRESA = @P1 AND " & campoCodigo & " <> @P2", codigo.Text.Trim, codEmpresa, CLng(Val("" & codigo.Tag))).Tables(0)
-        If tabla1.Rows.Count = 0 Then Return "0"
+        Dim resultado As DataTable = Consultar("SELECT " & campoCodigo & " AS CODIGO FROM " & tabla & " WHERE " & campoNumero & " = @P0 AND CODEMPRESA = @P1 AND " & campoCodigo & " <> @P2", codigo.Text.Trim, codEmpresa, CLng(Val("" & codigo.Tag))).Tables(0)
+        If resultado.Rows.Count = 0 Then Return "0"
         codigo.Text = ""
         codigo.Focus()
         Return "El código ingresado ya existe"
@@ -168,8 +168,8 @@ Public Class Funcion
     ''' True when the default currency (PRIORIDAD 1) has decimals.
     ''' </summary>
     Public Function DecimalPrincipal(ByVal codEmpresa As Long) As Boolean
-        Dim tabla1 As DataTable = Consultar("SELECT DECIMALES FROM MONEDA WHERE CODEMPRESA = @P0 AND PRIORIDAD = 1", codEmpresa).Tables(0)
-        Return tabla1.Rows.Count > 0 AndAlso Val("" & tabla1.Rows(0)("DECIMALES")) <> 0
+        Dim resultado As DataTable = Consultar("SELECT DECIMALES FROM MONEDA WHERE CODEMPRESA = @P0 AND PRIORIDAD = 1", codEmpresa).Tables(0)
+        Return resultado.Rows.Count > 0 AndAlso Val("" & resultado.Rows(0)("DECIMALES")) <> 0
     End Function
 #End Region
 
