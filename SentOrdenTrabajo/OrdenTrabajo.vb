@@ -426,12 +426,12 @@ Public Class OrdenTrabajo
             ser.Cerrar(sqlc)
         End Try
     End Function
-    Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
+    Public Function DsRecorrerCodigo(ByVal codEmpresa As Long) As DataTable
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         da = New SqlDataAdapter
         sql = ""
-        sql = "SELECT CODOT FROM OTCABECERA WHERE CODEMPRESA = " & codigo & " ORDER BY FECGRA"
+        sql = "SELECT CODOT FROM OTCABECERA WHERE CODEMPRESA = " & codEmpresa & " ORDER BY FECGRA"
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
