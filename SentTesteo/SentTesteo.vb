@@ -654,12 +654,12 @@ Public Class SentTesteo
     ''' oldest FECGRA first. A failure is not reported: the table comes back as far as it was
     ''' filled.
     ''' </summary>
-    Public Function DsRecorrerCodigo(codigo As Int64) As DataTable
+    Public Function DsRecorrerCodigo(codEmpresa As Int64) As DataTable
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         da = New SqlDataAdapter()
         sql = ""
-        sql = "SELECT CODTESTEO FROM TESTEO WHERE CODEMPRESA = " & codigo & " ORDER BY FECGRA "
+        sql = "SELECT CODTESTEO FROM TESTEO WHERE CODEMPRESA = " & codEmpresa & " ORDER BY FECGRA "
 
         Try
             cmd.Connection = sqlc
