@@ -817,8 +817,7 @@ Public Class OrdenTrabajo
             cmd.Parameters.AddWithValue("@FECHAPROMETIDO", If(fecha_prometido, ""))
             dr = cmd.ExecuteReader()
             If dr.Read() Then
-                Dim cantidad As Integer = dr("CANTIDAD")
-                Return cantidad
+                Return dr("CANTIDAD")
             End If
         Catch ex As Exception
         Finally
