@@ -426,12 +426,12 @@ Public Class OrdenTrabajo
             ser.Cerrar(sqlc)
         End Try
     End Function
-    Public Function DsRecorrerCodigo(ByVal codigo As Long) As DataTable
+    Public Function DsRecorrerCodigo(ByVal codEmpresa As Long) As DataTable
         dtCodigo.Rows.Clear()
         ser.Abrir(sqlc)
         da = New SqlDataAdapter
         sql = ""
-        sql = "SELECT CODOT FROM OTCABECERA WHERE CODEMPRESA = " & codigo & " ORDER BY FECGRA"
+        sql = "SELECT CODOT FROM OTCABECERA WHERE CODEMPRESA = " & codEmpresa & " ORDER BY FECGRA"
         Try
             cmd.Connection = sqlc
             cmd.CommandText = sql
@@ -817,8 +817,7 @@ Public Class OrdenTrabajo
             cmd.Parameters.AddWithValue("@FECHAPROMETIDO", If(fecha_prometido, ""))
             dr = cmd.ExecuteReader()
             If dr.Read() Then
-                Dim cantidad As Integer = dr("CANTIDAD")
-                Return cantidad
+                Return dr("CANTIDAD")
             End If
         Catch ex As Exception
         Finally
