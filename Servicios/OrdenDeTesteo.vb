@@ -283,7 +283,7 @@ Public Class OrdenDeTesteo
     ''' The order matters. Texto creates dtCodigo, dtDescripcion and dtDetalle, and Limpiar clears
     ''' dtDetalle. HabilitarBotones followed by Nuevo leaves the form in new-order entry mode.
     ''' </summary>
-    Private Sub Recepcion_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub OrdenDeTesteo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AsignarEventos(Me)
         Texto()
         Limpiar()

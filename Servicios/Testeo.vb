@@ -265,7 +265,7 @@ Partial Public Class Testeo
     ''' Order matters here. cb_estado must hold "OK" before Limpiar selects it, and Texto must
     ''' create dtDetalle and dtCodigo before Limpiar and VerificarDatos use them.
     ''' </summary>
-    Private Sub Recepcion_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Testeo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AsignarEventos(Me)
         cargarCbEstado()
         Texto()
