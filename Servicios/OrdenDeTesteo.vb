@@ -589,7 +589,7 @@ Public Class OrdenDeTesteo
                 e.Handled = True
         End Select
     End Sub
-    Private Sub txtFechaRecepcion_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
+    Private Sub txtFechaAsignacion_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 txtTecnico.Focus()
@@ -711,7 +711,7 @@ Public Class OrdenDeTesteo
     ''' <summary>
     ''' '*' shows the date control's own Mensaje text instead of a lookup.
     ''' </summary>
-    Private Sub txtFechaRecepcion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
+    Private Sub txtFechaAsignacion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
             txt_fechaFin.Focus()

@@ -635,7 +635,7 @@ Partial Public Class Testeo
                 e.Handled = True
         End Select
     End Sub
-    Private Sub txtFechaRecepcion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
+    Private Sub txtFechaAsignacion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
         Select Case e.KeyCode
             Case 38 'UP arrow 
                 txtTecnico.Focus()
@@ -757,7 +757,7 @@ Partial Public Class Testeo
         End If
     End Sub
 
-    Private Sub txtFechaRecepcion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
+    Private Sub txtFechaAsignacion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
             txt_fechaFin.Focus()
