@@ -683,7 +683,7 @@ Partial Public Class Testeo
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         ' StringCadena lists the accepted characters. Any other key is swallowed by setting
         ' KeyAscii to 0, which marks the event as handled.
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -710,7 +710,7 @@ Partial Public Class Testeo
 
     Private Sub txtTipoComprobante_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTipoComprobante.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -734,7 +734,7 @@ Partial Public Class Testeo
 
     Private Sub txtTecnico_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTecnico.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -769,7 +769,7 @@ Partial Public Class Testeo
 
     Private Sub txtProducto_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtProducto.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -809,7 +809,7 @@ Partial Public Class Testeo
 
     Private Sub txtCantidad_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCantidad.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -824,7 +824,7 @@ Partial Public Class Testeo
 
     Private Sub txtObservacion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtObservacion.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -854,7 +854,7 @@ Partial Public Class Testeo
 
     Private Sub txtContacto_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -1504,7 +1504,7 @@ Partial Public Class Testeo
     ''' </summary>
     Private Sub txt_motivo_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_motivo.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
