@@ -605,10 +605,10 @@ Partial Public Class Testeo
     ''' </summary>
     Private Sub txtSucursal_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSucursal.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtObservacion.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtTipoComprobante.Focus()
                 e.Handled = True
         End Select
@@ -616,10 +616,10 @@ Partial Public Class Testeo
 
     Private Sub txtTipoComprobante_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTipoComprobante.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtSucursal.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtTecnico.Focus()
                 e.Handled = True
         End Select
@@ -627,20 +627,20 @@ Partial Public Class Testeo
 
     Private Sub txtTecnico_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTecnico.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtTipoComprobante.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtFechaAsignacion.Focus()
                 e.Handled = True
         End Select
     End Sub
     Private Sub txtFechaAsignacion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtTecnico.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txt_fechaFin.Focus()
                 e.Handled = True
         End Select
@@ -648,10 +648,10 @@ Partial Public Class Testeo
 
     Private Sub txtProducto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtProducto.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txt_fechaFin.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtCantidad.Focus()
                 e.Handled = True
         End Select
@@ -659,10 +659,10 @@ Partial Public Class Testeo
 
     Private Sub txtCantidad_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCantidad.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtProducto.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 'ME LLEVA DE LA CANTIDAD AL ESTADO
                 cb_estado.Focus()
                 e.Handled = True
@@ -671,10 +671,10 @@ Partial Public Class Testeo
 
     Private Sub txtObservacion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtObservacion.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtCantidad.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtSucursal.Focus()
                 e.Handled = True
         End Select
@@ -1491,10 +1491,10 @@ Partial Public Class Testeo
 
     Private Sub txt_fechaFin_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_fechaFin.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtFechaAsignacion.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtProducto.Focus()
                 e.Handled = True
         End Select
@@ -1536,10 +1536,10 @@ Partial Public Class Testeo
     End Sub
     Private Sub txt_motivo_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_motivo.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 cb_estado.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtObservacion.Focus()
                 e.Handled = True
         End Select
@@ -1559,10 +1559,10 @@ Partial Public Class Testeo
     End Sub
     Private Sub cb_estado_KeyDown(sender As Object, e As KeyEventArgs) Handles cb_estado.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtCantidad.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txt_motivo.Focus()
                 e.Handled = True
         End Select
@@ -1637,10 +1637,10 @@ Partial Public Class Testeo
 
     Private Sub txt_fechaTesteo_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_fechaTesteo.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 cmdGrabar.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtProducto.Focus()
                 e.Handled = True
         End Select
