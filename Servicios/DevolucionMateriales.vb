@@ -1269,12 +1269,10 @@ Public Class DevolucionMateriales
     End Sub
 
     Private Sub MakeStyleDetalle()
-        Dim boolFalse As Boolean = False
-
         Dim tableStyleDetalle As New DataGridTableStyle
         tableStyleDetalle.MappingName = "dtDetalle"
         tableStyleDetalle.AlternatingBackColor = Color.LightGray
-        tableStyleDetalle.AllowSorting = boolFalse
+        tableStyleDetalle.AllowSorting = False
         tableStyleDetalle.ReadOnly = True
 
         Dim colStyles As New DataGridTextBoxColumn
