@@ -1303,7 +1303,6 @@ Public Class OrdenDeTesteo
 
             Dim frmMensaje As New frmMensaje
             Dim conse As Integer
-            Dim dtNewDetalle As New DataSet
 
             frmMensaje.lblMensaje.Text = "Desea eliminar este detalle?"
             Call frmMensaje.ShowDialog()

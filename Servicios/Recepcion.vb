@@ -1415,7 +1415,6 @@ Public Class Recepcion
             form.ShowDialog()
             If form.DialogResult = DialogResult.Yes Then
                 Dim Anlinea As Integer
-                Dim dsCambios As New DataSet
                 Anlinea = linea
                 ' linea goes back to 0 so a later edit does not point past the shortened table.
                 linea = 0

@@ -1433,8 +1433,6 @@ Partial Public Class Testeo
             pregunta.ShowDialog()
             If pregunta.DialogResult = System.Windows.Forms.DialogResult.Yes Then
                 Dim i As Integer
-                Dim newDataSet As DataSet
-                newDataSet = New DataSet
                 i = linea
                 ' The picked index is kept in i, and linea goes back to 0 before the delete.
                 linea = 0
