@@ -297,28 +297,28 @@ Public Class Recepcion
     ''' AgregarNuevoDetalle leaves the entry fields blank for a new line.
     ''' </summary>
     Private Sub CargarDetalle()
-        Dim rsNumMovimiento As New DataTable
-        rsNumMovimiento = objRecepcion.DsRecorrerDetalle(CLng(Val(Me.Tag)))
+        Dim rsDetalle As New DataTable
+        rsDetalle = objRecepcion.DsRecorrerDetalle(CLng(Val(Me.Tag)))
         AgregarNuevoDetalle()
         dtDetalle.Rows.Clear()
         Try
             Dim i As Integer
             Dim cantidad As Decimal
-            For i = 0 To rsNumMovimiento.Rows.Count - 1
-                txtProducto.Tag = rsNumMovimiento.Rows(i)("CODPRODUCTO")
-                txtProducto.Text = rsNumMovimiento.Rows(i)("CODIGOBARRA")
-                lblProducto.Text = rsNumMovimiento.Rows(i)("DESPRODUCTO")
-                cantidad = rsNumMovimiento.Rows(i)("CANTIDAD")
+            For i = 0 To rsDetalle.Rows.Count - 1
+                txtProducto.Tag = rsDetalle.Rows(i)("CODPRODUCTO")
+                txtProducto.Text = rsDetalle.Rows(i)("CODIGOBARRA")
+                lblProducto.Text = rsDetalle.Rows(i)("DESPRODUCTO")
+                cantidad = rsDetalle.Rows(i)("CANTIDAD")
                 txtCantidad.TextoSQL(cantidad)
-                txtFalla.Text = rsNumMovimiento.Rows(i)("FALLA")
-                txtObservacion.Text = rsNumMovimiento.Rows(i)("OBSERVACION")
+                txtFalla.Text = rsDetalle.Rows(i)("FALLA")
+                txtObservacion.Text = rsDetalle.Rows(i)("OBSERVACION")
                 MakeDatasetDetalle()
                 AgregarNuevoDetalle()
             Next
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            rsNumMovimiento.Dispose()
+            rsDetalle.Dispose()
             MakeStyleDetalle()
             If dtDetalle.Rows.Count <> 0 Then
                 dgDetalle.DataSource = dtDetalle
