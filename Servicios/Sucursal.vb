@@ -459,13 +459,13 @@ Public Class Sucursal
             Exit Sub
         End If
 
-        Dim Eliminar As New frmMensaje
+        Dim pregunta As New frmMensaje
 
-        Eliminar.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
+        pregunta.lblMensaje.Text = "¿Está seguro de eliminar este registro?"
 
-        Eliminar.ShowDialog()
+        pregunta.ShowDialog()
         ' Only Yes deletes; any other way of closing the dialog leaves the record in place.
-        If Eliminar.DialogResult = Windows.Forms.DialogResult.Yes Then
+        If pregunta.DialogResult = Windows.Forms.DialogResult.Yes Then
             If SentSucursal.Eliminar(Val(TextBox1.Tag), TextBox1.Text, TextBox2.Text, UsuCodigo, EmpCodigo) Then
                 Limpiar()
                 CargarDatos = True
