@@ -529,8 +529,8 @@ Public Class OrdenDeTesteo
             cmdNuevo.Focus()
         Else
             Try
-                Dim DataGridView As DataGrid = DirectCast(sender, DataGrid)
-                Dim HitTestInfo As DataGrid.HitTestInfo = DataGridView.HitTest(e.X, e.Y)
+                Dim grilla As DataGrid = DirectCast(sender, DataGrid)
+                Dim HitTestInfo As DataGrid.HitTestInfo = grilla.HitTest(e.X, e.Y)
                 guardalinea = linea
                 linea = HitTestInfo.Row
                 dgDetalle.Select(HitTestInfo.Row)
