@@ -16,8 +16,6 @@ Public Class OrdenDeTesteo
     'VARIABLES PARA DATA SET DETALLE
     Private dtDetalle As DataTable
 
-    Private dtVentasGarantia As DataTable
-
     Private Color1 As String
     Private Color2 As String
 

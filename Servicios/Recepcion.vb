@@ -21,7 +21,6 @@ Public Class Recepcion
     Dim dtCodigo As DataTable
     Dim dtDescripcion As DataTable
     Dim dtDetalle As DataTable
-    Dim dtVentasGarantia As DataTable
     Dim Color1 As String
     Dim Color2 As String
 

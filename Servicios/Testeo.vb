@@ -10,7 +10,6 @@ Partial Public Class Testeo
     Dim dtCodigo As DataTable
     Dim dtDescripcion As DataTable
     Dim dtDetalle As DataTable
-    Dim dtVentasGarantia As DataTable
     ''' <summary>
     ''' 0 means the next line is appended, and 2 means the row at linea is being edited.
     ''' </summary>
