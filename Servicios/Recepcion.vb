@@ -336,7 +336,7 @@ Public Class Recepcion
         ' The table name "dtDetalle" is the MappingName that MakeStyleDetalle relies on.
         dtDetalle = New DataTable("dtDetalle")
         dtDetalle.Clear()
-        Dim LinaID As New DataColumn("LINEA", GetType(Long))
+        Dim LineaID As New DataColumn("LINEA", GetType(Long))
         Dim CodProductoID As New DataColumn("CODPRODUCTO", GetType(Long))
         Dim CodigoBarraID As New DataColumn("CODIGOBARRA", GetType(String))
         Dim DesProductoID As New DataColumn("DESPRODUCTO", GetType(String))
@@ -344,7 +344,7 @@ Public Class Recepcion
         Dim CantidadID As New DataColumn("CANTIDAD", GetType(String))
         Dim FallaID As New DataColumn("FALLA", GetType(String))
         Dim ObservacionID As New DataColumn("OBSERVACION", GetType(String))
-        dtDetalle.Columns.Add(LinaID)
+        dtDetalle.Columns.Add(LineaID)
         dtDetalle.Columns.Add(CodProductoID)
         dtDetalle.Columns.Add(CodigoBarraID)
         dtDetalle.Columns.Add(DesProductoID)
