@@ -16,8 +16,6 @@ Public Class OrdenDeTesteo
     'VARIABLES PARA DATA SET DETALLE
     Private dtDetalle As DataTable
 
-    Private dtVentasGarantia As DataTable
-
     Private Color1 As String
     Private Color2 As String
 
@@ -283,7 +281,7 @@ Public Class OrdenDeTesteo
     ''' The order matters. Texto creates dtCodigo, dtDescripcion and dtDetalle, and Limpiar clears
     ''' dtDetalle. HabilitarBotones followed by Nuevo leaves the form in new-order entry mode.
     ''' </summary>
-    Private Sub Recepcion_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub OrdenDeTesteo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AsignarEventos(Me)
         Texto()
         Limpiar()
@@ -529,8 +527,8 @@ Public Class OrdenDeTesteo
             cmdNuevo.Focus()
         Else
             Try
-                Dim DataGridView As DataGrid = DirectCast(sender, DataGrid)
-                Dim HitTestInfo As DataGrid.HitTestInfo = DataGridView.HitTest(e.X, e.Y)
+                Dim grilla As DataGrid = DirectCast(sender, DataGrid)
+                Dim HitTestInfo As DataGrid.HitTestInfo = grilla.HitTest(e.X, e.Y)
                 guardalinea = linea
                 linea = HitTestInfo.Row
                 dgDetalle.Select(HitTestInfo.Row)
@@ -589,7 +587,7 @@ Public Class OrdenDeTesteo
                 e.Handled = True
         End Select
     End Sub
-    Private Sub txtFechaRecepcion_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
+    Private Sub txtFechaAsignacion_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
         Select Case e.KeyCode
             Case Keys.Up
                 txtTecnico.Focus()
@@ -711,7 +709,7 @@ Public Class OrdenDeTesteo
     ''' <summary>
     ''' '*' shows the date control's own Mensaje text instead of a lookup.
     ''' </summary>
-    Private Sub txtFechaRecepcion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
+    Private Sub txtFechaAsignacion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
             txt_fechaFin.Focus()
@@ -1303,7 +1301,6 @@ Public Class OrdenDeTesteo
 
             Dim frmMensaje As New frmMensaje
             Dim conse As Integer
-            Dim dtNewDetalle As New DataSet
 
             frmMensaje.lblMensaje.Text = "Desea eliminar este detalle?"
             Call frmMensaje.ShowDialog()

@@ -21,7 +21,6 @@ Public Class Recepcion
     Dim dtCodigo As DataTable
     Dim dtDescripcion As DataTable
     Dim dtDetalle As DataTable
-    Dim dtVentasGarantia As DataTable
     Dim Color1 As String
     Dim Color2 As String
 
@@ -297,28 +296,28 @@ Public Class Recepcion
     ''' AgregarNuevoDetalle leaves the entry fields blank for a new line.
     ''' </summary>
     Private Sub CargarDetalle()
-        Dim rsNumMovimiento As New DataTable
-        rsNumMovimiento = objRecepcion.DsRecorrerDetalle(CLng(Val(Me.Tag)))
+        Dim rsDetalle As New DataTable
+        rsDetalle = objRecepcion.DsRecorrerDetalle(CLng(Val(Me.Tag)))
         AgregarNuevoDetalle()
         dtDetalle.Rows.Clear()
         Try
             Dim i As Integer
             Dim cantidad As Decimal
-            For i = 0 To rsNumMovimiento.Rows.Count - 1
-                txtProducto.Tag = rsNumMovimiento.Rows(i)("CODPRODUCTO")
-                txtProducto.Text = rsNumMovimiento.Rows(i)("CODIGOBARRA")
-                lblProducto.Text = rsNumMovimiento.Rows(i)("DESPRODUCTO")
-                cantidad = rsNumMovimiento.Rows(i)("CANTIDAD")
+            For i = 0 To rsDetalle.Rows.Count - 1
+                txtProducto.Tag = rsDetalle.Rows(i)("CODPRODUCTO")
+                txtProducto.Text = rsDetalle.Rows(i)("CODIGOBARRA")
+                lblProducto.Text = rsDetalle.Rows(i)("DESPRODUCTO")
+                cantidad = rsDetalle.Rows(i)("CANTIDAD")
                 txtCantidad.TextoSQL(cantidad)
-                txtFalla.Text = rsNumMovimiento.Rows(i)("FALLA")
-                txtObservacion.Text = rsNumMovimiento.Rows(i)("OBSERVACION")
+                txtFalla.Text = rsDetalle.Rows(i)("FALLA")
+                txtObservacion.Text = rsDetalle.Rows(i)("OBSERVACION")
                 MakeDatasetDetalle()
                 AgregarNuevoDetalle()
             Next
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally
-            rsNumMovimiento.Dispose()
+            rsDetalle.Dispose()
             MakeStyleDetalle()
             If dtDetalle.Rows.Count <> 0 Then
                 dgDetalle.DataSource = dtDetalle
@@ -337,7 +336,7 @@ Public Class Recepcion
         ' The table name "dtDetalle" is the MappingName that MakeStyleDetalle relies on.
         dtDetalle = New DataTable("dtDetalle")
         dtDetalle.Clear()
-        Dim LinaID As New DataColumn("LINEA", GetType(Long))
+        Dim LineaID As New DataColumn("LINEA", GetType(Long))
         Dim CodProductoID As New DataColumn("CODPRODUCTO", GetType(Long))
         Dim CodigoBarraID As New DataColumn("CODIGOBARRA", GetType(String))
         Dim DesProductoID As New DataColumn("DESPRODUCTO", GetType(String))
@@ -345,7 +344,7 @@ Public Class Recepcion
         Dim CantidadID As New DataColumn("CANTIDAD", GetType(String))
         Dim FallaID As New DataColumn("FALLA", GetType(String))
         Dim ObservacionID As New DataColumn("OBSERVACION", GetType(String))
-        dtDetalle.Columns.Add(LinaID)
+        dtDetalle.Columns.Add(LineaID)
         dtDetalle.Columns.Add(CodProductoID)
         dtDetalle.Columns.Add(CodigoBarraID)
         dtDetalle.Columns.Add(DesProductoID)
@@ -1415,7 +1414,6 @@ Public Class Recepcion
             form.ShowDialog()
             If form.DialogResult = DialogResult.Yes Then
                 Dim Anlinea As Integer
-                Dim dsCambios As New DataSet
                 Anlinea = linea
                 ' linea goes back to 0 so a later edit does not point past the shortened table.
                 linea = 0

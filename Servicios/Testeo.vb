@@ -10,7 +10,6 @@ Partial Public Class Testeo
     Dim dtCodigo As DataTable
     Dim dtDescripcion As DataTable
     Dim dtDetalle As DataTable
-    Dim dtVentasGarantia As DataTable
     ''' <summary>
     ''' 0 means the next line is appended, and 2 means the row at linea is being edited.
     ''' </summary>
@@ -265,7 +264,7 @@ Partial Public Class Testeo
     ''' Order matters here. cb_estado must hold "OK" before Limpiar selects it, and Texto must
     ''' create dtDetalle and dtCodigo before Limpiar and VerificarDatos use them.
     ''' </summary>
-    Private Sub Recepcion_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Testeo_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AsignarEventos(Me)
         cargarCbEstado()
         Texto()
@@ -605,10 +604,10 @@ Partial Public Class Testeo
     ''' </summary>
     Private Sub txtSucursal_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSucursal.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtObservacion.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtTipoComprobante.Focus()
                 e.Handled = True
         End Select
@@ -616,10 +615,10 @@ Partial Public Class Testeo
 
     Private Sub txtTipoComprobante_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTipoComprobante.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtSucursal.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtTecnico.Focus()
                 e.Handled = True
         End Select
@@ -627,20 +626,20 @@ Partial Public Class Testeo
 
     Private Sub txtTecnico_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtTecnico.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtTipoComprobante.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtFechaAsignacion.Focus()
                 e.Handled = True
         End Select
     End Sub
-    Private Sub txtFechaRecepcion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
+    Private Sub txtFechaAsignacion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFechaAsignacion.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtTecnico.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txt_fechaFin.Focus()
                 e.Handled = True
         End Select
@@ -648,10 +647,10 @@ Partial Public Class Testeo
 
     Private Sub txtProducto_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtProducto.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txt_fechaFin.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtCantidad.Focus()
                 e.Handled = True
         End Select
@@ -659,10 +658,10 @@ Partial Public Class Testeo
 
     Private Sub txtCantidad_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCantidad.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtProducto.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 'ME LLEVA DE LA CANTIDAD AL ESTADO
                 cb_estado.Focus()
                 e.Handled = True
@@ -671,10 +670,10 @@ Partial Public Class Testeo
 
     Private Sub txtObservacion_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtObservacion.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtCantidad.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtSucursal.Focus()
                 e.Handled = True
         End Select
@@ -683,7 +682,7 @@ Partial Public Class Testeo
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         ' StringCadena lists the accepted characters. Any other key is swallowed by setting
         ' KeyAscii to 0, which marks the event as handled.
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -710,7 +709,7 @@ Partial Public Class Testeo
 
     Private Sub txtTipoComprobante_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTipoComprobante.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -734,7 +733,7 @@ Partial Public Class Testeo
 
     Private Sub txtTecnico_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTecnico.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -757,7 +756,7 @@ Partial Public Class Testeo
         End If
     End Sub
 
-    Private Sub txtFechaRecepcion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
+    Private Sub txtFechaAsignacion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFechaAsignacion.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
         If KeyAscii = 13 Then
             txt_fechaFin.Focus()
@@ -769,7 +768,7 @@ Partial Public Class Testeo
 
     Private Sub txtProducto_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtProducto.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -809,7 +808,7 @@ Partial Public Class Testeo
 
     Private Sub txtCantidad_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCantidad.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -824,7 +823,7 @@ Partial Public Class Testeo
 
     Private Sub txtObservacion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtObservacion.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -854,7 +853,7 @@ Partial Public Class Testeo
 
     Private Sub txtContacto_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -1433,8 +1432,6 @@ Partial Public Class Testeo
             pregunta.ShowDialog()
             If pregunta.DialogResult = System.Windows.Forms.DialogResult.Yes Then
                 Dim i As Integer
-                Dim newDataSet As DataSet
-                newDataSet = New DataSet
                 i = linea
                 ' The picked index is kept in i, and linea goes back to 0 before the delete.
                 linea = 0
@@ -1491,10 +1488,10 @@ Partial Public Class Testeo
 
     Private Sub txt_fechaFin_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_fechaFin.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtFechaAsignacion.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtProducto.Focus()
                 e.Handled = True
         End Select
@@ -1504,7 +1501,7 @@ Partial Public Class Testeo
     ''' </summary>
     Private Sub txt_motivo_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txt_motivo.KeyPress
         Dim KeyAscii As Short = CShort(Asc(e.KeyChar))
-        If InStr(StringCadena, CStr(Chr(KeyAscii))) = 0 Then
+        If InStr(StringCadena, Chr(KeyAscii)) = 0 Then
             KeyAscii = 0
         Else
             If KeyAscii = 13 Then
@@ -1536,10 +1533,10 @@ Partial Public Class Testeo
     End Sub
     Private Sub txt_motivo_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_motivo.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 cb_estado.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtObservacion.Focus()
                 e.Handled = True
         End Select
@@ -1559,10 +1556,10 @@ Partial Public Class Testeo
     End Sub
     Private Sub cb_estado_KeyDown(sender As Object, e As KeyEventArgs) Handles cb_estado.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 txtCantidad.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txt_motivo.Focus()
                 e.Handled = True
         End Select
@@ -1637,10 +1634,10 @@ Partial Public Class Testeo
 
     Private Sub txt_fechaTesteo_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_fechaTesteo.KeyDown
         Select Case e.KeyCode
-            Case 38 'UP arrow 
+            Case Keys.Up
                 cmdGrabar.Focus()
                 e.Handled = True
-            Case 40 'Down arrow 
+            Case Keys.Down
                 txtProducto.Focus()
                 e.Handled = True
         End Select
