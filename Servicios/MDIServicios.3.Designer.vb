@@ -1,4 +1,0 @@
-Partial Class MDIServicios
-    Inherits System.Windows.Forms.Form
-
-End Class
