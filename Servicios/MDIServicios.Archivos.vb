@@ -38,7 +38,7 @@ Partial Public Class MDIServicios
     End Sub
 
 
-    Private Sub MDIStock_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub RefrescarAlRedimensionar(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' The window is repainted on every resize so the background and labels redraw at the new
         ' size.
         Me.Refresh()
@@ -91,7 +91,7 @@ Partial Public Class MDIServicios
         Application.Restart()
     End Sub
 
-    Private Sub VentanaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CerrarTodasToolStripMenuItem.Click
+    Private Sub CerrarTodasToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CerrarTodasToolStripMenuItem.Click
         Dim x As Integer
         ' The loop bound is fixed when the loop starts. MdiChildren is read again on each pass and
         ' shrinks after every Close, so index 0 is always the next open child.
@@ -121,7 +121,7 @@ Partial Public Class MDIServicios
     End Sub
 
 
-    Private Sub MDIStock_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MDIServicios_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' WinPopup1 is brought to the front so that it is drawn above the other controls of the
         ' window.

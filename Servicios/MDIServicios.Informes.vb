@@ -131,7 +131,7 @@ Partial Public Class MDIServicios
         End If
 
     End Sub
-Private Sub SistemaToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles SistemaToolStripMenuItem.Click
+Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SistemaToolStripMenuItem.Click
         Dim Conf As New Configuracion
         If UsuNivel <> 1 Then
             Exit Sub
