@@ -11,7 +11,7 @@ Partial Public Class MDIServicios
     Inherits System.Windows.Forms.Form
 
     Private Sub SolucionesToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SolucionesToolStripMenuItem.Click
-        Dim OrdenTrabajo As New RangoSoluciones
+        Dim frmSoluciones As New RangoSoluciones
 
 
         ModuloCodigo = "Soluciones de Orden de Trabajo" 'Codigo del Modulo
@@ -20,11 +20,11 @@ Partial Public Class MDIServicios
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
             Exit Sub
         End If
-        AbreForm(OrdenTrabajo)
+        AbreForm(frmSoluciones)
 
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                "SISTEMAS", "MODULOUSUARIO", OrdenTrabajo.cmdMostrar, EmpCodigo) = False Then
+                                                "SISTEMAS", "MODULOUSUARIO", frmSoluciones.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
@@ -34,7 +34,7 @@ Partial Public Class MDIServicios
 
 
     Private Sub ManoDeObraToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ManoDeObraToolStripMenuItem.Click
-        Dim OrdenTrabajo As New RangoManoObra
+        Dim frmManoObra As New RangoManoObra
 
         ModuloCodigo = "Mano de Obra de Orden de Trabajo" 'Codigo del Modulo
 
@@ -42,11 +42,11 @@ Partial Public Class MDIServicios
             MsgBox("Acceso Denegado", MsgBoxStyle.Critical, "Control de Acceso")
             Exit Sub
         End If
-        AbreForm(OrdenTrabajo)
+        AbreForm(frmManoObra)
 
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                "SISTEMAS", "MODULOUSUARIO", OrdenTrabajo.cmdMostrar, EmpCodigo) = False Then
+                                                "SISTEMAS", "MODULOUSUARIO", frmManoObra.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
@@ -113,7 +113,7 @@ Partial Public Class MDIServicios
     End Sub
 
     Private Sub ConsultarESNToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConsultarESNToolStripMenuItem.Click
-        Dim movimiento As New ConsultaESN
+        Dim frmConsultaESN As New ConsultaESN
 
         ModuloCodigo = "Consultar ESN" 'Codigo del Modulo
 
@@ -122,10 +122,10 @@ Partial Public Class MDIServicios
             Exit Sub
         End If
 
-        AbreForm(movimiento)
+        AbreForm(frmConsultaESN)
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                              "SISTEMAS", "MODULOUSUARIO", movimiento.cmdConsultar, EmpCodigo) = False Then
+                                              "SISTEMAS", "MODULOUSUARIO", frmConsultaESN.cmdConsultar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
@@ -195,7 +195,7 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
     End Sub
 
     Private Sub EquiposEnTallerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EquiposEnTallerToolStripMenuItem.Click
-        Dim movimiento As New RangoOrdenTrabajoEquiposTaller
+        Dim frmEquiposTaller As New RangoOrdenTrabajoEquiposTaller
 
         ModuloCodigo = "Orden de Trabajo-Equipos en Taller" 'Codigo del Modulo
 
@@ -204,10 +204,10 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
             Exit Sub
         End If
 
-        AbreForm(movimiento)
+        AbreForm(frmEquiposTaller)
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                              "SISTEMAS", "MODULOUSUARIO", movimiento.cmdMostrar, EmpCodigo) = False Then
+                                              "SISTEMAS", "MODULOUSUARIO", frmEquiposTaller.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
@@ -280,7 +280,7 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
     End Sub
 
     Private Sub ResumenDeOTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ResumenDeOTToolStripMenuItem.Click
-        Dim movimiento As New RangoOrdenTrabajoPresupuestoVentas
+        Dim frmResumenOT As New RangoOrdenTrabajoPresupuestoVentas
 
         ModuloCodigo = "Resumen de OT" 'Codigo del Modulo
 
@@ -289,17 +289,17 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
             Exit Sub
         End If
 
-        AbreForm(movimiento)
+        AbreForm(frmResumenOT)
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                              "SISTEMAS", "MODULOUSUARIO", movimiento.cmdMostrar, EmpCodigo) = False Then
+                                              "SISTEMAS", "MODULOUSUARIO", frmResumenOT.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
     End Sub
 
     Private Sub TesteoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TesteoToolStripMenuItem.Click
-        Dim movimiento As New OrdenDeTesteo
+        Dim frmOrdenTesteo As New OrdenDeTesteo
 
         ModuloCodigo = "Orden de Testeo" 'Codigo del Modulo
 
@@ -309,16 +309,16 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
         End If
 
         If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                          "SISTEMAS", "MODULOUSUARIO", movimiento.cmdAnterior, movimiento.cmdPrimero, movimiento.cmdSiguiente, movimiento.cmdUltimo, movimiento.cmdEliminar, movimiento.cmdBuscar, movimiento.cmdNuevo, movimiento.cmdModificar, EmpCodigo) = False Then
+                                                          "SISTEMAS", "MODULOUSUARIO", frmOrdenTesteo.cmdAnterior, frmOrdenTesteo.cmdPrimero, frmOrdenTesteo.cmdSiguiente, frmOrdenTesteo.cmdUltimo, frmOrdenTesteo.cmdEliminar, frmOrdenTesteo.cmdBuscar, frmOrdenTesteo.cmdNuevo, frmOrdenTesteo.cmdModificar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
         End If
 
-        AbreForm(movimiento)
+        AbreForm(frmOrdenTesteo)
 
     End Sub
 
     Private Sub TesteoToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles TesteoToolStripMenuItem1.Click
-        Dim movimiento As New Testeo
+        Dim frmTesteo As New Testeo
 
         ModuloCodigo = "Testeo" 'Codigo del Modulo
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -327,16 +327,16 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
         End If
 
         If sentFuncion.Otorgarpermisos_sin_reporte(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                          "SISTEMAS", "MODULOUSUARIO", movimiento.cmdAnterior, movimiento.cmdPrimero, movimiento.cmdSiguiente, movimiento.cmdUltimo, movimiento.cmdEliminar, movimiento.cmdBuscar, movimiento.cmdNuevo, movimiento.cmdModificar, EmpCodigo) = False Then
+                                                          "SISTEMAS", "MODULOUSUARIO", frmTesteo.cmdAnterior, frmTesteo.cmdPrimero, frmTesteo.cmdSiguiente, frmTesteo.cmdUltimo, frmTesteo.cmdEliminar, frmTesteo.cmdBuscar, frmTesteo.cmdNuevo, frmTesteo.cmdModificar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
         End If
 
-        AbreForm(movimiento)
+        AbreForm(frmTesteo)
 
     End Sub
 
     Private Sub ResumenOrdenDeTesteoToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ResumenOrdenDeTesteoToolStripMenuItem1.Click
-        Dim movimiento As New RangoOrdenTesteo
+        Dim frmResumenTesteo As New RangoOrdenTesteo
 
         ModuloCodigo = "Resumen Orden de Testeo" 'Codigo del Modulo
         If sentFuncion.Entrar_OpciondeMenu(UsuCodigo, ModuloCodigo, EmpCodigo, NumSistemas) = 0 Then
@@ -345,10 +345,10 @@ Private Sub SistemaToolStripMenuItem_Click(sender As Object, e As EventArgs) Han
         End If
 
 
-        AbreForm(movimiento)
+        AbreForm(frmResumenTesteo)
 
         If sentFuncion.Otorgarpermisos_reportes(ModuloCodigo, NumSistemas, UsuCodigo, "MODULOS", "USUARIO",
-                                                  "SISTEMAS", "MODULOUSUARIO", movimiento.cmdMostrar, EmpCodigo) = False Then
+                                                  "SISTEMAS", "MODULOUSUARIO", frmResumenTesteo.cmdMostrar, EmpCodigo) = False Then
             MsgBox("Usuario no tiene Permiso", MsgBoxStyle.Information, "Error")
             Exit Sub
         End If
