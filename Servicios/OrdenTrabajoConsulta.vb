@@ -77,7 +77,7 @@ Public Class OrdenTrabajoConsulta
         Dim node As XmlNode
         ' Enumerating the element walks its child nodes. The Name = "add" test skips comments and
         ' other elements, but an "add" without a key attribute would fail on .Value.
-        For Each node In CType(oXmlDocument.Item("configuration").Item("Usuario"), XmlNode)
+        For Each node In oXmlDocument.Item("configuration").Item("Usuario")
             If node.Name = "add" Then
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If node.Attributes.GetNamedItem("value").Value = "1" Then
@@ -108,7 +108,7 @@ Public Class OrdenTrabajoConsulta
         Dim oXmlDocument As New XmlDocument()
         oXmlDocument.Load(FileConfig.FullName)
         Dim node As XmlNode
-        For Each node In CType(oXmlDocument.Item("configuration").Item("Usuario"), XmlNode)
+        For Each node In oXmlDocument.Item("configuration").Item("Usuario")
             If node.Name = "add" Then
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = FormWindowState.Maximized Then
