@@ -62,10 +62,10 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Dim filepath As String = filefullpath
         filepath = Path.GetDirectoryName(filefullpath)
         Dim file As FileInfo = New FileInfo(filepath & "\ElriVo.xml")
-        Dim xmlNodo As XmlDocument = New XmlDocument
-        xmlNodo.Load(file.FullName)
+        Dim xmlDoc As XmlDocument = New XmlDocument
+        xmlDoc.Load(file.FullName)
         Dim node As XmlNode
-        For Each node In xmlNodo("configuration")("Usuario")
+        For Each node In xmlDoc("configuration")("Usuario")
             If node.Name = "add" Then
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If node.Attributes.GetNamedItem("value").Value = "1" Then
@@ -94,10 +94,10 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
         Dim filepath As String = filefullpath
         filepath = Path.GetDirectoryName(filefullpath)
         Dim file As FileInfo = New FileInfo(filepath & "\ElriVo.xml")
-        Dim xmlNodo As XmlDocument = New XmlDocument
-        xmlNodo.Load(file.FullName)
+        Dim xmlDoc As XmlDocument = New XmlDocument
+        xmlDoc.Load(file.FullName)
         Dim node As XmlNode
-        For Each node In xmlNodo("configuration")("Usuario")
+        For Each node In xmlDoc("configuration")("Usuario")
             If node.Name = "add" Then
                 If node.Attributes.GetNamedItem("key").Value = Me.Name.ToString Then
                     If Me.WindowState = FormWindowState.Maximized Then
@@ -114,7 +114,7 @@ Handles BottomRightColor.ColorChanged, TopLeftColor.ColorChanged
                 End If
             End If
         Next
-        xmlNodo.Save(file.FullName)
+        xmlDoc.Save(file.FullName)
     End Sub
 
     Private Sub Salir(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
