@@ -55,8 +55,8 @@ Public Class AutorizacionOrdenTrabajo
     ''' absent.
     ''' </summary>
     Private Sub Configuraciones()
-        Dim LeerArchivo As Assembly = Assembly.GetExecutingAssembly()
-        Dim Ubica As String = LeerArchivo.Location
+        Dim ensamblado As Assembly = Assembly.GetExecutingAssembly()
+        Dim Ubica As String = ensamblado.Location
         Dim fic As String
         fic = Ubica
         fic = System.IO.Path.GetDirectoryName(Ubica)
@@ -90,8 +90,8 @@ Public Class AutorizacionOrdenTrabajo
     ''' never added.
     ''' </summary>
     Private Sub _Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim LeerArchivo As Assembly = Assembly.GetExecutingAssembly()
-        Dim Ubica As String = LeerArchivo.Location
+        Dim ensamblado As Assembly = Assembly.GetExecutingAssembly()
+        Dim Ubica As String = ensamblado.Location
         Dim fic As String
         fic = Ubica
         fic = System.IO.Path.GetDirectoryName(Ubica)
