@@ -26,8 +26,8 @@ Public Class OrdenTrabajo
     Dim da As SqlDataAdapter
     Dim i As Integer
     Class Tablas
-        Public Property Tabla1() As New DataTable
-        Public Property Tabla2() As New DataTable
+        Public Property Cliente() As New DataTable
+        Public Property Producto() As New DataTable
     End Class
     Public Function Insertar(ByVal fechaMovimiento As String, ByVal fechaProceso As String, ByVal codTecnico As Long, ByVal codCliente As Long, ByVal marca As String, ByVal modelo As String, ByVal ESN As String, ByVal garantia As Integer, ByVal observacion As String, ByVal detalle As DataTable, ByVal ip As String, ByVal codSucursal As Long, ByVal codComprobante As Long, ByVal codUsuario As Long, ByVal codEmpresa As Long, ByVal fechaRecepcion As String, ByVal horaRecepcion As String, ByVal fechaPrometido As String, ByVal horaPrometido As String, ByVal codProducto As Long, ByVal codTecnicoAsignado As Long, ByVal avisado As Short, ByVal codRecepcion As String, ByVal CONTACTO2 As String) As Boolean
         Dim codigoGenerado As Long
@@ -836,9 +836,9 @@ Public Class OrdenTrabajo
             cmd.Connection = sqlc
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
-            da.Fill(tabla.Tabla1)
+            da.Fill(tabla.Cliente)
 
-            lista = tabla.Tabla1.Rows(0).Item("CODLISTA")
+            lista = tabla.Cliente.Rows(0).Item("CODLISTA")
 
             sql = ""
             sql = " SELECT P.DESPRODUCTO, P.ACTUALIZARSTOCK, P.CODIVA, I.NUMIVA, TL.CODMONEDA, M.NUMMONEDA, F.DESFAMILIA, F.CODFAMILIA, PR.PRECIOVENTA PRECIO " & _
@@ -851,7 +851,7 @@ Public Class OrdenTrabajo
                 " WHERE P.CODPRODUCTO = " & codProducto & " AND TL.CODLISTA = " & lista
             cmd.CommandText = sql
             da = New SqlDataAdapter(cmd)
-            da.Fill(tabla.Tabla2)
+            da.Fill(tabla.Producto)
         Catch ex As Exception
             MsgBox(ex.ToString)
         Finally

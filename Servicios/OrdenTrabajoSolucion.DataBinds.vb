@@ -429,19 +429,19 @@ Partial Public Class OrdenTrabajoSolucion
             '=============
             'cliente
             '=============
-            tipocliente = tb.Tabla1.Rows(0)("CODTIPOCLIENTE")
+            tipocliente = tb.Cliente.Rows(0)("CODTIPOCLIENTE")
             ' Both result tables are read at row 0, so an empty table throws here or in the
             ' product block below.
-            listaprecio = tb.Tabla1.Rows(0)("CODLISTA")
+            listaprecio = tb.Cliente.Rows(0)("CODLISTA")
 
 
             '=============
             'Producto
             '=============
-            CODFAMILIA = tb.Tabla2.Rows(0)("CODFAMILIA")
-            DESFAMILIA = tb.Tabla2.Rows(0)("DESFAMILIA")
-            Dim actualizarStock As Byte = tb.Tabla2.Rows(0)("ACTUALIZARSTOCK")
-            TextBox6.Text = tb.Tabla2.Rows(0)("DESPRODUCTO")
+            CODFAMILIA = tb.Producto.Rows(0)("CODFAMILIA")
+            DESFAMILIA = tb.Producto.Rows(0)("DESFAMILIA")
+            Dim actualizarStock As Byte = tb.Producto.Rows(0)("ACTUALIZARSTOCK")
+            TextBox6.Text = tb.Producto.Rows(0)("DESPRODUCTO")
 
             '=============
             'Precio
@@ -462,15 +462,15 @@ Partial Public Class OrdenTrabajoSolucion
             '=============
             'Moneda
             '=============
-            TextBox10.Tag = tb.Tabla2.Rows(0)("CODMONEDA")
-            TextBox10.Text = tb.Tabla2.Rows(0)("NUMMONEDA")
+            TextBox10.Tag = tb.Producto.Rows(0)("CODMONEDA")
+            TextBox10.Text = tb.Producto.Rows(0)("NUMMONEDA")
 
 
             '=============
             'Iva
             '=============
-            TextBox11.Tag = tb.Tabla2.Rows(0)("CODIVA")
-            TextBox11.Text = tb.Tabla2.Rows(0)("NUMIVA")
+            TextBox11.Tag = tb.Producto.Rows(0)("CODIVA")
+            TextBox11.Text = tb.Producto.Rows(0)("NUMIVA")
             TxtMoneda4.TextoSQL(1)
             ' Focus moves to TxtMoneda4 only after the currency and tax fields are filled.
             TxtMoneda4.Focus()

@@ -210,9 +210,9 @@ Public Class DatosTests
         precio.Close()
 
         Dim producto = New SentOrdenTrabajo.OrdenTrabajo().ConsultaProducto(Cli, Pro)
-        Assert.Equal(901, CInt(producto.Tabla1.Rows(0)("CODLISTA")))
-        Assert.Equal("EQUIPO PRUEBA", producto.Tabla2.Rows(0)("DESPRODUCTO").ToString.Trim)
-        Assert.Equal(2000D, CDec(producto.Tabla2.Rows(0)("PRECIO")))
+        Assert.Equal(901, CInt(producto.Cliente.Rows(0)("CODLISTA")))
+        Assert.Equal("EQUIPO PRUEBA", producto.Producto.Rows(0)("DESPRODUCTO").ToString.Trim)
+        Assert.Equal(2000D, CDec(producto.Producto.Rows(0)("PRECIO")))
 
         Dim cod As Long = NuevaOrden(New SentOrdenTrabajo.OrdenTrabajo, "03/03/2031")
         Assert.Equal(1, New SentOrdenTrabajo.OrdenTrabajo().OrdenesPrometidas("03/03/2031"))
