@@ -1,47 +1,41 @@
 namespace TalnoTec {
-    #region USINGS
-    
     using System;
     using System.Data;
     using System.Windows.Forms;
     using Microsoft.VisualBasic;
-    using Microsoft.VisualBasic.CompilerServices;
-    
-    
-    #endregion
-    
+
     public partial class Informes
     {
         public DataSet infOrdenTrabajoEquiposTaller(string desdeSucursal, string hastaSucursal, string desdeComprobante, string hastaComprobante, string desdeNumero, string hastaNumero, string desdeCliente, string hastaCliente, string desdeTecnico, string hastaTecnico, string desdeFecha, string hastaFecha, byte orden, byte tipo, byte estado, string condicion, byte titulo) {
             ds.Clear();
             sql = "";
-            sql = ("SELECT OTC.NUMOT, OTC.CODOT, OTC.CODCOMPROBANTE, TCO.NUMTIPOCOMPRO, TCO.DESCOMPROBANTE, OTC.CODCLIENTE, CLI.NUMCLIENTE, RTRIM(CLI.APELLIDO) + \' \' + RTRIM(CLI.NOMBRE) AS DESCLIENTE, OTC.CODSUCURSAL, SUC.NUMSUCURSAL, SUC.DESSUCURSAL, ISNULL(OTC.CODTECNICOAS" +
-                    "IGNADO, 0) AS CODTECNICOASIGNADO, ISNULL(OTE.NUMTECNICO, 0) AS NUMTECNICO, ISNU" +
-                    "LL(OTE.DESTECNICO, \'\') AS DESTECNICO, CONVERT(VARCHAR(10), OTC.FECHAMOVIMIENTO, " +
-                    "103) AS FECHAMOVIMIENTO, OTC.FECHAMOVIMIENTO AS FECHAMOVIMIENTOORDEN, CONVERT(VA" +
-                    "RCHAR(10), OTC.FECHAPROCESO, 103) AS FECHAPROCESO, OTC.OBSERVACION, OTC.FECHAPRO" +
-                    "CESO AS FECHAPROCESOORDEN, ISNULL(CONVERT(VARCHAR(10), OTC.FECHAAUTORI, 103), \'\')" +
-                    " AS FECHAAUTORI, ISNULL(CONVERT(VARCHAR(10), OTC.FECHACIERRE, 103), \'\') AS FECHA" +
-                    "CIERRE, OTC.ESTADO, OTC.MARCA, OTC.MODELO, OTC.ESN, OTC.TOTALOT, CONVERT(VARCHAR(1" +
-                    "0), OTC.FECHARECEPCION, 103) AS FECHARECEPCION, OTC.HORARECEPCION, CONVERT(VARCHA" +
-                    "R(10), OTC.FECHAPROMETIDO, 103) AS FECHAPROMETIDO, OTC.HORAPROMETIDO, OTC.FECHAR" +
-                    "ECEPCION AS FECHARECEPCIONORDEN, OTC.FECHAPROMETIDO AS FECHAPROMETIDOORDEN, OTC.C" +
-                    "ODPRODUCTO, PRO.CODIGOBARRA, PRO.DESPRODUCTO, MAR.DESMARCA FROM OTCABECERA OTC I" +
-                    "NNER JOIN TIPOCOMPROBANTE TCO ON TCO.CODCOMPROBANTE = OTC.CODCOMPROBANTE INNER JO" +
-                    "IN CLIENTES CLI ON CLI.CODCLIENTE = OTC.CODCLIENTE INNER JOIN SUCURSAL SUC ON SUC" +
-                    ".CODSUCURSAL = OTC.CODSUCURSAL INNER JOIN PRODUCTOS PRO ON PRO.CODPRODUCTO = OTC." +
-                    "CODPRODUCTO INNER JOIN MARCA MAR ON MAR.CODMARCA = PRO.CODMARCA LEFT OUTER JOIN O" +
-                    "TTECNICO OTE ON OTE.CODTECNICO = OTC.CODTECNICOASIGNADO WHERE OTC.CODEMPRESA = " +
-                    Conversions.ToString(empCodigo) + " " + condicion + "ORDER BY SUC.NUMSUCURSAL, ");
+            sql = "SELECT OTC.NUMOT, OTC.CODOT, OTC.CODCOMPROBANTE, TCO.NUMTIPOCOMPRO, TCO.DESCOMPROBANTE, OTC.CODCLIENTE, " +
+                    "CLI.NUMCLIENTE, RTRIM(CLI.APELLIDO) + ' ' + RTRIM(CLI.NOMBRE) AS DESCLIENTE, OTC.CODSUCURSAL, SUC.NUMSUCURSAL, " +
+                    "SUC.DESSUCURSAL, ISNULL(OTC.CODTECNICOASIGNADO, 0) AS CODTECNICOASIGNADO, ISNULL(OTE.NUMTECNICO, 0) AS NUMTECNICO, " +
+                    "ISNULL(OTE.DESTECNICO, '') AS DESTECNICO, CONVERT(VARCHAR(10), OTC.FECHAMOVIMIENTO, 103) AS FECHAMOVIMIENTO, " +
+                    "OTC.FECHAMOVIMIENTO AS FECHAMOVIMIENTOORDEN, CONVERT(VARCHAR(10), OTC.FECHAPROCESO, 103) AS FECHAPROCESO, " +
+                    "OTC.OBSERVACION, OTC.FECHAPROCESO AS FECHAPROCESOORDEN, " +
+                    "ISNULL(CONVERT(VARCHAR(10), OTC.FECHAAUTORI, 103), '') AS FECHAAUTORI, " +
+                    "ISNULL(CONVERT(VARCHAR(10), OTC.FECHACIERRE, 103), '') AS FECHACIERRE, OTC.ESTADO, OTC.MARCA, OTC.MODELO, OTC.ESN, " +
+                    "OTC.TOTALOT, CONVERT(VARCHAR(10), OTC.FECHARECEPCION, 103) AS FECHARECEPCION, OTC.HORARECEPCION, " +
+                    "CONVERT(VARCHAR(10), OTC.FECHAPROMETIDO, 103) AS FECHAPROMETIDO, OTC.HORAPROMETIDO, " +
+                    "OTC.FECHARECEPCION AS FECHARECEPCIONORDEN, OTC.FECHAPROMETIDO AS FECHAPROMETIDOORDEN, OTC.CODPRODUCTO, " +
+                    "PRO.CODIGOBARRA, PRO.DESPRODUCTO, MAR.DESMARCA FROM OTCABECERA OTC " +
+                    "INNER JOIN TIPOCOMPROBANTE TCO ON TCO.CODCOMPROBANTE = OTC.CODCOMPROBANTE " +
+                    "INNER JOIN CLIENTES CLI ON CLI.CODCLIENTE = OTC.CODCLIENTE " +
+                    "INNER JOIN SUCURSAL SUC ON SUC.CODSUCURSAL = OTC.CODSUCURSAL " +
+                    "INNER JOIN PRODUCTOS PRO ON PRO.CODPRODUCTO = OTC.CODPRODUCTO INNER JOIN MARCA MAR ON MAR.CODMARCA = PRO.CODMARCA " +
+                    "LEFT OUTER JOIN OTTECNICO OTE ON OTE.CODTECNICO = OTC.CODTECNICOASIGNADO WHERE OTC.CODEMPRESA = " + empCodigo + " " + condicion +
+                    "ORDER BY SUC.NUMSUCURSAL, ";
             switch(orden) {
                 case 0:
-                    sql = (sql + "FECHAPROMETIDOORDEN, TCO.NUMTIPOCOMPRO, OTC.NUMOT");
+                    sql += "FECHAPROMETIDOORDEN, TCO.NUMTIPOCOMPRO, OTC.NUMOT";
                     break;
                 case 1:
-                    sql = (sql + "FECHARECEPCIONORDEN, TCO.NUMTIPOCOMPRO, OTC.NUMOT");
+                    sql += "FECHARECEPCIONORDEN, TCO.NUMTIPOCOMPRO, OTC.NUMOT";
                     break;
                 case 2:
-                    sql = (sql + "OTC.NUMOT");
+                    sql += "OTC.NUMOT";
                     break;
             }
             try {
@@ -65,7 +59,7 @@ namespace TalnoTec {
                     row["Campo13"] = dr["MARCA"];
                     row["Campo14"] = dr["MODELO"];
                     row["Campo15"] = dr["ESN"];
-                    if (Operators.ConditionalCompareObjectEqual(dr["ESTADO"], 0, false)) {
+                    if (Convert.ToDecimal(dr["ESTADO"]) == 0) {
                         row["Campo16"] = "NO";
                     }
                     else {
@@ -147,25 +141,21 @@ namespace TalnoTec {
         public DataSet infOrdenTrabajoCerradaFecha(string desdeSucursal, string hastaSucursal, string desdeComprobante, string hastaComprobante, string desdeNumero, string hastaNumero, string desdeCliente, string hastaCliente, string desdeTecnico, string hastaTecnico, string desdeFecha, string hastaFecha, byte detalle, string condicion, byte titulo) {
             ds.Clear();
             sql = "";
-            sql = (" SELECT S.CODSUCURSAL,  REPLICATE(\'0\',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUC" +
-                    "URSAL)) AS NUMSUCURSALORDEN,  RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUC" +
-                    "URSAL) AS DESSUCURSAL,  TC.CODCOMPROBANTE,  REPLICATE(\'0\',5-LEN(RTRIM(TC.NUMTIPO" +
-                    "COMPRO)))+LTRIM(RTRIM(TC.NUMTIPOCOMPRO)) AS NUMCOMPROBANTEORDEN,  RTRIM(TC.NUMTIPO" +
-                    "COMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS DESCOMPROBANTE,  OT.NUMOT," +
-                    "  CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103) AS FECMOVIMIENTO,  CONVERT(VARCHAR(" +
-                    "10), OT.FECHAPROCESO, 103) AS FECPROCESO,  CONVERT(VARCHAR(10), OT.FECHACIERRE, 10" +
-                    "3) AS FECCIERRE,  CL.CODCLIENTE, RTRIM(CL.NUMCLIENTE) AS NUMCLIENTE, LTRIM(RTRIM(" +
-                    "CL.APELLIDO)+\' \'+RTRIM(CL.NOMBRE)) AS DESCLIENTE,  T.CODTECNICO, RTRIM(T.NUMTEC" +
-                    "NICO) AS NUMTECNICO, RTRIM(T.DESTECNICO) AS DESTECNICO,  OT.MARCA, OT.MODELO, OT." +
-                    "ESN,  CASE ISNULL(OT.ESTADO, 0) WHEN 0 THEN \'No\' ELSE \'Si\' END AS GARANTIA,  RT" +
-                    "RIM(OT.OBSERVACION) AS OBSERVACION, RTRIM(OTD.DESCRIPCION) AS DESCRIPCION, OTD.CO" +
-                    "DDETALLE AS LINEA  FROM OTCABECERA OT INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S" +
-                    ".CODSUCURSAL  INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBA" +
-                    "NTE  INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENTE  INNER JOIN OTTECNIC" +
-                    "O T ON OT.CODTECNICO = T.CODTECNICO  INNER JOIN OTPROBLEMADETALLE OTD ON OT.CODOT" +
-                    " = OTD.CODOT  WHERE OT.CODEMPRESA = " + Conversions.ToString(empCodigo) + " AND OT.FECH" +
-                    "ACIERRE IS NOT NULL " + condicion + " ORDER BY NUMSUCURSALORDEN, OT.FECHACIERRE, NU" +
-                    "MCOMPROBANTEORDEN, NUMOT, LINEA ");
+            sql = " SELECT S.CODSUCURSAL,  REPLICATE('0',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUCURSAL)) AS NUMSUCURSALORDEN,  " +
+                    "RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUCURSAL) AS DESSUCURSAL,  TC.CODCOMPROBANTE,  " +
+                    "REPLICATE('0',5-LEN(RTRIM(TC.NUMTIPOCOMPRO)))+LTRIM(RTRIM(TC.NUMTIPOCOMPRO)) AS NUMCOMPROBANTEORDEN,  " +
+                    "RTRIM(TC.NUMTIPOCOMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS DESCOMPROBANTE,  OT.NUMOT,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103) AS FECMOVIMIENTO,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAPROCESO, 103) AS FECPROCESO,  CONVERT(VARCHAR(10), OT.FECHACIERRE, 103) AS FECCIERRE,  " +
+                    "CL.CODCLIENTE, RTRIM(CL.NUMCLIENTE) AS NUMCLIENTE, LTRIM(RTRIM(CL.APELLIDO)+' '+RTRIM(CL.NOMBRE)) AS DESCLIENTE,  " +
+                    "T.CODTECNICO, RTRIM(T.NUMTECNICO) AS NUMTECNICO, RTRIM(T.DESTECNICO) AS DESTECNICO,  OT.MARCA, OT.MODELO, OT.ESN,  " +
+                    "CASE ISNULL(OT.ESTADO, 0) WHEN 0 THEN 'No' ELSE 'Si' END AS GARANTIA,  RTRIM(OT.OBSERVACION) AS OBSERVACION, " +
+                    "RTRIM(OTD.DESCRIPCION) AS DESCRIPCION, OTD.CODDETALLE AS LINEA  FROM OTCABECERA OT " +
+                    "INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL  " +
+                    "INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE  " +
+                    "INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENTE  INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO  " +
+                    "INNER JOIN OTPROBLEMADETALLE OTD ON OT.CODOT = OTD.CODOT  WHERE OT.CODEMPRESA = " + empCodigo + " AND OT.FECHACIERRE IS NOT NULL " + condicion +
+                    " ORDER BY NUMSUCURSALORDEN, OT.FECHACIERRE, NUMCOMPROBANTEORDEN, NUMOT, LINEA ";
             try {
                 ds.ReadXml(direccion);
                 ser.Abrir(ref sqlc);
@@ -223,25 +213,22 @@ namespace TalnoTec {
         public DataSet infOrdenTrabajoAutorizadaFecha(string desdeSucursal, string hastaSucursal, string desdeComprobante, string hastaComprobante, string desdeNumero, string hastaNumero, string desdeCliente, string hastaCliente, string desdeTecnico, string hastaTecnico, string desdeFecha, string hastaFecha, byte detalle, string condicion, byte titulo) {
             ds.Clear();
             sql = "";
-            sql = (" SELECT S.CODSUCURSAL,  REPLICATE(\'0\',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUC" +
-                    "URSAL)) AS NUMSUCURSALORDEN,  RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUC" +
-                    "URSAL) AS DESSUCURSAL,  TC.CODCOMPROBANTE,  REPLICATE(\'0\',5-LEN(RTRIM(TC.NUMTIPO" +
-                    "COMPRO)))+LTRIM(RTRIM(TC.NUMTIPOCOMPRO)) AS NUMCOMPROBANTEORDEN,  RTRIM(TC.NUMTIPO" +
-                    "COMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS DESCOMPROBANTE,  OT.NUMOT," +
-                    "  CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103) AS FECMOVIMIENTO,  CONVERT(VARCHAR(" +
-                    "10), OT.FECHAPROCESO, 103) AS FECPROCESO,  CONVERT(VARCHAR(10), OT.FECHACIERRE, 10" +
-                    "3) AS FECCIERRE,  CONVERT(VARCHAR(10), OT.FECHAAUTORI, 103) AS FECAUTORI,  CL.CODC" +
-                    "LIENTE, RTRIM(CL.NUMCLIENTE) AS NUMCLIENTE, LTRIM(RTRIM(CL.APELLIDO)+\' \'+RTRIM(CL" +
-                    ".NOMBRE)) AS DESCLIENTE,  T.CODTECNICO, RTRIM(T.NUMTECNICO) AS NUMTECNICO, RTRIM(T" +
-                    ".DESTECNICO) AS DESTECNICO,  OT.MARCA, OT.MODELO, OT.ESN,  CASE ISNULL(OT.ESTADO, " +
-                    "0) WHEN 0 THEN \'No\' ELSE \'Si\' END AS GARANTIA,  RTRIM(OT.OBSERVACION) AS OBSERVAC" +
-                    "ION, RTRIM(OTD.DESCRIPCION) AS DESCRIPCION, OTD.CODDETALLE AS LINEA  FROM OTCABEC" +
-                    "ERA OT INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL  INNER JOIN TIPOCO" +
-                    "MPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE  INNER JOIN CLIENTES CL ON O" +
-                    "T.CODCLIENTE = CL.CODCLIENTE  INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNI" +
-                    "CO  INNER JOIN OTPROBLEMADETALLE OTD ON OT.CODOT = OTD.CODOT  WHERE OT.CODEMPRESA" +
-                    " = " + Conversions.ToString(empCodigo) + " AND OT.FECHAAUTORI IS NOT NULL " + condicion +
-                    " ORDER BY NUMSUCURSALORDEN, OT.FECHAAUTORI, NUMCOMPROBANTEORDEN, NUMOT, LINEA ");
+            sql = " SELECT S.CODSUCURSAL,  REPLICATE('0',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUCURSAL)) AS NUMSUCURSALORDEN,  " +
+                    "RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUCURSAL) AS DESSUCURSAL,  TC.CODCOMPROBANTE,  " +
+                    "REPLICATE('0',5-LEN(RTRIM(TC.NUMTIPOCOMPRO)))+LTRIM(RTRIM(TC.NUMTIPOCOMPRO)) AS NUMCOMPROBANTEORDEN,  " +
+                    "RTRIM(TC.NUMTIPOCOMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS DESCOMPROBANTE,  OT.NUMOT,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103) AS FECMOVIMIENTO,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAPROCESO, 103) AS FECPROCESO,  CONVERT(VARCHAR(10), OT.FECHACIERRE, 103) AS FECCIERRE,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAAUTORI, 103) AS FECAUTORI,  CL.CODCLIENTE, RTRIM(CL.NUMCLIENTE) AS NUMCLIENTE, " +
+                    "LTRIM(RTRIM(CL.APELLIDO)+' '+RTRIM(CL.NOMBRE)) AS DESCLIENTE,  T.CODTECNICO, RTRIM(T.NUMTECNICO) AS NUMTECNICO, " +
+                    "RTRIM(T.DESTECNICO) AS DESTECNICO,  OT.MARCA, OT.MODELO, OT.ESN,  " +
+                    "CASE ISNULL(OT.ESTADO, 0) WHEN 0 THEN 'No' ELSE 'Si' END AS GARANTIA,  RTRIM(OT.OBSERVACION) AS OBSERVACION, " +
+                    "RTRIM(OTD.DESCRIPCION) AS DESCRIPCION, OTD.CODDETALLE AS LINEA  FROM OTCABECERA OT " +
+                    "INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL  " +
+                    "INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE  " +
+                    "INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENTE  INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO  " +
+                    "INNER JOIN OTPROBLEMADETALLE OTD ON OT.CODOT = OTD.CODOT  WHERE OT.CODEMPRESA = " + empCodigo + " AND OT.FECHAAUTORI IS NOT NULL " + condicion +
+                    " ORDER BY NUMSUCURSALORDEN, OT.FECHAAUTORI, NUMCOMPROBANTEORDEN, NUMOT, LINEA ";
             try {
                 ds.ReadXml(direccion);
                 ser.Abrir(ref sqlc);
@@ -299,29 +286,26 @@ namespace TalnoTec {
         public DataSet infOrdenTrabajoConsulta(string desdeSucursal, string hastaSucursal, string desdeComprobante, string hastaComprobante, string desdeNumero, string hastaNumero, string desdeCliente, string hastaCliente, string desdeTecnico, string hastaTecnico, string desdeFecha, string hastaFecha, byte tipo, byte detalle, string condicion, byte titulo) {
             ds.Clear();
             sql = "";
-            sql = (" SELECT S.CODSUCURSAL,  REPLICATE(\'0\',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUC" +
-                    "URSAL)) AS NUMSUCURSALORDEN,  RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUC" +
-                    "URSAL) AS DESSUCURSAL,  TC.CODCOMPROBANTE,  REPLICATE(\'0\',5-LEN(RTRIM(TC.NUMTIPO" +
-                    "COMPRO)))+LTRIM(RTRIM(TC.NUMTIPOCOMPRO)) AS NUMCOMPROBANTEORDEN,  RTRIM(TC.NUMTIPO" +
-                    "COMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS DESCOMPROBANTE,  OT.NUMOT," +
-                    "  CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103) AS FECMOVIMIENTO,  CONVERT(VARCHAR(" +
-                    "10), OT.FECHAPROCESO, 103) AS FECPROCESO,  CL.CODCLIENTE,  REPLICATE(\'0\',10-LEN(R" +
-                    "TRIM(CL.NUMCLIENTE)))+LTRIM(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTEORDEN,  RTRIM(CL.NU" +
-                    "MCLIENTE) AS NUMCLIENTE, LTRIM(RTRIM(CL.APELLIDO)+\' \'+RTRIM(CL.NOMBRE)) AS DESCLIE" +
-                    "NTE,  T.CODTECNICO, RTRIM(T.NUMTECNICO) AS NUMTECNICO, RTRIM(T.DESTECNICO) AS DEST" +
-                    "ECNICO,  OT.MARCA, OT.MODELO, OT.ESN,  CASE ISNULL(ESTADO, 0) WHEN 0 THEN \'No\' ELS" +
-                    "E \'Si\' END AS GARANTIA,  RTRIM(OT.OBSERVACION) AS OBSERVACION, RTRIM(OTD.DESCRIPCIO" +
-                    "N) AS DESCRIPCION, OTD.CODDETALLE AS LINEA  FROM OTCABECERA OT INNER JOIN SUCURSAL" +
-                    " S ON OT.CODSUCURSAL = S.CODSUCURSAL  INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPR" +
-                    "OBANTE = TC.CODCOMPROBANTE  INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENT" +
-                    "E  INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO  INNER JOIN OTPROBLEMADE" +
-                    "TALLE OTD ON OT.CODOT = OTD.CODOT  WHERE OT.CODEMPRESA = " + Conversions.ToString(empCodigo) +
-                    " " + condicion + " ORDER BY NUMSUCURSALORDEN, ");
-            if ((tipo == 0)) {
-                sql = (sql + "NUMCLIENTEORDEN, OT.FECHAMOVIMIENTO, NUMCOMPROBANTEORDEN, NUMOT, LINEA ");
+            sql = " SELECT S.CODSUCURSAL,  REPLICATE('0',5-LEN(RTRIM(S.NUMSUCURSAL)))+LTRIM(RTRIM(S.NUMSUCURSAL)) AS NUMSUCURSALORDEN,  " +
+                    "RTRIM(S.NUMSUCURSAL) AS NUMSUCURSAL, RTRIM(S.DESSUCURSAL) AS DESSUCURSAL,  TC.CODCOMPROBANTE,  " +
+                    "REPLICATE('0',5-LEN(RTRIM(TC.NUMTIPOCOMPRO)))+LTRIM(RTRIM(TC.NUMTIPOCOMPRO)) AS NUMCOMPROBANTEORDEN,  " +
+                    "RTRIM(TC.NUMTIPOCOMPRO) AS NUMCOMPROBANTE, RTRIM(TC.DESCOMPROBANTE) AS DESCOMPROBANTE,  OT.NUMOT,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAMOVIMIENTO, 103) AS FECMOVIMIENTO,  " +
+                    "CONVERT(VARCHAR(10), OT.FECHAPROCESO, 103) AS FECPROCESO,  CL.CODCLIENTE,  " +
+                    "REPLICATE('0',10-LEN(RTRIM(CL.NUMCLIENTE)))+LTRIM(RTRIM(CL.NUMCLIENTE)) AS NUMCLIENTEORDEN,  " +
+                    "RTRIM(CL.NUMCLIENTE) AS NUMCLIENTE, LTRIM(RTRIM(CL.APELLIDO)+' '+RTRIM(CL.NOMBRE)) AS DESCLIENTE,  T.CODTECNICO, " +
+                    "RTRIM(T.NUMTECNICO) AS NUMTECNICO, RTRIM(T.DESTECNICO) AS DESTECNICO,  OT.MARCA, OT.MODELO, OT.ESN,  " +
+                    "CASE ISNULL(ESTADO, 0) WHEN 0 THEN 'No' ELSE 'Si' END AS GARANTIA,  RTRIM(OT.OBSERVACION) AS OBSERVACION, " +
+                    "RTRIM(OTD.DESCRIPCION) AS DESCRIPCION, OTD.CODDETALLE AS LINEA  FROM OTCABECERA OT " +
+                    "INNER JOIN SUCURSAL S ON OT.CODSUCURSAL = S.CODSUCURSAL  " +
+                    "INNER JOIN TIPOCOMPROBANTE TC ON OT.CODCOMPROBANTE = TC.CODCOMPROBANTE  " +
+                    "INNER JOIN CLIENTES CL ON OT.CODCLIENTE = CL.CODCLIENTE  INNER JOIN OTTECNICO T ON OT.CODTECNICO = T.CODTECNICO  " +
+                    "INNER JOIN OTPROBLEMADETALLE OTD ON OT.CODOT = OTD.CODOT  WHERE OT.CODEMPRESA = " + empCodigo + " " + condicion + " ORDER BY NUMSUCURSALORDEN, ";
+            if (tipo == 0) {
+                sql += "NUMCLIENTEORDEN, OT.FECHAMOVIMIENTO, NUMCOMPROBANTEORDEN, NUMOT, LINEA ";
             }
             else {
-                sql = (sql + "NUMCLIENTEORDEN, OT.FECHAPROCESO, NUMCOMPROBANTEORDEN, NUMOT, LINEA ");
+                sql += "NUMCLIENTEORDEN, OT.FECHAPROCESO, NUMCOMPROBANTEORDEN, NUMOT, LINEA ";
             }
             try {
                 ds.ReadXml(direccion);
@@ -333,7 +317,7 @@ namespace TalnoTec {
                     row = ds.Tables["Detalle"].NewRow();
                     row["Campo1"] = dr["NUMSUCURSAL"];
                     row["Campo2"] = dr["DESSUCURSAL"];
-                    if ((tipo == 0)) {
+                    if (tipo == 0) {
                         row["Campo3"] = dr["FECMOVIMIENTO"];
                     }
                     else {
@@ -369,7 +353,7 @@ namespace TalnoTec {
                 row["Campo11"] = hastaTecnico;
                 row["Campo12"] = desdeFecha;
                 row["Campo13"] = hastaFecha;
-                if ((tipo == 0)) {
+                if (tipo == 0) {
                     row["Campo14"] = "Movimiento";
                 }
                 else {
