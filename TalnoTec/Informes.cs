@@ -129,8 +129,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                System.Exception ex1 = ex;
-                Interaction.MsgBox(Convert.ToString(ex1), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
             }
             finally
             {
@@ -212,8 +211,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                System.Exception ex1 = ex;
-                Interaction.MsgBox(Convert.ToString(ex1), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
             }
             finally
             {
@@ -284,8 +282,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                System.Exception ex1 = ex;
-                Interaction.MsgBox(Convert.ToString(ex1), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
             }
             finally
             {
@@ -385,8 +382,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                System.Exception ex1 = ex;
-                Interaction.MsgBox(Convert.ToString(ex1), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
             }
             finally
             {
