@@ -13,7 +13,7 @@ namespace TalnoTec
                                                 string cliente_desde, string cli_descripcion_desde,
                                                 string cliente_hasta, string cli_descripcion_hasta,
                                                 string vendedor_desde, string vend_descripcion_desde,
-                                                string vendedor_hastas, string vend_descripcion_hasta,
+                                                string vendedor_hasta, string vend_descripcion_hasta,
                                                 string producto_desde, string producto_descripcion_desde,
                                                 string producto_hasta, string producto_descripcion_hasta,                
                                                 string fecha_desde, string fecha_hasta,
@@ -90,10 +90,6 @@ namespace TalnoTec
 
                 row = ds.Tables["Cabecera"].NewRow();
                 row["Numero1"] = titulo;
-
-                byte titulo_;
-
-                titulo_ = Convert.ToByte(row["Numero1"]);
                 
                 row["Campo1"] = empDescripcion;
                 row["Campo16"] = suc_descripcion_desde;
