@@ -3,12 +3,9 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Drawing.Printing;
     using CrystalDecisions.CrystalReports.Engine;
     using CrystalDecisions.Shared;
-    using System.Runtime.CompilerServices;
     using CrystalDecisions.ReportSource;
-    using System.Drawing.Design;
 
     /// <summary>
     /// Cache wrapper for the budget report: each CreateReport call builds a new impPresupuesto, so
@@ -17,7 +14,6 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedimpPresupuesto : Component, ICachedReport
     {
-        // Methods
         public CachedimpPresupuesto()
         {
         }
@@ -38,7 +34,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

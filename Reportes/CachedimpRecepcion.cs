@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the goods receipt report; every CreateReport call returns a new
@@ -15,7 +14,6 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedimpRecepcion : Component, ICachedReport
     {
-        // Methods
         public CachedimpRecepcion()
         {
         }
@@ -36,7 +34,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

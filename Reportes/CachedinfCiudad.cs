@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the city report; it never reuses an infCiudad instance between calls.
@@ -14,7 +13,6 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedinfCiudad : Component, ICachedReport
     {
-        // Methods
         public CachedinfCiudad()
         {
         }
@@ -33,7 +31,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

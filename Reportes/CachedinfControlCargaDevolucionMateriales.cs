@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the material return load check; each call produces a separate report
@@ -15,7 +14,6 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedinfControlCargaDevolucionMateriales : Component, ICachedReport
     {
-        // Methods
         public CachedinfControlCargaDevolucionMateriales()
         {
         }
@@ -35,7 +33,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the material order load check; it creates a new report for every request
@@ -15,7 +14,6 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedinfControlCargaPedidoMateriales : Component, ICachedReport
     {
-        // Methods
         public CachedinfControlCargaPedidoMateriales()
         {
         }
@@ -36,7 +34,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

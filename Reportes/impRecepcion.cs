@@ -9,7 +9,6 @@ namespace Reportes
     /// </summary>
     public class impRecepcion : ReportClass
     {
-        // Properties
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         public Section Section1
         {

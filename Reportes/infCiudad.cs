@@ -8,7 +8,6 @@ namespace Reportes
     /// </summary>
     public class infCiudad : ReportClass
     {
-        // Properties
         [DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(false)]
         public Section Section1
         {
