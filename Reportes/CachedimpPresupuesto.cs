@@ -20,11 +20,11 @@ namespace Reportes
 
         public virtual ReportDocument CreateReport()
         {
-            impPresupuesto presupuesto = new impPresupuesto();
+            impPresupuesto reporte = new impPresupuesto();
             // Passing the component's Site on lets the new report resolve designer and container
             // services the same way this wrapper does.
-            presupuesto.Site = this.Site;
-            return presupuesto;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)

@@ -20,11 +20,11 @@ namespace Reportes
 
         public virtual ReportDocument CreateReport()
         {
-            impRecepcion recepcion = new impRecepcion();
+            impRecepcion reporte = new impRecepcion();
             // The new report gets this component's Site so it runs under the same container
             // services.
-            recepcion.Site = this.Site;
-            return recepcion;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)

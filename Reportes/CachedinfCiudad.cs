@@ -19,10 +19,10 @@ namespace Reportes
 
         public virtual ReportDocument CreateReport()
         {
-            infCiudad ciudad = new infCiudad();
+            infCiudad reporte = new infCiudad();
             // Copying Site gives the new report the same container services as this wrapper.
-            ciudad.Site = this.Site;
-            return ciudad;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)

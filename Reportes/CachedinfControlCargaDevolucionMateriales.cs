@@ -20,11 +20,11 @@ namespace Reportes
 
         public virtual ReportDocument CreateReport()
         {
-            infControlCargaDevolucionMateriales materiales = new infControlCargaDevolucionMateriales();
+            infControlCargaDevolucionMateriales reporte = new infControlCargaDevolucionMateriales();
             // Propagating Site keeps the created report inside the same container as this
             // component.
-            materiales.Site = this.Site;
-            return materiales;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)

@@ -20,11 +20,11 @@ namespace Reportes
 
         public virtual ReportDocument CreateReport()
         {
-            infControlCargaPedidoMateriales materiales = new infControlCargaPedidoMateriales();
+            infControlCargaPedidoMateriales reporte = new infControlCargaPedidoMateriales();
             // The created report inherits this wrapper's Site, so it sees the same container
             // services.
-            materiales.Site = this.Site;
-            return materiales;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)

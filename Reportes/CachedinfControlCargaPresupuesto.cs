@@ -19,10 +19,10 @@ namespace Reportes
 
         public virtual ReportDocument CreateReport()
         {
-            infControlCargaPresupuesto presupuesto = new infControlCargaPresupuesto();
+            infControlCargaPresupuesto reporte = new infControlCargaPresupuesto();
             // Site is passed on so the new report shares this component's container.
-            presupuesto.Site = this.Site;
-            return presupuesto;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)
