@@ -153,10 +153,10 @@ namespace TalnoTec
 
                 try
                 {
-                    int p = 0;
+                    int bCab = 0;
                     while (dr.Read())
                     {
-                        if (p == 0)
+                        if (bCab == 0)
                         {
                             row = ds.Tables["Cabecera"].NewRow();
 
@@ -192,7 +192,7 @@ namespace TalnoTec
                             row["Numero1"] = dr["NUMOT"];
 
                             ds.Tables["Cabecera"].Rows.Add(row);
-                            p = 1;
+                            bCab = 1;
                         }
 
                         row = ds.Tables["Detalle"].NewRow();
@@ -268,10 +268,10 @@ namespace TalnoTec
 
                 try
                 {
-                    int p = 0;
+                    int bCab = 0;
                     while (dr.Read())
                     {
-                        if (p == 0)
+                        if (bCab == 0)
                         {
                             row = ds.Tables["Cabecera"].NewRow();
 
@@ -294,7 +294,7 @@ namespace TalnoTec
                             row["Numero1"] = dr["NUMOT"];
 
                             ds.Tables["Cabecera"].Rows.Add(row);
-                            p = 1;
+                            bCab = 1;
                         }
 
                         row = ds.Tables["Detalle"].NewRow();
