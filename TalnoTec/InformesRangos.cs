@@ -5,7 +5,7 @@ using Microsoft.VisualBasic;
 namespace TalnoTec
 {
     /// <summary>
-    /// The reports of the range screens that had no data method: each query names its columns
+    /// The reports of the range screens: each query names its columns
     /// Campo*/Numero* of Detalle, condicion holds the screen's ranges ("AND ..." clauses) and the
     /// header carries the company, the range captions from Campo2 on and titulo in Numero1.
     /// </summary>
