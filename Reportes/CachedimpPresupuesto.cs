@@ -3,12 +3,9 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Drawing.Printing;
     using CrystalDecisions.CrystalReports.Engine;
     using CrystalDecisions.Shared;
-    using System.Runtime.CompilerServices;
     using CrystalDecisions.ReportSource;
-    using System.Drawing.Design;
 
     /// <summary>
     /// Cache wrapper for the budget report: each CreateReport call builds a new impPresupuesto, so
@@ -17,18 +14,17 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedimpPresupuesto : Component, ICachedReport
     {
-        // Methods
         public CachedimpPresupuesto()
         {
         }
 
         public virtual ReportDocument CreateReport()
         {
-            impPresupuesto presupuesto = new impPresupuesto();
+            impPresupuesto reporte = new impPresupuesto();
             // Passing the component's Site on lets the new report resolve designer and container
             // services the same way this wrapper does.
-            presupuesto.Site = this.Site;
-            return presupuesto;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)
@@ -38,7 +34,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

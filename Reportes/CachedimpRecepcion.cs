@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the goods receipt report; every CreateReport call returns a new
@@ -15,18 +14,17 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedimpRecepcion : Component, ICachedReport
     {
-        // Methods
         public CachedimpRecepcion()
         {
         }
 
         public virtual ReportDocument CreateReport()
         {
-            impRecepcion recepcion = new impRecepcion();
+            impRecepcion reporte = new impRecepcion();
             // The new report gets this component's Site so it runs under the same container
             // services.
-            recepcion.Site = this.Site;
-            return recepcion;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)
@@ -36,7 +34,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the city report; it never reuses an infCiudad instance between calls.
@@ -14,17 +13,16 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedinfCiudad : Component, ICachedReport
     {
-        // Methods
         public CachedinfCiudad()
         {
         }
 
         public virtual ReportDocument CreateReport()
         {
-            infCiudad ciudad = new infCiudad();
+            infCiudad reporte = new infCiudad();
             // Copying Site gives the new report the same container services as this wrapper.
-            ciudad.Site = this.Site;
-            return ciudad;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)
@@ -33,7 +31,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the material return load check; each call produces a separate report
@@ -15,18 +14,17 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedinfControlCargaDevolucionMateriales : Component, ICachedReport
     {
-        // Methods
         public CachedinfControlCargaDevolucionMateriales()
         {
         }
 
         public virtual ReportDocument CreateReport()
         {
-            infControlCargaDevolucionMateriales materiales = new infControlCargaDevolucionMateriales();
+            infControlCargaDevolucionMateriales reporte = new infControlCargaDevolucionMateriales();
             // Propagating Site keeps the created report inside the same container as this
             // component.
-            materiales.Site = this.Site;
-            return materiales;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)
@@ -35,7 +33,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get

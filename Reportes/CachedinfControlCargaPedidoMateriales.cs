@@ -6,7 +6,6 @@ namespace Reportes
     using System;
     using System.ComponentModel;
     using System.Drawing;
-    using System.Runtime.CompilerServices;
 
     /// <summary>
     /// Cache wrapper for the material order load check; it creates a new report for every request
@@ -15,18 +14,17 @@ namespace Reportes
     [ToolboxBitmap(typeof(ExportOptions), "report.bmp")]
     public class CachedinfControlCargaPedidoMateriales : Component, ICachedReport
     {
-        // Methods
         public CachedinfControlCargaPedidoMateriales()
         {
         }
 
         public virtual ReportDocument CreateReport()
         {
-            infControlCargaPedidoMateriales materiales = new infControlCargaPedidoMateriales();
+            infControlCargaPedidoMateriales reporte = new infControlCargaPedidoMateriales();
             // The created report inherits this wrapper's Site, so it sees the same container
             // services.
-            materiales.Site = this.Site;
-            return materiales;
+            reporte.Site = this.Site;
+            return reporte;
         }
 
         public virtual string GetCustomizedCacheKey(RequestContext request)
@@ -36,7 +34,6 @@ namespace Reportes
             return null;
         }
 
-        // Properties
         public virtual TimeSpan CacheTimeOut
         {
             get
