@@ -8,7 +8,7 @@ Public Class Configuracion
 
     Friend WithEvents cmdAceptar, cmdCancelar As Button
     Friend ReadOnly Claves() As String = {"Servidor", "Puerto", "BaseDatos", "UsuarioBD", "ClaveBD", "Empresa", "CodSucursal", "Usuario", "IpMaquina", "Sistema"}
-    Friend ReadOnly Valores As New Dictionary(Of String, TextBox)
+    Friend ReadOnly Cajas As New Dictionary(Of String, TextBox)
     Private ReadOnly archivo As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location), "ElriVo.xml")
     Private ReadOnly doc As New Xml.XmlDocument
 
@@ -20,7 +20,7 @@ Public Class Configuracion
             Dim caja As New TextBox With {.Name = Claves(i), .Location = New Point(140, 12 + 26 * i), .Size = New Size(180, 20), .TabIndex = i,
                 .Text = If(nodo Is Nothing, "", nodo.GetAttribute("value")), .Enabled = nodo IsNot Nothing}
             If Claves(i) = "ClaveBD" Then caja.PasswordChar = "*"c
-            Valores.Add(Claves(i), caja)
+            Cajas.Add(Claves(i), caja)
             Controls.Add(New Label With {.Text = etiquetas(i), .Location = New Point(12, 15 + 26 * i), .AutoSize = True})
             Controls.Add(caja)
         Next
@@ -52,7 +52,7 @@ Public Class Configuracion
     Private Sub cmdAceptar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdAceptar.Click
         For Each clave As String In Claves
             Dim nodo As Xml.XmlElement = Elemento(clave)
-            If nodo IsNot Nothing Then nodo.SetAttribute("value", Valores(clave).Text.Trim)
+            If nodo IsNot Nothing Then nodo.SetAttribute("value", Cajas(clave).Text.Trim)
         Next
         doc.Save(archivo)
         Mensaje("Configuración guardada: se aplica al volver a entrar al sistema")

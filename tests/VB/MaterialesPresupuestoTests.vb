@@ -297,8 +297,8 @@ Public Class MaterialesPresupuestoTests
             Responder(Sub() Call New Configuracion().ShowDialog(),
                       CType(Sub(d As Form)
                                 Dim c As Configuracion = d
-                                leidos = {c.Valores("Servidor").Text, c.Valores("BaseDatos").Text, c.Valores("IpMaquina").Text}
-                                c.Valores("IpMaquina").Text = "7"
+                                leidos = {c.Cajas("Servidor").Text, c.Cajas("BaseDatos").Text, c.Cajas("IpMaquina").Text}
+                                c.Cajas("IpMaquina").Text = "7"
                                 c.cmdAceptar.PerformClick()
                             End Sub, Action(Of Form)))
             Assert.Equal({"127.0.0.1", "Servicios", "1"}, leidos)
