@@ -277,7 +277,7 @@ Public Class PedidoMateriales
     ''' <summary>
     ''' Enter goes to the next field; "*" opens the list of the field and takes the chosen number.
     ''' </summary>
-    Private Sub Codigo_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox1.KeyPress, TextBox2.KeyPress, TextBox3.KeyPress, TextBox4.KeyPress, TextBox6.KeyPress, Fecha1.KeyPress, TxtMoneda1.KeyPress, TxtMoneda2.KeyPress, TxtMoneda3.KeyPress
+    Private Sub Campo_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TextBox1.KeyPress, TextBox2.KeyPress, TextBox3.KeyPress, TextBox4.KeyPress, TextBox6.KeyPress, Fecha1.KeyPress, TxtMoneda1.KeyPress, TxtMoneda2.KeyPress, TxtMoneda3.KeyPress
         Dim caja As TextBox = sender
         If e.KeyChar = Chr(13) Then
             e.Handled = True
