@@ -129,7 +129,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {
@@ -211,7 +211,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {
@@ -282,7 +282,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {
@@ -382,7 +382,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {
@@ -438,7 +438,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {

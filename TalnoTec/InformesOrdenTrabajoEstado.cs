@@ -130,7 +130,7 @@ namespace TalnoTec {
                 ds.Tables["Cabecera"].Rows.Add(row);
             }
             catch (Exception ex) {
-                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally {
                 ser.Cerrar(ref sqlc);
@@ -202,7 +202,7 @@ namespace TalnoTec {
                 ds.Tables["Cabecera"].Rows.Add(row);
             }
             catch (Exception ex) {
-                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally {
                 ser.Cerrar(ref sqlc);
@@ -275,7 +275,7 @@ namespace TalnoTec {
                 ds.Tables["Cabecera"].Rows.Add(row);
             }
             catch (Exception ex) {
-                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally {
                 ser.Cerrar(ref sqlc);
@@ -364,7 +364,7 @@ namespace TalnoTec {
                 ds.Tables["Cabecera"].Rows.Add(row);
             }
             catch (Exception ex) {
-                Interaction.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally {
                 ser.Cerrar(ref sqlc);

@@ -169,7 +169,7 @@ namespace TalnoTec
             }
             catch (Exception ex)
             {
-                Interaction.MsgBox(Convert.ToString(ex), MsgBoxStyle.OkOnly, null);
+                Interaction.MsgBox(ex.ToString());
             }
             finally
             {
